@@ -1,0 +1,10 @@
+Namespace Collections
+''' <summary>
+''' Internal list
+''' </summary>
+''' <remarks></remarks>
+Public Class ReferenceCollection
+  Inherits List(Of Reference)
+
+End Class
+End Namespace
