@@ -18,7 +18,7 @@ Partial Public Class Ide
 
         ' Import is shown only in the commercial environment, and can be used only while no
         ' solution is open.
-        mbiImportExistingProject.Visible = Licence.EnvironmentType = Licence.EnvironmentTypes.Commercial
+        mbiImportExistingProject.Visible = Licence.EnvironmentType = Licence.EnvironmentTypes.Professional
         mbiImportExistingProject.Enabled = Not Manager.Solution.IsOpen
 
         mbiAdd.Visible = Manager.Solution.IsOpen
@@ -254,6 +254,22 @@ Partial Public Class Ide
         Buttons.SelectAll()
     End Sub
 
+    Private Sub mbiCut_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbiCut.Activate
+        If TabbedDocuments.IsActiveEditor() Then TabbedDocuments.ActiveEditor.Cut()
+    End Sub
+
+    Private Sub mbiCopy_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbiCopy.Activate
+        If TabbedDocuments.IsActiveEditor() Then TabbedDocuments.ActiveEditor.Copy()
+    End Sub
+
+    Private Sub mbiPaste_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbiPaste.Activate
+        If TabbedDocuments.IsActiveEditor() Then TabbedDocuments.ActiveEditor.Paste()
+    End Sub
+
+    Private Sub mbiDelete_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbiDelete.Activate
+        If TabbedDocuments.IsActiveEditor() Then TabbedDocuments.ActiveEditor.SyntaxEditor.SelectedView.Delete()
+    End Sub
+
     Private Sub mbiGotoLine_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbiGotoLine.Activate
         Buttons.GotoLine()
     End Sub
@@ -381,7 +397,7 @@ Partial Public Class Ide
         mbiCode.Visible = False
         mbiCode.Enabled = False
         Select Case Licence.EnvironmentType
-            Case Licence.EnvironmentTypes.Commercial
+            Case Licence.EnvironmentTypes.Professional
                 Dim sw As DockableWindow.SolutionExplorer = DockableWindows.SolutionExplorer
                 If sw IsNot Nothing Then
                     mbiCode.Visible = sw.ActiveNodeIsCode()
@@ -390,7 +406,7 @@ Partial Public Class Ide
         End Select
 
         ' The Task List item exists only in the commercial environment.
-        mbiViewTaskList.Visible = Licence.EnvironmentType = Licence.EnvironmentTypes.Commercial
+        mbiViewTaskList.Visible = Licence.EnvironmentType = Licence.EnvironmentTypes.Professional
 
         ' The toolbar list is rebuilt on each popup. Each entry's Tag holds the IdeToolBar itself,
         ' and its check mark shows the current Display value.
@@ -526,7 +542,7 @@ Partial Public Class Ide
         ' project selected in Solution Explorer. For example, a project named "Demo" gives "Build
         ' Demo". The items are disabled when no project is selected, and the rebuild and clean
         ' checks receive that project.
-        If Licence.EnvironmentType = Licence.EnvironmentTypes.Commercial AndAlso Manager.Solution.IsOpen Then
+        If Licence.EnvironmentType = Licence.EnvironmentTypes.Professional AndAlso Manager.Solution.IsOpen Then
             proj = DockableWindows.SolutionExplorer.GetProjectFromNode()
             If proj IsNot Nothing Then
                 Dim name As String = proj.Properties.Name
@@ -556,7 +572,7 @@ Partial Public Class Ide
 
         ' Configuration Manager is offered only in the commercial environment with an open
         ' solution, and is hidden while a build is in progress.
-        mbiConfigurationManager.Visible = Licence.EnvironmentType = Licence.EnvironmentTypes.Commercial AndAlso Manager.Solution.IsOpen AndAlso Not CompileAndDebug.IsBuilding
+        mbiConfigurationManager.Visible = Licence.EnvironmentType = Licence.EnvironmentTypes.Professional AndAlso Manager.Solution.IsOpen AndAlso Not CompileAndDebug.IsBuilding
 
         ' Cancel follows IsCompiling, not IsBuilding, which the recent projects list and
         ' Configuration Manager use.

@@ -117,8 +117,8 @@ Partial Public Class Ide
 
         SetTitleBar()
 
-        ' The project menu is shown only for Enterprise with an open solution.
-        mbrProject.Visible = (Licence.EnvironmentType = Licence.EnvironmentTypes.Enterprise AndAlso _
+        ' The project menu is shown only for Professional with an open solution.
+        mbrProject.Visible = (Licence.EnvironmentType = Licence.EnvironmentTypes.Professional AndAlso _
                               Manager.Solution.IsOpen)
 
     End Sub
@@ -128,14 +128,14 @@ Partial Public Class Ide
 #Region "SetLicenceItems"
 
     ''' <summary>
-    ''' Only Personal and Enterprise are handled; any other edition keeps the designer settings and
+    ''' Only Express and Professional are handled; any other edition keeps the designer settings and
     ''' only the plug-in items are updated.
     ''' </summary>
     Private Sub SetLicenceItems()
 
         Select Case Licence.EnvironmentType
 
-            Case Licence.EnvironmentTypes.Personal
+            Case Licence.EnvironmentTypes.Express
 
                 mbiNewSolution.Visible = False
                 mbiOpenSolution.Visible = False
@@ -152,7 +152,7 @@ Partial Public Class Ide
                 mbiSolutionExplorer.Visible = False
                 mbiPropertiesWindow.Visible = False
 
-                ' These are disabled as well as hidden; Enterprise enables both again.
+                ' These are disabled as well as hidden; Professional enables both again.
                 mbiSolutionExplorer.Enabled = False
                 mbiPropertiesWindow.Enabled = False
 
@@ -161,7 +161,7 @@ Partial Public Class Ide
                 mbiRebuildSolution.Visible = False
                 mbiCleanSolution.Visible = False
 
-            Case Licence.EnvironmentTypes.Enterprise
+            Case Licence.EnvironmentTypes.Professional
 
                 mbiNewSolution.Visible = True
                 mbiOpenSolution.Visible = True
@@ -180,7 +180,7 @@ Partial Public Class Ide
                 mbiSolutionExplorer.Visible = True
                 mbiPropertiesWindow.Visible = True
 
-                ' Enterprise still starts with the project menu hidden; Refresh shows it once a
+                ' Professional still starts with the project menu hidden; Refresh shows it once a
                 ' solution is open.
                 mbrProject.Visible = False
                 mbiBuildSolution.Visible = True
@@ -422,10 +422,10 @@ Partial Public Class Ide
 
             Select Case Licence.EnvironmentType
 
-                Case Licence.EnvironmentTypes.Enterprise
+                Case Licence.EnvironmentTypes.Professional
 
                     If Framework.DockableWindows.IsActiveTabbedDocument Then
-                        ' The explorer is synced only for Enterprise, an active tabbed document
+                        ' The explorer is synced only for Professional, an active tabbed document
                         ' and the tracking setting turned on.
                         If Settings.TrackActiveItemSolutionExplorer Then
 
@@ -466,7 +466,7 @@ Partial Public Class Ide
             'if file is saved, remove it from the 
             'tabbed documents list property
 
-            e.Cancel = Not Manager.SavePrompt(TabbedDocuments.DocumentFileTypes.TextEditor)
+            e.Cancel = Not Manager.SavePrompt(TabbedDocuments.DocumentFileTypes.Selected, e.DockControl)
 
             ' The document is removed from the list only when the save prompt did not cancel.
             If Not e.Cancel Then

@@ -40,7 +40,7 @@ Partial Public Class Ide
         If Not Compiling And Not Debugging Then
             ' Pro environments with an open solution check the startup project. Every other case
             ' uses the parameterless build check.
-            If Licence.EnvironmentType = Licence.EnvironmentTypes.Pro Then
+            If Licence.EnvironmentType = Licence.EnvironmentTypes.Professional Then
                 If Manager.Solution.IsOpen Then
                     mbiStartDebugging.Enabled = CompileAndDebug.CanBuildApplication(Manager.Solution.Properties.StartupProjectRef)
                 Else
@@ -73,7 +73,7 @@ Partial Public Class Ide
     End Sub
 
     Private Sub mbiDebugOutput_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles mbiDebugOutput.Activate
-        DockableWindows.Activate(DockableWindows.BuiltInWindows.Debug)
+        DockableWindows.Activate(DockableWindows.BuiltInWindows.Output)
     End Sub
 
     Private Sub mbiStartDebugging_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles mbiStartDebugging.Activate
@@ -308,7 +308,7 @@ Partial Public Class Ide
     End Sub
 
     Private Sub mbiCloseAllDocuments_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles mbiCloseAllDocuments.Activate
-
+        TabbedDocuments.CloseAll()
     End Sub
 
     Private Sub mbiResetWindowsLayout_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles mbiResetWindowsLayout.Activate
@@ -442,7 +442,7 @@ Partial Public Class Ide
     End Sub
 
     Private Sub mbiDocWinHide_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles mbiDocWinHide.Activate
-
+        Buttons.Hide(DockableWindows.ActiveWindow)
     End Sub
 
 #End Region

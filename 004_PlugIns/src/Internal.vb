@@ -104,7 +104,7 @@ Public NotInheritable Class Internal
         Get
             ' Only the compiler's presence is checked; help and userlibs folders may still be
             ' missing.
-            Return File.Exists(Path.Combine(BinPath, _compilerName))
+            Return IO.File.Exists(Path.Combine(BinPath, _compilerName))
         End Get
     End Property
 

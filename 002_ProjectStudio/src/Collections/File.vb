@@ -20,7 +20,7 @@ Namespace Collections
         ''' <summary>
         ''' New files default to the compile build action.
         ''' </summary>
-        Private _buildAction As String = My.Resources.BuildActionCompile
+        Private _buildAction As String = My.Resources.Resources.BuildActionCompile
         Private _project As Project
         Private _language As String
         Private _status As StatusType = StatusType.Standard

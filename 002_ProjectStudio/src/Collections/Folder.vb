@@ -133,11 +133,11 @@ Namespace Collections
         End Property
 
         <Browsable(False)> _
-            Public Property Status() As ProjectStudio.Framework.SolutionExplorerStatusTypes
+            Public Property Status() As ProjectStudio.Collections.SolutionExplorerStatusTypes
             Get
                 Return _status
             End Get
-            Set(ByVal value As ProjectStudio.Framework.SolutionExplorerStatusTypes)
+            Set(ByVal value As ProjectStudio.Collections.SolutionExplorerStatusTypes)
                 _status = value
             End Set
         End Property

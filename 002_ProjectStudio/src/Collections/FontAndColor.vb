@@ -36,7 +36,7 @@ Namespace Collections
         Private _name As String
         Private _fontName As String = "Courier New"
         Private _fontSize As Integer = 10
-        Private _style As New Framework.FontAndColorStyleCollection
+        Private _style As New Collections.FontAndColorStyleCollection
         ''' <summary>
         ''' The default font name and size have no setters, so ResetToDefault always restores
         ''' Courier New at size 10.
@@ -47,7 +47,7 @@ Namespace Collections
         ''' The default styles are exposed only by reference. Callers fill them through
         ''' DefaultStyle, and ResetToDefault copies from them.
         ''' </summary>
-        Private _defaultStyle As New Framework.FontAndColorStyleCollection
+        Private _defaultStyle As New Collections.FontAndColorStyleCollection
         Private _resetable As Boolean = True
         Private _removable As Boolean = True
 
@@ -84,11 +84,11 @@ Namespace Collections
             End Set
         End Property
 
-        Public Property Style() As Framework.FontAndColorStyleCollection
+        Public Property Style() As Collections.FontAndColorStyleCollection
             Get
                 Return _style
             End Get
-            Set(ByVal value As Framework.FontAndColorStyleCollection)
+            Set(ByVal value As Collections.FontAndColorStyleCollection)
                 _style = value
             End Set
         End Property
@@ -105,7 +105,7 @@ Namespace Collections
             End Get
         End Property
 
-        Public ReadOnly Property DefaultStyle() As Framework.FontAndColorStyleCollection
+        Public ReadOnly Property DefaultStyle() As Collections.FontAndColorStyleCollection
             Get
                 Return _defaultStyle
             End Get
@@ -148,7 +148,7 @@ Namespace Collections
             _fontSize = _defaultFontSize
             ' Clearing first stops the defaults being appended after the current styles.
             _style.Clear()
-            For Each style As Framework.FontAndColorStyle In _defaultStyle
+            For Each style As Collections.FontAndColorStyle In _defaultStyle
                 ' Adds a clone of each default entry, so later edits to Style do not change the
                 ' default entries.
                 _style.Add(style.Clone)

@@ -129,7 +129,7 @@ Namespace Framework
                     Dim file As String
                     For Each file In files
                         Select Case IO.Path.GetExtension(file)
-                            Case My.Resources.SolutionFileExtension
+                            Case Framework.Product.SolutionFileExtension
                                 OpenSolutionOrProjectFromFile(file)
                                 ' Opening a solution ends the loop. If a.txt, b and c.txt are
                                 ' selected in that order and b is the solution file, a.txt opens
@@ -168,7 +168,7 @@ Namespace Framework
                     Dim file As String
                     For Each file In files
                         Select Case IO.Path.GetExtension(file)
-                            Case My.Resources.SolutionFileExtension
+                            Case Framework.Product.SolutionFileExtension
                                 OpenSolutionOrProjectFromFile(file)
                                 Exit For
                             ' Non-solution files open through TabbedDocuments.Open here, rather
@@ -346,7 +346,7 @@ Namespace Framework
         ''' <remarks></remarks>
         Public Shared Sub PageSetup()
             If Environment.Locked = False Then
-                If TabbedDocuments.IsActiveEditor Then TabbedDocuments.ActiveEditor.View.ShowPageSetupForm(Environment.IdeForm)
+                If TabbedDocuments.IsActiveEditor Then TabbedDocuments.ActiveEditor.SyntaxEditor.ShowPageSetupForm(Environment.IdeForm)
             End If
         End Sub
 
@@ -357,7 +357,7 @@ Namespace Framework
         Public Shared Sub PrintPreview()
             If Environment.Locked = False Then
                 If TabbedDocuments.IsActiveEditor Then
-                    With TabbedDocuments.ActiveEditor.View.PrintSettings
+                    With TabbedDocuments.ActiveEditor.SyntaxEditor.PrintSettings
                         'Default the document title to the current open file name.
                         .DocumentTitle = TabbedDocuments.ActiveEditor.File.Name
 
@@ -376,7 +376,7 @@ Namespace Framework
                         .WhitespaceLineEndsVisible = Settings.EndLineIndicator
                         .LineNumberMarginVisible = Settings.LineNumbers
                     End With
-                    TabbedDocuments.ActiveEditor.View.PrintPreview()
+                    TabbedDocuments.ActiveEditor.SyntaxEditor.PrintPreview()
                 End If
             End If
         End Sub
@@ -388,7 +388,7 @@ Namespace Framework
         Public Shared Sub Print()
             If Environment.Locked = False Then
                 If TabbedDocuments.IsActiveEditor Then
-                    With TabbedDocuments.ActiveEditor.View.PrintSettings
+                    With TabbedDocuments.ActiveEditor.SyntaxEditor.PrintSettings
                         'Default the document title to the current open file name.
                         .DocumentTitle = TabbedDocuments.ActiveEditor.File.Name
 
@@ -404,7 +404,7 @@ Namespace Framework
                         .WhitespaceLineEndsVisible = Settings.EndLineIndicator
                         .LineNumberMarginVisible = Settings.LineNumbers
                     End With
-                    TabbedDocuments.ActiveEditor.View.Print(True)
+                    TabbedDocuments.ActiveEditor.SyntaxEditor.Print(True)
                 End If
             End If
         End Sub
@@ -456,7 +456,7 @@ Namespace Framework
                     ' exception is caught, including an invalid cast when that control is not an
                     ' Editor, and the dialog is then simply not shown.
                     Dim editor As Gui.TabbedDocument.Editor = CType(TabbedDocuments.ActiveTabbedDocument.Controls(0), Gui.TabbedDocument.Editor)
-                    Dim newGoToLine As New Gui.Forms.GoToLine(editor.View)
+                    Dim newGoToLine As New Gui.Forms.GoToLine(editor.SyntaxEditor)
 
                     newGoToLine.ShowDialog()
                     newGoToLine.Dispose()
@@ -1365,11 +1365,11 @@ Namespace Framework
                 If TabbedDocuments.IsActiveEditor() Then
                     Dim editor As Gui.TabbedDocument.Editor = TabbedDocuments.ActiveEditor
 
-                    Dim word As String = editor.View.SelectedView.GetCurrentWordText
+                    Dim word As String = editor.SyntaxEditor.SelectedView.GetCurrentWordText
                     ' Nothing happens when there is no word at the caret.
                     If word IsNot Nothing Then
                         ' A key with no registered language gives Nothing, and no help is shown.
-                        Dim language As Collections.Language = Languages.GetLanguageFromKey(editor.View.Document.Language.Key)
+                        Dim language As Collections.Language = Languages.GetLanguageFromKey(editor.SyntaxEditor.Document.Language.Key)
                         If language IsNot Nothing Then
                             If language.HasHelp Then
                                 ' A first press on a word shows its syntax in the status bar. Help
@@ -1414,7 +1414,7 @@ Namespace Framework
             If Environment.Locked = False Then
                 If TabbedDocuments.IsActiveEditor() Then
                     Dim editor As Gui.TabbedDocument.Editor = TabbedDocuments.ActiveEditor
-                    language = Languages.GetLanguageFromKey(editor.View.Document.Language.Key)
+                    language = Languages.GetLanguageFromKey(editor.SyntaxEditor.Document.Language.Key)
                 End If
 
                 ' The selected project's language replaces the editor's only when an editor
@@ -1448,7 +1448,7 @@ Namespace Framework
             If Environment.Locked = False Then
                 If TabbedDocuments.IsActiveEditor() Then
                     Dim editor As Gui.TabbedDocument.Editor = TabbedDocuments.ActiveEditor
-                    language = Languages.GetLanguageFromKey(editor.View.Document.Language.Key)
+                    language = Languages.GetLanguageFromKey(editor.SyntaxEditor.Document.Language.Key)
                 End If
 
                 ' The selected project's language replaces the editor's only when an editor

@@ -678,7 +678,7 @@ Namespace Framework
                     MessageBox.Show(CompileAndDebugStatus.Exception.Substring(colonLocation + 1).Trim, CompileAndDebugStatus.Exception.Substring(0, colonLocation).Trim, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Application.DoEvents()
                     If TabbedDocuments.IsActiveEditor Then
-                        TabbedDocuments.ActiveEditor.f.Select()
+                        TabbedDocuments.ActiveEditor.SyntaxEditor.Select()
                     End If
                 End If
             End If

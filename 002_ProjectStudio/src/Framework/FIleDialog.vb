@@ -120,10 +120,9 @@ Namespace Framework
                                         If filterList.Length > 0 Then
                                             filterList &= "|"
                                         End If
-                                        ' Each Description is appended as a whole entry, so it
-                                        ' must already hold a full "text|pattern" pair or the
-                                        ' dialog rejects the filter.
-                                        filterList &= f.Description
+                                        ' Each Filter is appended as a whole entry: it holds a
+                                        ' full "text|pattern" pair.
+                                        filterList &= f.Filter
                                     Next
                                 Next
                             End If
@@ -160,7 +159,7 @@ Namespace Framework
                                             If filterList.Length > 0 Then
                                                 filterList &= "|"
                                             End If
-                                            filterList &= f.Description
+                                            filterList &= f.Filter
                                         End If
                                     Next
                                 Next

@@ -11,7 +11,7 @@ Namespace Framework
     Public NotInheritable Class FilesAndFolders
 
         ' default folders
-        Private Shared _userFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Project Studio 2007")
+        Private Shared _userFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007")
         ''' <summary>
         ''' Shipped folders sit beside the executable. Per-user data lives under the Personal
         ''' folder.
@@ -21,8 +21,8 @@ Namespace Framework
         ''' The temporary folders sit directly under local application data, not in an application
         ''' subfolder.
         ''' </summary>
-        Private Shared _tempApplicationsFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Temporary Applications")
-        Private Shared _tempFilesFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Temporary Files")
+        Private Shared _tempApplicationsFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData), "Temporary Applications")
+        Private Shared _tempFilesFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData), "Temporary Files")
         Private Shared _codeSnippetsFolder As String = Path.Combine(Application.StartupPath, "CodeSnippets")
 
         ' default files

@@ -723,7 +723,7 @@ Public NotInheritable Class Functions
     f.Refresh()
 
     If adviseCompleted Then
-      MessageBox.Show("All default file associations have been restored.", My.Resources.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+      MessageBox.Show("All default file associations have been restored.", Framework.Product.Name, MessageBoxButtons.OK, MessageBoxIcon.Information)
     End If
 
     ' Cleared after a successful registration so the reset request is not repeated.

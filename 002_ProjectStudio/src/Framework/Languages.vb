@@ -227,7 +227,7 @@ Namespace Framework
                     'Get the document
                     Dim editor As Gui.TabbedDocument.Editor = TabbedDocuments.GetExistingEditor([file])
                     If Not editor Is Nothing Then
-                        document = editor.AstEditor.Document
+                        document = editor.SyntaxEditor.Document
                     Else
                         document = New ActiproSoftware.SyntaxEditor.Document()
                         document.Language = Framework.Languages.GetSyntaxLanguage([file].Language)
@@ -257,7 +257,7 @@ Namespace Framework
                 'Get the document
                 Dim editor As Gui.TabbedDocument.Editor = TabbedDocuments.GetExistingEditor([file])
                 If Not editor Is Nothing Then
-                    document = editor.AstEditor.Document
+                    document = editor.SyntaxEditor.Document
                 Else
                     document = New ActiproSoftware.SyntaxEditor.Document()
                     document.LoadFile([file].FilePath)

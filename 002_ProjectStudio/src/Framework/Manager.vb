@@ -76,17 +76,17 @@ Namespace Framework
       ' solution or file list. Only a fully successful load replaces them.
       Dim newSolution As New Solution, newFiles As New FileCollection
 
-      Cursor = Cursors.WaitCursor
+      Environment.Cursor = Cursors.WaitCursor
       If LoadSolutionFromXmlFile(solutionPath, newSolution, newFiles) Then
         _solution = newSolution
         ' Loaded files are appended to the existing _files instance rather than replacing it, so
         ' the collection returned by Files stays the same object.
-        For Each file As File In newFiles
+        For Each file As Collections.File In newFiles
           _files.Add(file)
         Next
         InitialiseEnvironment()
       End If
-      Cursor = Cursors.Default
+      Environment.Cursor = Cursors.Default
       _isProcessing = False
     End Sub
 
@@ -94,7 +94,7 @@ Namespace Framework
       If solution Is Nothing Then Throw New ArgumentNullException("solution")
       If files Is Nothing Then Throw New ArgumentNullException("files")
       If _solution.IsOpen And Not CloseSolution() Then Exit Sub
-      Cursor = Cursors.WaitCursor
+      Environment.Cursor = Cursors.WaitCursor
       _isProcessing = True
       _solution = solution
       ' Unlike the path overload, this replaces the _files instance, so a collection obtained
@@ -102,7 +102,7 @@ Namespace Framework
       ' prompts to save editors nor closes open tabs.
       _files = files
       InitialiseEnvironment()
-      Cursor = Cursors.Default
+      Environment.Cursor = Cursors.Default
       _isProcessing = False
     End Sub
 
@@ -144,14 +144,14 @@ Namespace Framework
 #Region "OpenProject"
     Public Shared Sub OpenProject(ByVal project As Project)
       If project Is Nothing Then Throw New ArgumentNullException("project")
-      Cursor = Cursors.WaitCursor
+      Environment.Cursor = Cursors.WaitCursor
       Locked = True
       DockableWindows.SolutionExplorer.BuildTree()
       DockableWindows.Activate(DockableWindows.BuiltInWindows.SolutionExplorer)
       If Settings.OpenStartupFiles Then OpenStartupFiles(project)
       Locked = False
       StatusInformation("Ready")
-      Cursor = Cursors.Default
+      Environment.Cursor = Cursors.Default
       ToolBars.Refresh()
     End Sub
 #End Region
@@ -165,7 +165,7 @@ Namespace Framework
     Private Shared Sub OpenStartupFiles(ByVal project As Project)
       StatusInformation("Opening documents...")
 
-      For Each file As File In _files
+      For Each file As Collections.File In _files
         ' Only files flagged open that still exist are reopened. When a project is given, only
         ' that project's files are opened, and only if it is loaded.
         If file.Open AndAlso file.Exists Then
@@ -182,7 +182,7 @@ Namespace Framework
       ' A Guid compared with Nothing is compared with Guid.Empty, so an empty StartupFile means
       ' none. The startup file is activated after all tabs are open, so it ends up in front.
       If Not _solution.Properties.StartupFile.Equals(Nothing) Then
-        Dim startupFile As File = _files(_solution.Properties.StartupFile)
+        Dim startupFile As Collections.File = _files(_solution.Properties.StartupFile)
         If startupFile IsNot Nothing Then TabbedDocuments.Activate(startupFile)
       End If
     End Sub
@@ -194,7 +194,7 @@ Namespace Framework
     ''' </summary>
     Private Shared Function CountStartupFiles() As Integer
       Dim startupCount As Integer = 0
-      For Each file As File In _files
+      For Each file As Collections.File In _files
         If file.Open And file.Exists Then startupCount += 1
       Next
       Return startupCount
@@ -385,9 +385,9 @@ Namespace Framework
 
         nodeList = xmlDoc.SelectNodes("//Miscellaneous/File")
         If nodeList.Count > 0 Then
-          Dim file As File
+          Dim file As Collections.File
           For Each node As XmlNode In nodeList
-            file = New File
+            file = New Collections.File
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
               Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
@@ -641,9 +641,9 @@ Namespace Framework
 
         nodeList = xmlDoc.SelectNodes("//Files/File")
         If nodeList.Count > 0 Then
-          Dim file As File
+          Dim file As Collections.File
           For Each node As XmlNode In nodeList
-            file = New File
+            file = New Collections.File
             file.Project = project
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
@@ -709,7 +709,7 @@ Namespace Framework
           xmlTextWriter.Formatting = Formatting.Indented
           xmlTextWriter.Indentation = 4
           xmlTextWriter.WriteStartDocument(True)
-          xmlTextWriter.WriteComment(" This solution file was created by " & My.Resources.ProductName & " ")
+          xmlTextWriter.WriteComment(" This solution file was created by " & Framework.Product.Name & " ")
           xmlTextWriter.WriteStartElement("ProjectStudioSolution")
 
           xmlTextWriter.WriteStartElement("Properties")
@@ -760,7 +760,7 @@ Namespace Framework
 
           If files.Count > 0 Then
             Dim filesHasBegun As Boolean = False
-            For Each file As File In files
+            For Each file As Collections.File In files
               ' Only files with no project are written here; project files are written by
               ' SaveProjectToXmlFile. FilePath is stored unchanged and read back unchanged.
               If file.Project Is Nothing Then
@@ -848,7 +848,7 @@ Namespace Framework
           xmlTextWriter.Formatting = Formatting.Indented
           xmlTextWriter.Indentation = 4
           xmlTextWriter.WriteStartDocument(True)
-          xmlTextWriter.WriteComment(" This project file was created by " & My.Resources.ProductName & " ")
+          xmlTextWriter.WriteComment(" This project file was created by " & Framework.Product.Name & " ")
           xmlTextWriter.WriteStartElement("ProjectStudioProject")
 
           'Any values that change in the project UI are written out here.
@@ -914,7 +914,7 @@ Namespace Framework
 
           If files.Count > 0 Then
             Dim filesHasBegun As Boolean = False
-            For Each file As File In files
+            For Each file As Collections.File In files
               ' Only Standard files of this project are written, matched by GUID.
               If file.Status = File.StatusType.Standard And file.Project IsNot Nothing Then
                 If file.Project.Guid.Equals(project.Guid) Then
@@ -1125,10 +1125,10 @@ Namespace Framework
 
         Case TabbedDocuments.DocumentFileTypes.AllButActive
           Dim document As TabbedDocument
-          For Each document In DockingManager.Documents
+          For Each document In Environment.DockingManager.Documents
             If document.Controls.Count > 0 AndAlso TypeOf document.Controls(0) Is Gui.TabbedDocument.Editor Then
               Dim editor As Gui.TabbedDocument.Editor = CType(document.Controls(0), Gui.TabbedDocument.Editor)
-              If document IsNot DockingManager.ActiveTabbedDocument AndAlso (editor.Modified Or editor.File.IsTemp) Then
+              If document IsNot Environment.DockingManager.ActiveTabbedDocument AndAlso (editor.Modified Or editor.File.IsTemp) Then
                 Dim saveFile As New SaveFile
                 saveFile.Editor = editor
                 saveFile.Title = editor.File.RelativePath
@@ -1167,7 +1167,7 @@ Namespace Framework
               End If
 
               Dim document As TabbedDocument
-              For Each document In DockingManager.Documents
+              For Each document In Environment.DockingManager.Documents
                 If document.Controls.Count > 0 AndAlso TypeOf document.Controls(0) Is Gui.TabbedDocument.Editor Then
                   Dim editor As Gui.TabbedDocument.Editor = CType(document.Controls(0), Gui.TabbedDocument.Editor)
                   If editor.Modified And editor.File.Project IsNot Nothing AndAlso editor.File.Project.Equals(project) Then
@@ -1220,7 +1220,7 @@ Namespace Framework
                   saveFiles.Add(saveFileProject)
                 End If
 
-                For Each document As TabbedDocument In DockingManager.Documents
+                For Each document As TabbedDocument In Environment.DockingManager.Documents
                   If document.Controls.Count > 0 AndAlso TypeOf document.Controls(0) Is Gui.TabbedDocument.Editor Then
                     Dim editor As Gui.TabbedDocument.Editor = CType(document.Controls(0), Gui.TabbedDocument.Editor)
                     If editor.Modified And editor.File.Project IsNot Nothing AndAlso editor.File.Project.Equals(project) Then
@@ -1251,7 +1251,7 @@ Namespace Framework
             saveFileMisc.Title = "Miscellaneous"
             ' FileType None makes this entry a header only; the save loop skips it.
             saveFileMisc.FileType = SaveFile.SaveFileType.None
-            For Each document As TabbedDocument In DockingManager.Documents
+            For Each document As TabbedDocument In Environment.DockingManager.Documents
               If document.Controls.Count > 0 AndAlso TypeOf document.Controls(0) Is Gui.TabbedDocument.Editor Then
                 Dim editor As Gui.TabbedDocument.Editor = CType(document.Controls(0), Gui.TabbedDocument.Editor)
                 If editor.File.Project Is Nothing And (editor.Modified Or editor.File.IsTemp) Then
@@ -1269,7 +1269,7 @@ Namespace Framework
             Next
           Else
             ' With no solution open, every modified or temporary editor is listed flat.
-            For Each document As TabbedDocument In DockingManager.Documents
+            For Each document As TabbedDocument In Environment.DockingManager.Documents
               If document.Controls.Count > 0 AndAlso TypeOf document.Controls(0) Is Gui.TabbedDocument.Editor Then
                 Dim editor As Gui.TabbedDocument.Editor = CType(document.Controls(0), Gui.TabbedDocument.Editor)
                 If editor.Modified Or editor.File.IsTemp Then
@@ -1326,7 +1326,7 @@ Namespace Framework
       Dim hasFilesSaved As Boolean = False
       Dim document As TabbedDocument
       Dim editor As Gui.TabbedDocument.Editor
-      For Each document In DockingManager.Documents
+      For Each document In Environment.DockingManager.Documents
         If document.Controls.Count > 0 AndAlso TypeOf document.Controls(0) Is Gui.TabbedDocument.Editor Then
           editor = CType(document.Controls(0), Gui.TabbedDocument.Editor)
           ' Temporary files are included here, unlike AutoSaveWithoutPrompt. The loop stops at the
@@ -1350,7 +1350,7 @@ Namespace Framework
       Dim hasFilesSaved As Boolean = False
       Dim document As TabbedDocument
       Dim editor As Gui.TabbedDocument.Editor
-      For Each document In DockingManager.Documents
+      For Each document In Environment.DockingManager.Documents
         If document.Controls.Count > 0 AndAlso TypeOf document.Controls(0) Is Gui.TabbedDocument.Editor Then
           editor = CType(document.Controls(0), Gui.TabbedDocument.Editor)
           If editor.Modified AndAlso Not editor.File Is Nothing AndAlso Not editor.File.IsTemp Then
@@ -1373,7 +1373,7 @@ Namespace Framework
       If project Is Nothing Then Throw New ArgumentNullException("project")
       ' Walks backwards so removing an item does not shift the indexes still to be visited.
       For intLoop As Integer = _files.Count - 1 To 0 Step -1
-        Dim file As File = _files.Item(intLoop)
+        Dim file As Collections.File = _files.Item(intLoop)
         ' Files without a project, the Miscellaneous ones, are kept.
         If file.Project IsNot Nothing Then
           If file.Project.Guid.Equals(project.Guid) Then _files.Remove(file)
@@ -1386,7 +1386,7 @@ Namespace Framework
     ''' </summary>
     Public Shared Sub RemoveFiles()
       For intLoop As Integer = _files.Count - 1 To 0 Step -1
-        Dim file As File = _files.Item(intLoop)
+        Dim file As Collections.File = _files.Item(intLoop)
         _files.Remove(file)
       Next
     End Sub

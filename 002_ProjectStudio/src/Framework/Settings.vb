@@ -573,7 +573,7 @@ Namespace Framework
                 settingsXML.Formatting = Formatting.Indented
                 settingsXML.Indentation = 4
                 settingsXML.WriteStartDocument()
-                settingsXML.WriteComment(" This file was created by " & My.Resources.Resources.ProductName & " ")
+                settingsXML.WriteComment(" This file was created by " & Framework.Product.Name & " ")
                 settingsXML.WriteComment(" It is recommended you do not manually edit this file. ")
                 settingsXML.WriteStartElement("Settings")
 

@@ -151,7 +151,7 @@ Public Class BlitzBasicKeywordToken
             ' base Nothing, and it returns Nothing on every read.
             If MyBase.Syntax Is Nothing Then
                 Select Case TokenType
-                    Case TokenTypes.[Function]
+                    Case TokenTypes.Type
                         MyBase.Syntax = GetTypeSyntax()
                     Case TokenTypes.Member
                         MyBase.Syntax = GetMemberSyntax()
@@ -175,7 +175,7 @@ Public Class BlitzBasicKeywordToken
             ' directly.
             If MyBase.ToolTip Is Nothing Then
                 Select Case TokenType
-                    Case TokenTypes.[Function]
+                    Case TokenTypes.Type
                         MyBase.ToolTip = GetTypeToolTip()
                     Case TokenTypes.Member
                         MyBase.ToolTip = GetMemberToolTip()
@@ -204,7 +204,7 @@ Public Class BlitzBasicKeywordToken
         syntax.Append(Name)
         ' Object members always show their return type. Language keywords show it only when called
         ' with parentheses.
-        If OwnerType = OwnerTypes.[Object] Or (OwnerType = OwnerTypes.Language AndAlso HasParenthesis) Then
+        If OwnerType = OwnerTypes.User Or (OwnerType = OwnerTypes.Language AndAlso HasParenthesis) Then
             If ReturnType.Length > 0 Then
                 If "%#$".Contains(ReturnType) Then
                     syntax.AppendFormat("{0}", ReturnType)
@@ -332,12 +332,12 @@ Public Class BlitzBasicKeywordToken
         Select Case OwnerType
             Case OwnerTypes.Language
                 syntax.AppendFormat("<span style=""color: gray;""><i>({0})</i></span> ", "language")
-            Case OwnerTypes.[Object]
+            Case OwnerTypes.User
                 syntax.AppendFormat("<span style=""color: gray;""><i>({0})</i></span> ", Procedure.ToLower)
         End Select
         syntax.AppendFormat("<img src=""resource:{0}"" align=""absbottom""/> ", IconResource.GetName(GetType(IconResource), Image))
         syntax.AppendFormat("<span style=""color: black;""><b>{0}</b></span>", Name)
-        If OwnerType = OwnerTypes.[Object] Or (OwnerType = OwnerTypes.Language AndAlso HasParenthesis) Then
+        If OwnerType = OwnerTypes.User Or (OwnerType = OwnerTypes.Language AndAlso HasParenthesis) Then
             If ReturnType.Length > 0 Then
                 If "%#$".Contains(ReturnType) Then
                     syntax.AppendFormat("{0}", ReturnType)

@@ -288,8 +288,8 @@ Public Class Locals
     Public Sub FinaliseOnException()
 
         If tvwLocals.InvokeRequired Then
-            Dim finaliseOnException As New FinaliseOnExceptionHandler(AddressOf FinaliseOnException)
-            Me.Invoke(finaliseOnException)
+            Dim finaliseHandler As New FinaliseOnExceptionHandler(AddressOf FinaliseOnException)
+            Me.Invoke(finaliseHandler)
         ElseIf _isBuildingTree Then
             tvwLocals.EndUpdate()
         End If

@@ -796,7 +796,7 @@ Partial Public Class SolutionExplorer
                 ' Main.SLN gives ".SLN", which becomes ".sln" here. The resource extensions must
                 ' be in the same lowercase dotted form to match.
                 Select Case fi.Extension.ToLower(System.Globalization.CultureInfo.CurrentCulture)
-                    Case My.Resources.Resources.SolutionFileExtension, My.Resources.Resources.ProjectFileExtension
+                    Case Framework.Product.SolutionFileExtension, Framework.Product.ProjectFileExtension
                         'Do nothing; project and solution files should not show up
                     Case Else
                         ' Files found only on disk get Available status. HideAllFiles later

@@ -55,14 +55,14 @@ Partial Public Class SolutionExplorer
     Public ReadOnly Property GetSolutionNodeSummary() As String
         Get
             ' Gives, for example, "Solution 'App' (1 Project)" or "Solution 'App' (3 Projects)".
-            Return String.Format(CultureInfo.CurrentCulture, "Solution '{0}' ({1} {2})", Solution.Properties.Name, Solution.Projects.Count, IIf(Solution.Projects.Count = 1, "Project", "Projects"))
+            Return String.Format(CultureInfo.CurrentCulture, "Solution '{0}' ({1} {2})", Manager.Solution.Properties.Name, Manager.Solution.Projects.Count, IIf(Manager.Solution.Projects.Count = 1, "Project", "Projects"))
         End Get
     End Property
 
     Function GetProjectNodeFromProject(ByVal project As Project) As SolutionExplorerTreeNode
         ' Project nodes are searched only when the solution node is shown as the root. Otherwise
         ' this returns Nothing.
-        If Solution.ShowSolution Then
+        If Manager.Solution.ShowSolution Then
             For Each ProjectNode As SolutionExplorerTreeNode In tvwSolutionExplorer.Nodes(0).Nodes
                 If ProjectNode.NodeType = SolutionExplorerTreeNode.NodeTypes.Project Then
                     Dim nodeProject As Project = CType(ProjectNode.Properties, Project)
@@ -178,7 +178,7 @@ Partial Public Class SolutionExplorer
                     ' An unloaded project is never shown bold, even when it is the startup
                     ' project.
                     If Project IsNot Nothing AndAlso Project.Loaded Then
-                        If Project.Equals(Solution.Properties.StartupProjectRef) Then
+                        If Project.Equals(Manager.Solution.Properties.StartupProjectRef) Then
                             child.NodeFont = New Font(defaultFont, FontStyle.Bold)
                         End If
                     End If
@@ -500,7 +500,7 @@ Partial Public Class SolutionExplorer
                 Dim result As DialogResult = MessageBox.Show(Message, String.Format(CultureInfo.CurrentCulture, "{0} Project?", Action), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.Yes Then
                     ' If the solution refuses the removal, the tree is left untouched.
-                    If Not Solution.Projects.Remove(Project) Then
+                    If Not Manager.Solution.Projects.Remove(Project) Then
                         Exit Sub
                     End If
 

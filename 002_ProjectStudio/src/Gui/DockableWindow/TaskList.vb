@@ -86,7 +86,7 @@ Partial Public Class TaskList
         If dgvTaskList.TaskListType = TaskListTypes.UserTasks Then
             ' Any edit of a user task marks the solution unsaved, so the tasks are written out
             ' when it is saved.
-            Solution.Saved = False
+            Manager.Solution.Saved = False
         End If
     End Sub
 
@@ -100,7 +100,7 @@ Partial Public Class TaskList
             If Not (dockWindow Is Nothing) Then
                 ' Expects the opened window's first control to be an editor document.
                 documentTabbed = CType(dockWindow.Controls(0), Gui.TabbedDocument.Editor)
-                If documentTabbed.Editor.Caret.DocumentPosition.Line + 1 <> item.Line Then
+                If documentTabbed.SyntaxEditor.Caret.DocumentPosition.Line + 1 <> item.Line Then
                     documentTabbed.SetLine(item.Line - 1, item.Column)
                 End If
             End If
@@ -115,7 +115,7 @@ Partial Public Class TaskList
 
     Private Sub SetTaskListStatus()
 
-        Dim isOpen As Boolean = Solution.IsOpen
+        Dim isOpen As Boolean = Manager.Solution.IsOpen
         Dim statusText As String = "Task List"
 
         dgvTaskList.Enabled = isOpen
@@ -158,7 +158,7 @@ Partial Public Class TaskList
                     ' Keeps the combo in step with the grid's type when the load was not started
                     ' from the combo.
                     cboTaskList.ComboBox.SelectedItem = "Comments"
-                    If Solution.IsOpen Then
+                    If Manager.Solution.IsOpen Then
                         For Each taskFile As File In Files
 
                             For Each item As TaskCategoryItem In taskFile.Tokens.CommentTasks

@@ -93,7 +93,7 @@ Namespace Gui.Forms
                                     ' on. The search runs only for the Professional environment
                                     ' with a solution open; otherwise the suggestion always uses
                                     ' 1.
-                                    Do While File.Exists(Path.Combine(projectPath, listItem.ItemName.Replace(".", String.Format(CultureInfo.CurrentCulture, "{0}.", New Object() {enumerator}))))
+                                    Do While IO.File.Exists(Path.Combine(projectPath, listItem.ItemName.Replace(".", String.Format(CultureInfo.CurrentCulture, "{0}.", New Object() {enumerator}))))
                                         enumerator += 1
                                     Loop
                                 End If
@@ -131,10 +131,10 @@ Namespace Gui.Forms
                         ' A leftover temp file is deleted only if no tabbed document has it open.
                         ' A failed delete is ignored here, and the existence check below then
                         ' reports the name as taken.
-                        If File.Exists(actualPath) Then
+                        If IO.File.Exists(actualPath) Then
                             If TabbedDocuments.Exists(actualPath) = False Then
                                 Try
-                                    File.Delete(actualPath)
+                                    IO.File.Delete(actualPath)
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -144,7 +144,7 @@ Namespace Gui.Forms
                     ' A name typed without an extension takes the template's, so "Foo" with
                     ' "Module.bb" gives "Foo.bb".
                     If Path.GetExtension(actualPath).Equals("") Then actualPath += Path.GetExtension(listItem.ItemName)
-                    If File.Exists(actualPath) Then
+                    If IO.File.Exists(actualPath) Then
 
                         errorMessage = String.Format(CultureInfo.CurrentCulture, "A file with the name '{0}' already exists.  Please give a unique name to the item you are adding, or delete the existing item first.", New Object() {txtName.Text.Trim()})
 
@@ -389,8 +389,8 @@ Namespace Gui.Forms
             ' throws, and the catch below ignores it.
             If Not showMessage Then
                 Try
-                    If File.Exists(filePath) Then
-                        File.Delete(filePath)
+                    If IO.File.Exists(filePath) Then
+                        IO.File.Delete(filePath)
                     End If
                     If Directory.Exists(Path.GetDirectoryName(filePath)) Then
                         Directory.Delete(Path.GetDirectoryName(filePath), False)

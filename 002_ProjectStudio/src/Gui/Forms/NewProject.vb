@@ -870,7 +870,7 @@ Public Class NewProject
                     l_solutionName = Functions.StripIllegalFileNameCharacters(l_solutionName)
                 End If
                 l_Path = Functions.QualifyPath(Me.cboLocation.Text) + Functions.QualifyPath(l_solutionName)
-                l_Path += Functions.UnQualifyPath(l_solutionName) + My.Resources.SolutionFileExtension
+                l_Path += Functions.UnQualifyPath(l_solutionName) + Framework.Product.SolutionFileExtension
                 l_Path = l_Path.Replace(IO.Path.AltDirectorySeparatorChar, IO.Path.DirectorySeparatorChar)
             End If
         Else
@@ -901,7 +901,7 @@ Public Class NewProject
                 If Me.chkCreateSolutionDirectory.Checked Then
                     l_Path += Functions.QualifyPath(l_projectName)
                 End If
-                l_Path += Functions.UnQualifyPath(l_projectName) + My.Resources.ProjectFileExtension
+                l_Path += Functions.UnQualifyPath(l_projectName) + Framework.Product.ProjectFileExtension
                 l_Path = l_Path.Replace(IO.Path.AltDirectorySeparatorChar, IO.Path.DirectorySeparatorChar)
             End If
 
@@ -918,7 +918,7 @@ Public Class NewProject
             If Manager.Solution.Properties.Folder.StartsWith(Me.cboLocation.Text) Then
                 l_Path += Functions.QualifyPath(l_solutionName)
             End If
-            l_Path += Functions.UnQualifyPath(l_projectName) + My.Resources.ProjectFileExtension
+            l_Path += Functions.UnQualifyPath(l_projectName) + Framework.Product.ProjectFileExtension
         End If
 
         Return l_Path

@@ -355,7 +355,7 @@ CleanUp:
             locationFolder = QualifyPath(Me.cboLocation.Text)
             solutionPath = locationFolder & QualifyPath(solutionName)
 
-            solutionPath = solutionPath & UnQualifyPath(solutionName) & My.Resources.SolutionFileExtension
+            solutionPath = solutionPath & UnQualifyPath(solutionName) & Framework.Product.SolutionFileExtension
             ' Alternate separators are normalised so the separator checks in IsPathsValid see one
             ' form.
             solutionPath = solutionPath.Replace(IO.Path.AltDirectorySeparatorChar, IO.Path.DirectorySeparatorChar)
@@ -387,7 +387,7 @@ CleanUp:
             ' with the project extension.
             projectPath = locationFolder & QualifyPath(solutionName)
             If Me.chkCreateSolutionDirectory.Checked Then projectPath &= QualifyPath(projectName)
-            projectPath = projectPath & UnQualifyPath(projectName) & My.Resources.ProjectFileExtension
+            projectPath = projectPath & UnQualifyPath(projectName) & Framework.Product.ProjectFileExtension
             projectPath = projectPath.Replace(IO.Path.AltDirectorySeparatorChar, IO.Path.DirectorySeparatorChar)
         End If
 

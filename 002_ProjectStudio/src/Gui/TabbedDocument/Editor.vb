@@ -920,7 +920,7 @@ Namespace Gui.TabbedDocument
       End Get
     End Property
 
-    Public ReadOnly Property f() As ActiproSoftware.SyntaxEditor.SyntaxEditor
+    Public ReadOnly Property SyntaxEditor() As ActiproSoftware.SyntaxEditor.SyntaxEditor
       Get
         Return steEditor
       End Get

@@ -246,6 +246,18 @@ Public Class Standard
         Buttons.SaveAll()
     End Sub
 
+    Private Sub btiCut_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles btiCut.Activate
+        If TabbedDocuments.IsActiveEditor() Then TabbedDocuments.ActiveEditor.Cut()
+    End Sub
+
+    Private Sub btiCopy_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles btiCopy.Activate
+        If TabbedDocuments.IsActiveEditor() Then TabbedDocuments.ActiveEditor.Copy()
+    End Sub
+
+    Private Sub btiPaste_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles btiPaste.Activate
+        If TabbedDocuments.IsActiveEditor() Then TabbedDocuments.ActiveEditor.Paste()
+    End Sub
+
     Private Sub btiFind_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles btiFind.Activate
         Buttons.ActivateFind()
     End Sub

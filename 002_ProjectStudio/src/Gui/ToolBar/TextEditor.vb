@@ -125,7 +125,7 @@ Namespace Gui.ToolBar
             If TabbedDocuments.IsActiveEditor() Then
                 ' The IsActiveEditor guard keeps ActiveEditor() from being dereferenced when no
                 ' editor is active. TypeOf also accepts languages derived from this type.
-                If TypeOf TabbedDocuments.ActiveEditor().Editor.SelectedView.GetCurrentLanguageForContext() Is ProjectStudioDynamicOutliningSyntaxLanguage Then
+                If TypeOf TabbedDocuments.ActiveEditor().SyntaxEditor.SelectedView.GetCurrentLanguageForContext() Is ProjectStudioDynamicOutliningSyntaxLanguage Then
                     activeEditorSupportsObjectMemberSupport = True
                 End If
             End If

@@ -42,7 +42,7 @@ Public Class ImportExistingProject
 
         ' Add recent project location
         If Framework.Environment.RecentProjectsLocationList.Count > 0 Then
-            For Each location In Framework.Environment.RecentProjectsLocationList
+            For Each location As String In Framework.Environment.RecentProjectsLocationList
                 ' The default location or a repeated recent location would otherwise show twice in
                 ' the list.
                 If Not cboNewLocation.Items.Contains(location) Then

@@ -77,9 +77,9 @@ Public Class Environment
     Private Sub GetGeneralInformation()
         With cboIDERender
             .Items.Clear()
-            .Items.Add(CType(ProjectStudio.Framework.Environment.RendererTypes.System, ProjectStudio.Framework.Environment.RendererTypes).ToString)
+            .Items.Add(CType(ProjectStudio.Framework.Environment.RendererTypes.Everett, ProjectStudio.Framework.Environment.RendererTypes).ToString)
             .Items.Add(CType(ProjectStudio.Framework.Environment.RendererTypes.Office2003, ProjectStudio.Framework.Environment.RendererTypes).ToString)
-            .Items.Add(CType(ProjectStudio.Framework.Environment.RendererTypes.VS2005, ProjectStudio.Framework.Environment.RendererTypes).ToString)
+            .Items.Add(CType(ProjectStudio.Framework.Environment.RendererTypes.Whidbey, ProjectStudio.Framework.Environment.RendererTypes).ToString)
 
             ' On a DropDownList combo, setting Text selects the item whose text matches the enum
             ' name.
@@ -89,11 +89,11 @@ Public Class Environment
 
         With cboIDEColor
             .Items.Clear()
-            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.System, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
-            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.Aqua, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
-            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.Silver, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
-            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.Olive, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
-            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.Blue, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
+            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.Automatic, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
+            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.Standard, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
+            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.LunaBlue, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
+            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.LunaOlive, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
+            .Items.Add(CType(ProjectStudio.Framework.Environment.WindowsColorSchemeTypes.LunaSilver, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString)
 
             .Text = CType(ProjectStudio.Framework.Environment.ColorScheme, ProjectStudio.Framework.Environment.WindowsColorSchemeTypes).ToString
         End With
@@ -137,7 +137,7 @@ Public Class Environment
     End Sub
 
 
-    Private Sub btnRestoreFileAssociations_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnRestoreFileAssociations_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRestoreFileAssociations.Click
         Functions.SetProgramFileAssociations(True)
     End Sub
 

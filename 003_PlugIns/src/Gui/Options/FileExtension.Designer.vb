@@ -74,7 +74,7 @@ Partial Class FileExtension
         Me.txtExtension.Name = "txtExtension"
         Me.txtExtension.Size = New System.Drawing.Size(54, 20)
         Me.txtExtension.TabIndex = 10
-        Me.txtExtension.TextEntryStyle = ProjectStudio.Gui.Controls.AdvancedTextBox.TextBoxStyle.Alphanumeric
+        Me.txtExtension.TextEntryStyle = ProjectStudio.Gui.Controls.AdvancedTextBox.TextBoxStyle.TextAndNumeric
         '
         'chkLetWindowsDetermine
         '

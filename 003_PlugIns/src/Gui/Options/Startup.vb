@@ -23,7 +23,7 @@ Public Class Startup
     End Sub
 
     Private Sub InitialiseForm()
-        Me.Font = GetSystemFont(False)
+        Me.Font = Functions.GetSystemFont(False)
     End Sub
 
 #End Region

@@ -70,7 +70,7 @@ Partial Class Tabs
         Me.txtTabSize.Name = "txtTabSize"
         Me.txtTabSize.Size = New System.Drawing.Size(43, 20)
         Me.txtTabSize.TabIndex = 4
-        Me.txtTabSize.TextEntryStyle = ProjectStudio.Gui.Controls.AdvancedTextBox.TextBoxStyle.PlainNumeric
+        Me.txtTabSize.TextEntryStyle = ProjectStudio.Gui.Controls.AdvancedTextBox.TextBoxStyle.Numeric
         '
         'rdoTabsKeepTabs
         '

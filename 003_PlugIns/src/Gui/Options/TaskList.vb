@@ -53,7 +53,7 @@ Public Class TaskList
         If Not _changed Then Exit Sub
         Dim solutionProject As Project
         For Each solutionProject In Manager.Solution.Projects
-            Languages.Refresh(solutionProject.Properties.Language, False)
+            ProjectStudio.Framework.Languages.Refresh(solutionProject.Properties.Language, False)
         Next
         Tasks.RefreshCommentTokens()
     End Sub
@@ -121,12 +121,12 @@ Public Class TaskList
         Tasks.ConfirmDeletion = chkConfirmDeletion.Checked
     End Sub
 
-    Private Sub chkConfirmDeletion_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub chkConfirmDeletion_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkConfirmDeletion.CheckedChanged
         _changed = True
     End Sub
 
 
-    Private Sub chkHideFullFilePath_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub chkHideFullFilePath_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkHideFullFilePath.CheckedChanged
         _changed = True
     End Sub
 

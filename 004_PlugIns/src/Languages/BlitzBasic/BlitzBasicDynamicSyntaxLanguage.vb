@@ -545,7 +545,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         Dim keywordTokens As New KeywordTokenCollection
 
         TokenParser.GetProcedureKeywords(document, keywordTokens, 10, 11, KeywordToken.TokenTypes.Type)
-        TokenParser.GetProcedureKeywords(document, keywordTokens, 7, 9, KeywordToken.TokenTypes.Method)
+        TokenParser.GetProcedureKeywords(document, keywordTokens, 7, 9, KeywordToken.TokenTypes.Member)
         TokenParser.GetVariableKeywords(document, keywordTokens, 6, KeywordToken.TokenTypes.Variable)
 
         tokens.Keywords = keywordTokens
@@ -591,7 +591,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         End If
 
         ' Go to definition of this keyword
-        If keyword IsNot Nothing AndAlso keyword.OwnerType = KeywordToken.OwnerTypes.Method Then
+        If keyword IsNot Nothing AndAlso keyword.OwnerType = KeywordToken.OwnerTypes.User Then
             TabbedDocuments.GotoDefinition(definitionFile, keyword.StartLine)
         End If
     End Sub
@@ -822,7 +822,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
             replaceName = False
 
             Select Case token.TokenType
-                Case KeywordToken.TokenTypes.Type, KeywordToken.TokenTypes.Method
+                Case KeywordToken.TokenTypes.Type, KeywordToken.TokenTypes.Member
                     replaceName = True
 
                 Case KeywordToken.TokenTypes.Variable
@@ -843,7 +843,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                             ElseIf token.TokenType = KeywordToken.TokenTypes.Variable AndAlso token.Parent Is Nothing AndAlso currentLine <= token.StartLine Then
                                 replaceName = False
 
-                            ElseIf token.TokenType = KeywordToken.TokenTypes.Field AndAlso token.Parent IsNot Nothing _
+                            ElseIf token.TokenType = KeywordToken.TokenTypes.Variable AndAlso token.Parent IsNot Nothing _
                                 AndAlso (currentLine < token.Parent.StartLine + 1 _
                                 Or currentLine > token.Parent.EndLine) Then ' Don't display children of types
 
@@ -858,7 +858,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                             replaceName = True
                     End Select
 
-                Case KeywordToken.TokenTypes.Field
+                Case KeywordToken.TokenTypes.Variable
                     If token.TokenType = KeywordToken.TokenTypes.Variable AndAlso token.Parent IsNot Nothing _
                         AndAlso (currentLine < token.Parent.StartLine _
                         Or currentLine > token.Parent.EndLine _
@@ -869,7 +869,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                             replaceName = False
                         End If
 
-                    ElseIf token.TokenType = KeywordToken.TokenTypes.Field AndAlso token.Parent IsNot Nothing _
+                    ElseIf token.TokenType = KeywordToken.TokenTypes.Variable AndAlso token.Parent IsNot Nothing _
                         AndAlso (currentLine < token.Parent.StartLine + 1 _
                         Or currentLine > token.Parent.EndLine) Then ' Don't display children of types
 
@@ -894,7 +894,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                 If f.Project IsNot Nothing AndAlso f.Project.Equals(file.Project) Then
                     For Each token In f.Tokens.Keywords
                         Select Case token.TokenType
-                            Case KeywordToken.TokenTypes.Type, KeywordToken.TokenTypes.Method
+                            Case KeywordToken.TokenTypes.Type, KeywordToken.TokenTypes.Member
                                 replaceName = True
                             Case KeywordToken.TokenTypes.Variable
                                 Select Case token.Procedure.ToLower
@@ -1198,7 +1198,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
             ' Only Method elements supply Info lines. Any other element leaves Info empty, so
             ' nothing is shown below.
             Select Case element.TokenType
-                Case KeywordToken.TokenTypes.Method
+                Case KeywordToken.TokenTypes.Member
                     info = DirectCast(element, BlitzBasicKeywordToken).ParameterInfoItems(syntaxEditor.IntelliPrompt.ParameterInfo.ParameterIndex)
             End Select
 
@@ -1264,7 +1264,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                 Dim info() As String = Nothing
 
                 Select Case element.TokenType
-                    Case KeywordToken.TokenTypes.Method
+                    Case KeywordToken.TokenTypes.Member
                         info = element.ParameterInfoItems(syntaxEditor.IntelliPrompt.ParameterInfo.ParameterIndex)
                 End Select
 

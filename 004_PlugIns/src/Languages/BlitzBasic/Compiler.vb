@@ -54,12 +54,14 @@ Namespace Languages.BlitzBasic
             Select Case applicationType
                 Case "Windows"
                     Select Case buildState
-                        Case CompileAndDebug.BuildStates.Release
+                        Case CompileAndDebug.BuildStates.Build, CompileAndDebug.BuildStates.Rebuild
                             _compilerArguments.Append(_compilerReleaseFlag)
-                        Case CompileAndDebug.BuildStates.Debug
+                        Case CompileAndDebug.BuildStates.Start, CompileAndDebug.BuildStates.StartRebuild
+                            ' Starting with debugging lets the compiler build and run the program
+                            ' in its debug mode itself.
                             _compilerArguments.Append(_compilerDebugFlag)
                             _isDebugging = True
-                        Case CompileAndDebug.BuildStates.Run
+                        Case CompileAndDebug.BuildStates.StartWithoutDebugging, CompileAndDebug.BuildStates.StartRebuildWithoutDebugging
                             _compilerArguments.Append(_compilerReleaseFlag)
                             _runAndDebug = True
                     End Select
@@ -250,11 +252,11 @@ Namespace Languages.BlitzBasic
             Dim _success As Boolean = True
             Try
                 Dim _appFileName As String = IO.Path.Combine(path, assemblyName)
-                If File.Exists(_appFileName & ".exe") Then
-                    File.Delete(_appFileName & ".exe")
+                If IO.File.Exists(_appFileName & ".exe") Then
+                    IO.File.Delete(_appFileName & ".exe")
                 End If
-                If File.Exists(_appFileName & ".debug.exe") Then
-                    File.Delete(_appFileName & ".debug.exe")
+                If IO.File.Exists(_appFileName & ".debug.exe") Then
+                    IO.File.Delete(_appFileName & ".debug.exe")
                 End If
 
             Catch ex As System.Exception

@@ -49,7 +49,7 @@ Namespace Languages.BlitzBasic
                         newKeyword = New PlugIns.Collections.BlitzBasicKeywordToken
                         newKeyword.StartLine = document.OffsetToPosition(token.StartOffset).Line
                         newKeyword.TokenType = tokenType
-                        newKeyword.OwnerType = KeywordToken.OwnerTypes.Document
+                        newKeyword.OwnerType = KeywordToken.OwnerTypes.User
                         If tokenCount > 1 Then
                             newKeyword.Procedure = previousToken
                         End If
@@ -64,7 +64,7 @@ Namespace Languages.BlitzBasic
                     If tokenStream.IsDocumentEnd Then Exit Sub
 
                     Select Case currentToken.ID
-                        Case TokenID.LineTerminator, TokenID.Comment
+                        Case TokenID.LineTerminatorToken, TokenID.CommentDefaultToken
                             ' The declaration ends at the end of the line or at a comment
                             Exit Do
 
@@ -73,9 +73,9 @@ Namespace Languages.BlitzBasic
                             newKeyword.Procedure = tokenText
                             previousToken = tokenText
 
-                        Case TokenID.Whitespace
+                        Case TokenID.WhitespaceToken
 
-                        Case TokenID.Identifier, TokenID.DefaultViewKeyword
+                        Case TokenID.IdentifierToken, TokenID.ReservedWordToken
                             ' A type name follows a dot or a type suffix; it belongs to the open
                             ' parameter while one is being read, otherwise to the procedure.
                             If isReturnTypeFound Then
@@ -93,7 +93,7 @@ Namespace Languages.BlitzBasic
 
                             Else
                                 currentParameter = New PlugIns.Collections.BlitzBasicKeywordToken
-                                currentParameter.TokenType = KeywordToken.TokenTypes.LocalVariable
+                                currentParameter.TokenType = KeywordToken.TokenTypes.Parameter
                                 currentParameter.Name = tokenText
                                 currentParameter.StartLine = newKeyword.StartLine
                                 currentParameter.Parent = newKeyword
@@ -101,18 +101,18 @@ Namespace Languages.BlitzBasic
                                 isProcedureFound = True
                             End If
 
-                        Case TokenID.PunctuationParenLeft
+                        Case TokenID.OpenParenthesisToken
                             newKeyword.HasParenthesis = True
                             openParentheses += 1
                             isProcedureFound = False
 
-                        Case TokenID.PunctuationParenRight
+                        Case TokenID.CloseParenthesisToken
                             openParentheses -= 1
                             isProcedureFound = False
 
-                        Case TokenID.PunctuationColon
+                        Case TokenID.ColonToken
 
-                        Case TokenID.PunctuationMemberOf
+                        Case TokenID.PunctuationToken
                             ' Commas and dots share one token ID, so the text decides: a comma
                             ' closes the current parameter, a dot announces a type name.
                             If tokenText.Equals(",") Then
@@ -121,7 +121,7 @@ Namespace Languages.BlitzBasic
                                 isReturnTypeFound = True
                             End If
 
-                        Case TokenID.Operator
+                        Case TokenID.OperatorToken
                             ' This runs before "=" is recognised below, so the "=" itself is never
                             ' appended to the value.
                             If isValueFound Then
@@ -136,7 +136,7 @@ Namespace Languages.BlitzBasic
                                 End If
                             End If
 
-                        Case TokenID.TypeSuffix
+                        Case TokenID.NativeTypeToken
                             ' Only the %, # and $ suffixes name a basic type; any other suffix
                             ' text sets the type only after a dot has announced one. The flag is
                             ' always cleared afterwards so it applies to a single token.
@@ -152,7 +152,7 @@ Namespace Languages.BlitzBasic
                             End If
                             isReturnTypeFound = False
 
-                        Case TokenID.RealNumber, TokenID.IntegerNumber, TokenID.ConstantKeyword
+                        Case TokenID.RealNumberToken, TokenID.IntegerNumberToken, TokenID.BooleanToken
                             If isValueFound Then
                                 If isProcedureFound Then
                                     currentParameter.Value &= tokenText
@@ -164,14 +164,14 @@ Namespace Languages.BlitzBasic
                             ' first number after "=".
                             isValueFound = False
 
-                        Case TokenID.StartString
+                        Case TokenID.StringStartToken
                             isNameFound = True
 
-                        Case TokenID.EndString
+                        Case TokenID.StringEndToken
                             isNameFound = False
                             isValueFound = False
 
-                        Case TokenID.StringText
+                        Case TokenID.StringDefaultToken
                             If isValueFound Then
                                 newKeyword.Value &= tokenText
                             End If
@@ -210,7 +210,7 @@ Namespace Languages.BlitzBasic
                         syntaxKeywords.Add(item)
                     Next
                     'Add the procedure in the keyword token collection for code completion
-                    SetParentToken(syntaxKeywords, newKeyword, KeywordToken.TokenTypes.Structure)
+                    SetParentToken(syntaxKeywords, newKeyword, KeywordToken.TokenTypes.Type)
                     syntaxKeywords.Add(newKeyword)
                 End If
 
@@ -252,7 +252,7 @@ Namespace Languages.BlitzBasic
                 ' A New or First statement can declare a variable implicitly, as in "p.Player =
                 ' New Player". The tokens before it are read backwards to find that variable name,
                 ' and the statement is then parsed from there as if it began with Local.
-                If token.ID = TokenID.ReservedWord AndAlso "newfirst".Contains(document.GetTokenText(token).ToLower) Then
+                If token.ID = TokenID.VariableWordToken AndAlso "newfirst".Contains(document.GetTokenText(token).ToLower) Then
                     Dim ts As TokenStream = tokenStream.Clone
                     ' start counts the pattern parts found so far, read right to left: 1 after
                     ' "=", 2 after the type name, 3 after the dot, 4 after the variable name. Any
@@ -264,10 +264,10 @@ Namespace Languages.BlitzBasic
                         Dim lookbackToken As IToken = document.Tokens(ts.Position)
                         Dim lookbackText As String = document.GetTokenText(lookbackToken)
                         Select Case lookbackToken.ID
-                            Case TokenID.LineTerminator
+                            Case TokenID.LineTerminatorToken
                                 Exit Do
 
-                            Case TokenID.ReservedWord
+                            Case TokenID.VariableWordToken
                                 ' A reserved word before a complete "name.Type =" pattern means
                                 ' the line has its own declaring word, such as Local or Global, so
                                 ' the implicit declaration is dropped. The New or First word
@@ -278,16 +278,16 @@ Namespace Languages.BlitzBasic
                                     Exit Do
                                 End If
 
-                            Case TokenID.Whitespace
+                            Case TokenID.WhitespaceToken
 
-                            Case TokenID.Operator
+                            Case TokenID.OperatorToken
                                 If lookbackText.Equals("=") AndAlso start = 0 Then
                                     start += 1
                                 Else
                                     Exit Do
                                 End If
 
-                            Case TokenID.Identifier
+                            Case TokenID.IdentifierToken
                                 If start = 1 Then
                                     start += 1
                                 ElseIf start = 3 Then
@@ -297,7 +297,7 @@ Namespace Languages.BlitzBasic
                                     Exit Do
                                 End If
 
-                            Case TokenID.PunctuationMemberOf
+                            Case TokenID.PunctuationToken
                                 If lookbackText.Equals(".") AndAlso start = 2 Then
                                     start += 1
                                 Else
@@ -327,7 +327,7 @@ Namespace Languages.BlitzBasic
                         newKeyword = New PlugIns.Collections.BlitzBasicKeywordToken
                         newKeyword.StartLine = document.OffsetToPosition(token.StartOffset).Line
                         newKeyword.TokenType = tokenType
-                        newKeyword.OwnerType = KeywordToken.OwnerTypes.Document
+                        newKeyword.OwnerType = KeywordToken.OwnerTypes.User
                         ' previousToken carries the declaring word to every name of a comma list.
                         ' Example: in "Global a, b" both a and b get Procedure "Global", and b
                         ' also gets Syntax "Global ".
@@ -350,11 +350,11 @@ Namespace Languages.BlitzBasic
                     If tokenStream.IsDocumentEnd Then Exit Sub
 
                     Select Case currentToken.ID
-                        Case TokenID.LineTerminator, TokenID.StartComment, TokenID.Comment
+                        Case TokenID.LineTerminatorToken, TokenID.CommentStartToken, TokenID.CommentDefaultToken
                             ' The declaration ends at the end of the line or at a comment
                             Exit Do
 
-                        Case TokenID.Identifier, tokenReservedWord
+                        Case TokenID.IdentifierToken, tokenReservedWord
                             If isNameVisible Then
                                 If isReturnTypeFound Then
                                     If isParameterFound Then
@@ -392,14 +392,14 @@ Namespace Languages.BlitzBasic
                                             Case "dim"
 
                                             Case "local", "for", "new", "first", "last"
-                                                SetParentToken(syntaxKeywords, newKeyword, KeywordToken.TokenTypes.Procedure)
+                                                SetParentToken(syntaxKeywords, newKeyword, KeywordToken.TokenTypes.Member)
                                             Case "field"
-                                                SetParentToken(syntaxKeywords, newKeyword, KeywordToken.TokenTypes.Structure)
+                                                SetParentToken(syntaxKeywords, newKeyword, KeywordToken.TokenTypes.Type)
                                         End Select
                                     End If
                                 Else
                                     currentParameter = New PlugIns.Collections.BlitzBasicKeywordToken
-                                    currentParameter.TokenType = KeywordToken.TokenTypes.LocalVariable
+                                    currentParameter.TokenType = KeywordToken.TokenTypes.Parameter
                                     ' For an array an identifier inside the brackets is a size
                                     ' given by name, so it is stored as the parameter's Value as
                                     ' well.
@@ -414,9 +414,9 @@ Namespace Languages.BlitzBasic
                                 End If
                             End If
 
-                        Case TokenID.Whitespace, TokenID.Invalid
+                        Case TokenID.WhitespaceToken, TokenID.InvalidToken
 
-                        Case TokenID.TypeSuffix
+                        Case TokenID.NativeTypeToken
                             If isNameVisible Then
                                 If "%#$".Contains(tokenText) Then
                                     isReturnTypeFound = True
@@ -427,7 +427,7 @@ Namespace Languages.BlitzBasic
                                 isReturnTypeFound = False
                             End If
 
-                        Case TokenID.PunctuationBraceLeft
+                        Case TokenID.OpenBracketToken
                             If isNameVisible Then
                                 newKeyword.IsArray = True
                                 isParameterFound = False
@@ -436,11 +436,11 @@ Namespace Languages.BlitzBasic
                             ' comma inside them is never taken as the start of a new declaration.
                             openBrackets += 1
 
-                        Case TokenID.PunctuationBraceRight
+                        Case TokenID.CloseBracketToken
                             openBrackets -= 1
                             isParameterFound = False
 
-                        Case TokenID.PunctuationParenLeft
+                        Case TokenID.OpenParenthesisToken
                             If newKeyword.Procedure.ToLower.Equals("dim") Then
                                 newKeyword.HasParenthesis = True
                             End If
@@ -448,11 +448,11 @@ Namespace Languages.BlitzBasic
                             ' part of the declaration.
                             openParentheses += 1
 
-                        Case TokenID.PunctuationParenRight
+                        Case TokenID.CloseParenthesisToken
                             openParentheses -= 1
                             isParameterFound = False
 
-                        Case TokenID.PunctuationMemberOf
+                        Case TokenID.PunctuationToken
                             If tokenText.Equals(".") Then
                                 isReturnTypeFound = True
                             ElseIf tokenText.Equals(",") Then
@@ -464,7 +464,7 @@ Namespace Languages.BlitzBasic
                                 End If
                             End If
 
-                        Case TokenID.RealNumber, TokenID.IntegerNumber, TokenID.ConstantKeyword
+                        Case TokenID.RealNumberToken, TokenID.IntegerNumberToken, TokenID.BooleanToken
                             If isNameVisible Then
                                 If isValueFound Then
                                     newKeyword.Value &= tokenText
@@ -475,7 +475,7 @@ Namespace Languages.BlitzBasic
                                     ' "Local a[10]" gives a with IsArray set and one parameter
                                     ' whose Value is "10".
                                     currentParameter = New PlugIns.Collections.BlitzBasicKeywordToken
-                                    currentParameter.TokenType = KeywordToken.TokenTypes.LocalVariable
+                                    currentParameter.TokenType = KeywordToken.TokenTypes.Parameter
                                     currentParameter.Value = tokenText
                                     currentParameter.StartLine = newKeyword.StartLine
                                     currentParameter.Parent = newKeyword
@@ -484,7 +484,7 @@ Namespace Languages.BlitzBasic
                                 End If
                             End If
 
-                        Case TokenID.Operator
+                        Case TokenID.OperatorToken
                             If isNameVisible Then
                                 If isValueFound Then
                                     newKeyword.Value &= tokenText
@@ -501,13 +501,13 @@ Namespace Languages.BlitzBasic
                                 End If
                             End If
 
-                        Case TokenID.StartString
+                        Case TokenID.StringStartToken
                             isNameFound = True
 
-                        Case TokenID.EndString
+                        Case TokenID.StringEndToken
                             isNameFound = False
 
-                        Case TokenID.StringText
+                        Case TokenID.StringDefaultToken
                             If isNameVisible Then
                                 If isValueFound Then
                                     newKeyword.Value &= tokenText
@@ -571,7 +571,7 @@ Namespace Languages.BlitzBasic
                     If isNewToken Then
                         tokenCount += 1
                         newKeyword = New PlugIns.Collections.BlitzBasicKeywordToken
-                        newKeyword.TokenType = KeywordToken.TokenTypes.Procedure
+                        newKeyword.TokenType = KeywordToken.TokenTypes.Member
                         newKeyword.OwnerType = KeywordToken.OwnerTypes.Language
                         newKeyword.Procedure = "Function"
                         isNewToken = False
@@ -585,18 +585,18 @@ Namespace Languages.BlitzBasic
                     If tokenStream.IsDocumentEnd Then Exit Do
 
                     Select Case currentToken.ID
-                        Case TokenID.LineTerminator
+                        Case TokenID.LineTerminatorToken
                             ' Each line holds one keyword
                             Exit Do
 
                         ' Inside parentheses every keyword or identifier opens a parameter, so
                         ' parameter names may be language keywords.
-                        Case TokenID.DefaultViewKeyword, TokenID.DataTypeKeyword, TokenID.ReservedWord, TokenID.ProcedureKeyword, TokenID.ObjectKeyword, TokenID.OperatorKeyword, TokenID.ConstantKeyword, TokenID.CommandKeyword, TokenID.Identifier
+                        Case TokenID.ReservedWordToken, TokenID.VariableWordToken, TokenID.FunctionReservedWordToken, TokenID.TypeReservedWordToken, TokenID.ReservedWordOperatorToken, TokenID.BooleanToken, TokenID.IdentifierToken
                             If openParentheses = 0 Then
                                 newKeyword.Name = tokenText
                             Else
                                 currentParameter = New PlugIns.Collections.BlitzBasicKeywordToken
-                                currentParameter.TokenType = KeywordToken.TokenTypes.LocalVariable
+                                currentParameter.TokenType = KeywordToken.TokenTypes.Parameter
                                 currentParameter.Name = tokenText
                                 currentParameter.Parent = newKeyword
                                 currentParameter.IsOptional = isOptionalFound
@@ -604,9 +604,9 @@ Namespace Languages.BlitzBasic
                                 isOptionalFound = False
                             End If
 
-                        Case TokenID.Whitespace
+                        Case TokenID.WhitespaceToken
 
-                        Case TokenID.TypeSuffix
+                        Case TokenID.NativeTypeToken
                             If "%#$".Contains(tokenText) Then
                                 isReturnTypeFound = True
                             End If
@@ -619,24 +619,24 @@ Namespace Languages.BlitzBasic
                             End If
                             isReturnTypeFound = False
 
-                        Case TokenID.PunctuationParenLeft
+                        Case TokenID.OpenParenthesisToken
                             openParentheses += 1
                             newKeyword.HasParenthesis = True
                             isProcedureFound = False
 
-                        Case TokenID.PunctuationParenRight
+                        Case TokenID.CloseParenthesisToken
                             openParentheses -= 1
                             isProcedureFound = False
 
                         ' A brace inside the parentheses marks only the next parameter name as
                         ' optional, and a comma before that name clears the mark. Example: in
                         ' "Foo(a, [b])" only b is optional.
-                        Case TokenID.PunctuationBraceLeft
+                        Case TokenID.OpenBracketToken
                             If openParentheses > 0 Then
                                 isOptionalFound = True
                             End If
 
-                        Case TokenID.PunctuationMemberOf
+                        Case TokenID.PunctuationToken
                             If tokenText.Equals(",") Then
                                 isProcedureFound = False
                                 isOptionalFound = False
@@ -676,9 +676,9 @@ Namespace Languages.BlitzBasic
             Dim tokenStream As TokenStream = document.GetTokenStream(0)
             ' As with declarations, a keyword at position 0 is handled on the first pass without
             ' calling Find.
-            Dim isFirstToken As Boolean = (tokenStream.Position = 0 AndAlso document.Tokens(0).ID = TokenID.CommentKeyword)
+            Dim isFirstToken As Boolean = (tokenStream.Position = 0 AndAlso document.Tokens(0).ID = TokenID.UserCommentWordToken)
 
-            Do Until (Not isFirstToken AndAlso Not tokenStream.Find(TokenID.GetTokenKey(TokenID.CommentKeyword), True))
+            Do Until (Not isFirstToken AndAlso Not tokenStream.Find(TokenID.GetTokenKey(TokenID.UserCommentWordToken), True))
                 Dim canAdd As Boolean = True
                 Dim isNewToken As Boolean = True
                 Dim token As IToken = document.Tokens(tokenStream.Position)
@@ -698,18 +698,18 @@ Namespace Languages.BlitzBasic
                     Dim tokenText As String = document.GetTokenText(currentToken)
 
                     Select Case currentToken.ID
-                        Case TokenID.LineTerminator, TokenID.EndComment
+                        Case TokenID.LineTerminatorToken, TokenID.CommentEndToken
                             ' The task ends with its comment
                             Exit Do
 
-                        Case TokenID.CommentKeyword
+                        Case TokenID.UserCommentWordToken
                             ' Take the priority of the task keyword
                             newTask.Priority = Framework.Tasks.TaskList(tokenText).Priority
                             ' The description begins with the task keyword; the Comment tokens
                             ' that follow are appended in order.
                             newTask.Description = tokenText
 
-                        Case TokenID.Comment
+                        Case TokenID.CommentDefaultToken
                             ' Concatenate comment tokens
                             newTask.Description &= tokenText
                     End Select
@@ -782,7 +782,7 @@ Namespace Languages.BlitzBasic
             Dim currentFile As ProjectStudio.Collections.File = TabbedDocuments.ActiveEditor.File
 
             Select Case currentToken.ID
-                Case TokenID.DefaultViewKeyword, TokenID.DataTypeKeyword, TokenID.ReservedWord, TokenID.ProcedureKeyword, TokenID.ObjectKeyword, TokenID.OperatorKeyword, TokenID.ConstantKeyword, TokenID.CommandKeyword
+                Case TokenID.ReservedWordToken, TokenID.NativeTypeToken, TokenID.VariableWordToken, TokenID.FunctionReservedWordToken, TokenID.TypeReservedWordToken, TokenID.ReservedWordOperatorToken, TokenID.BooleanToken
                     ' Find the matching keyword of the language
                     Dim languageKeywords As KeywordTokenCollection = Internal.Languages("Blitz3d/Basic").SyntaxLanguage.LanguageKeywords
                     If languageKeywords IsNot Nothing Then
@@ -795,7 +795,7 @@ Namespace Languages.BlitzBasic
                         Next
                     End If
 
-                Case TokenID.CompoundReservedWord, TokenID.CompoundKeyword
+                Case TokenID.EndFunctionReservedWordToken, TokenID.EndTypeReservedWordToken
                     ' Remove spaces
                     tokenText = tokenText.Replace(" ", "")
                     Dim compoundKeywords As KeywordTokenCollection = Internal.Languages("Blitz3d/Basic").SyntaxLanguage.LanguageKeywords
@@ -807,7 +807,7 @@ Namespace Languages.BlitzBasic
                         Next
                     End If
 
-                Case TokenID.Identifier
+                Case TokenID.IdentifierToken
                     For Each keyword As PlugIns.Collections.BlitzBasicKeywordToken In keywords
                         If keyword.Name.Equals(tokenText, StringComparison.CurrentCultureIgnoreCase) Then
                             Dim isFound As Boolean = True
@@ -821,11 +821,11 @@ Namespace Languages.BlitzBasic
                                 Dim nextTokenText As String = syntaxEditor.Document.GetTokenText(nextToken)
                                 ' The tokens before the word are checked first; the tokens after
                                 ' it count only when none of the earlier cases applies.
-                                If previousToken.ID = TokenID.Operator AndAlso previousTokenText.Equals("\") Then
+                                If previousToken.ID = TokenID.OperatorToken AndAlso previousTokenText.Equals("\") Then
                                     ' The backslash represents the members of an object
-                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.GlobalVariable) Then
+                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Variable) Then
                                         isFound = False
-                                    ElseIf "%#$".Contains(keyword.ReturnType) AndAlso nextToken.ID = TokenID.Operator AndAlso nextTokenText.Equals("\") Then
+                                    ElseIf "%#$".Contains(keyword.ReturnType) AndAlso nextToken.ID = TokenID.OperatorToken AndAlso nextTokenText.Equals("\") Then
                                         ' A member of a basic data type cannot hold an object
                                         isFound = False
                                     Else
@@ -843,7 +843,7 @@ Namespace Languages.BlitzBasic
                                         parentProcedure = FindKeywordToken(syntaxEditor, previousToken, currentFile.Tokens.Keywords)
                                         If parentProcedure IsNot Nothing Then
                                             For Each parent As PlugIns.Collections.BlitzBasicKeywordToken In currentFile.Tokens.Keywords
-                                                If parent.TokenType = KeywordToken.TokenTypes.GlobalVariable And parent.Parent IsNot Nothing Then
+                                                If parent.TokenType = KeywordToken.TokenTypes.Variable And parent.Parent IsNot Nothing Then
                                                     ' A member matches when its parent structure has the
                                                     ' object's type name; here the member name must
                                                     ' match in case exactly, unlike the first name
@@ -872,7 +872,7 @@ Namespace Languages.BlitzBasic
                                                             If otherFile.Project IsNot Nothing AndAlso otherFile.Project.Equals(currentFile.Project) Then
                                                                 If otherFile.Language IsNot Nothing Then
                                                                     For Each parent As PlugIns.Collections.BlitzBasicKeywordToken In otherFile.Tokens.Keywords
-                                                                        If parent.TokenType = KeywordToken.TokenTypes.GlobalVariable And parent.Parent IsNot Nothing Then
+                                                                        If parent.TokenType = KeywordToken.TokenTypes.Variable And parent.Parent IsNot Nothing Then
                                                                             If parent.Parent.Name.Equals(parentProcedure.ReturnType, StringComparison.CurrentCultureIgnoreCase) AndAlso parent.Name.Equals(keyword.Name) Then
                                                                                 keyword = parent
                                                                                 isParentFound = True
@@ -901,38 +901,38 @@ Namespace Languages.BlitzBasic
                                         ' of its object was found.
                                         isFound = isParentFound
                                     End If
-                                ElseIf previousToken.ID = TokenID.PunctuationMemberOf AndAlso previousTokenText.Equals(".") Then
+                                ElseIf previousToken.ID = TokenID.PunctuationToken AndAlso previousTokenText.Equals(".") Then
                                     ' The dot is followed by the name of a structure
-                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Structure) Then
+                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Type) Then
                                         isFound = False
                                     End If
-                                ElseIf previousToken.ID = TokenID.ProcedureKeyword Then
+                                ElseIf previousToken.ID = TokenID.FunctionReservedWordToken Then
                                     ' The procedure keyword is followed by the name of a procedure
-                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Procedure) Then
+                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Member) Then
                                         isFound = False
                                     End If
-                                ElseIf previousToken.ID = TokenID.DefaultViewKeyword Or previousToken.ID = TokenID.ReservedWord Then
+                                ElseIf previousToken.ID = TokenID.ReservedWordToken Or previousToken.ID = TokenID.VariableWordToken Then
                                     ' Each and New take a structure name; the other listed words
                                     ' take a variable. Any other reserved word leaves the match as
                                     ' it is.
                                     Select Case previousTokenText.ToLower
                                         Case "each", "new"
-                                            If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Structure) Then
+                                            If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Type) Then
                                                 isFound = False
                                             End If
                                         Case "delete", "if", "field", "return", "local", "global"
-                                            If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.GlobalVariable) AndAlso Not keyword.TokenType.Equals(KeywordToken.TokenTypes.LocalVariable) Then
+                                            If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Variable) AndAlso Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Parameter) Then
                                                 isFound = False
                                             End If
                                     End Select
-                                ElseIf nextToken.ID = TokenID.Operator AndAlso nextTokenText.Equals("\") Then
+                                ElseIf nextToken.ID = TokenID.OperatorToken AndAlso nextTokenText.Equals("\") Then
                                     ' The backslash represents the members of an object
-                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.GlobalVariable) AndAlso Not keyword.TokenType.Equals(KeywordToken.TokenTypes.LocalVariable) Then
+                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Variable) AndAlso Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Parameter) Then
                                         isFound = False
                                     End If
-                                ElseIf nextToken.ID = TokenID.PunctuationMemberOf AndAlso nextTokenText.Equals(".") Then
+                                ElseIf nextToken.ID = TokenID.PunctuationToken AndAlso nextTokenText.Equals(".") Then
                                     ' The dot follows a variable that takes the type of a structure
-                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.GlobalVariable) AndAlso Not keyword.TokenType.Equals(KeywordToken.TokenTypes.LocalVariable) Then
+                                    If Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Variable) AndAlso Not keyword.TokenType.Equals(KeywordToken.TokenTypes.Parameter) Then
                                         isFound = False
                                     End If
                                 End If
@@ -942,19 +942,19 @@ Namespace Languages.BlitzBasic
                             ' and EndLine must count lines the same way.
                             If isFound Then
                                 ' Check that the variable is used within its parent
-                                If keyword.TokenType = KeywordToken.TokenTypes.GlobalVariable AndAlso keyword.Parent IsNot Nothing Then
+                                If keyword.TokenType = KeywordToken.TokenTypes.Variable AndAlso keyword.Parent IsNot Nothing Then
                                     If lineIndex < keyword.Parent.StartLine Or lineIndex > keyword.Parent.EndLine Then
                                         ' Outside of its parent the variable is only usable as a member of an object
                                         If Not isProcedureReturnTypeFound Then
                                             isFound = False
                                         Else
                                             ' The member must belong to a structure
-                                            If Not keyword.Parent.TokenType.Equals(KeywordToken.TokenTypes.Structure) Then
+                                            If Not keyword.Parent.TokenType.Equals(KeywordToken.TokenTypes.Type) Then
                                                 isFound = False
                                             End If
                                         End If
                                     End If
-                                ElseIf keyword.TokenType = KeywordToken.TokenTypes.LocalVariable AndAlso keyword.Parent IsNot Nothing Then
+                                ElseIf keyword.TokenType = KeywordToken.TokenTypes.Parameter AndAlso keyword.Parent IsNot Nothing Then
                                     If lineIndex < keyword.Parent.StartLine Or lineIndex > keyword.Parent.EndLine Then
                                         ' The local variable is not usable outside of its parent
                                         isFound = False
@@ -985,7 +985,7 @@ Namespace Languages.BlitzBasic
                     Dim previousToken As IToken = syntaxEditor.Document.Tokens(tokenStream.Position)
                     Dim previousTokenText As String = syntaxEditor.Document.GetTokenText(previousToken)
                     Select Case previousToken.ID
-                        Case TokenID.Whitespace
+                        Case TokenID.WhitespaceToken
 
                         Case Else
                             Return previousToken
@@ -1008,7 +1008,7 @@ Namespace Languages.BlitzBasic
                     Dim nextToken As IToken = syntaxEditor.Document.Tokens(tokenStream.Position)
                     Dim nextTokenText As String = syntaxEditor.Document.GetTokenText(nextToken)
                     Select Case nextToken.ID
-                        Case TokenID.Whitespace
+                        Case TokenID.WhitespaceToken
 
                         Case Else
                             Return nextToken
