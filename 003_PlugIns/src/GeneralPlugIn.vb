@@ -88,7 +88,7 @@ Public Class GeneralPlugIn
 
     Public ReadOnly Property Company() As String Implements IPlugIn.Company
         Get
-            Return "Pelviria Software"
+            Return ProjectStudio.Framework.Product.Title
         End Get
     End Property
 

@@ -38,25 +38,31 @@ Public Class BlitzBasicPlugIn
     End Sub
 
     ''' <summary>
-    ''' Reads what Save wrote inside the General element. A compiler output type or font and color
-    ''' template that no longer exists leaves the current one in place.
+    ''' Reads what Save wrote inside the General element. A new path or font and color template
+    ''' rebuilds the language, with the keywords of the new path's compiler. A compiler output type
+    ''' or template that no longer exists leaves the current one in place.
     ''' </summary>
     Public Sub Load(ByVal settingsXML As XmlDocument) Implements ISettings.Load
+        Dim language As ProjectStudio.Collections.Language = Internal.Languages(Internal.Blitz3dBasicLanguageKey)
+        Dim pathChanged As Boolean = False
+        Dim colorsChanged As Boolean = False
         For Each node As XmlNode In settingsXML.SelectNodes("//General/BlitzBasic/*")
             Select Case node.Name
                 Case "Path"
-                    If Not Internal.BlitzBasicPath.Equals(node.InnerText) Then
-                        Internal.BlitzBasicPath = node.InnerText
-                        Internal.Languages(Internal.Blitz3dBasicLanguageKey).SyntaxLanguage.UpdateRequired = True
-                    End If
+                    pathChanged = Not Internal.BlitzBasicPath.Equals(node.InnerText)
+                    If pathChanged Then Internal.BlitzBasicPath = node.InnerText
                 Case "CompileOutputType"
-                    Dim outputType As ProjectStudio.Collections.CompilerOutputType = Internal.Languages(Internal.Blitz3dBasicLanguageKey).CompilerOutputTypes.Collection.Item(node.InnerText)
+                    Dim outputType As ProjectStudio.Collections.CompilerOutputType = language.CompilerOutputTypes.Collection.Item(node.InnerText)
                     If outputType IsNot Nothing Then Internal.CompileOutputType = outputType
                 Case "FontAndColor"
                     Dim fontAndColor As ProjectStudio.Collections.FontAndColor = ProjectStudio.Framework.FontAndColors.Collection.Item(node.InnerText)
-                    If fontAndColor IsNot Nothing Then Internal.SelectedFontAndColor = fontAndColor
+                    If fontAndColor IsNot Nothing AndAlso fontAndColor IsNot Internal.SelectedFontAndColor Then
+                        Internal.SelectedFontAndColor = fontAndColor
+                        colorsChanged = True
+                    End If
             End Select
         Next
+        If pathChanged Or colorsChanged Then language.SyntaxLanguage.Refresh(pathChanged)
     End Sub
 
     Public Sub Save(ByVal settingsXML As XmlTextWriter) Implements ISettings.Save
@@ -113,7 +119,7 @@ Public Class BlitzBasicPlugIn
 
     Public ReadOnly Property Company() As String Implements IPlugIn.Company
         Get
-            Return "Pelviria Software"
+            Return ProjectStudio.Framework.Product.Title
         End Get
     End Property
 

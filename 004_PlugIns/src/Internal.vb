@@ -20,13 +20,13 @@ Public NotInheritable Class Internal
     Private Const _binPath As String = "bin"
     Private Const _compilerName As String = "blitzcc.exe"
     ''' <summary>
-    ''' The trailing backslash survives Path.Combine, so the derived folder paths end with a
-    ''' separator.
+    ''' Forward slashes serve on Windows and Linux alike, and the trailing one survives
+    ''' Path.Combine, so the derived folder paths end with a separator.
     ''' </summary>
-    Private Const _helpCommandsPath As String = "help\commands\"
-    Private Const _helpContents As String = "help\index.html"
-    Private Const _helpIndex As String = "help\commands\index.htm"
-    Private Const _userLibsPath As String = "userlibs\"
+    Private Const _helpCommandsPath As String = "help/commands/"
+    Private Const _helpContents As String = "help/index.html"
+    Private Const _helpIndex As String = "help/commands/index.htm"
+    Private Const _userLibsPath As String = "userlibs/"
     Private Shared _compileOutputType As CompilerOutputType
 
     ' The language collection

@@ -26,7 +26,7 @@ Namespace Framework
         Private Shared _codeSnippetsFolder As String = Path.Combine(Application.StartupPath, "CodeSnippets")
 
         ' default files
-        Private Shared _userSettings As String = Path.Combine(_userFolder, "Settings\UserSettings.pssettings")
+        Private Shared _userSettings As String = Path.Combine(_userFolder, "Settings", "UserSettings.pssettings")
 
         ' user specific folder
         Private Shared _userCodeSnippetsFolder As String = Path.Combine(_userFolder, "CodeSnippets")

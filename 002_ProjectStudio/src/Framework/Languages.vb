@@ -102,7 +102,7 @@ Namespace Framework
                     For Each languageItem As Collections.Language In plugInItem.Assembly.Languages.Collection
                         'Loop thru each filter in the language
                         For Each filterItem As Collections.Filter In languageItem.Filters.Collection
-                            If filterItem.Wildcards.ToLower.Contains([extension].ToLower) Then
+                            If ("|" & filterItem.Wildcards & "|").ToLower.Contains("|" & [extension].ToLower & "|") Then
                                 Return languageItem
                             End If
                         Next
@@ -147,7 +147,7 @@ Namespace Framework
                     For Each languageItem As Collections.Language In plugInItem.Assembly.Languages.Collection
                         'Loop thru each filter in the language
                         For Each filterItem As Collections.Filter In languageItem.Filters.Collection
-                            If filterItem.Wildcards.ToLower.Contains([extension].ToLower) Then
+                            If ("|" & filterItem.Wildcards & "|").ToLower.Contains("|" & [extension].ToLower & "|") Then
                                 Return languageItem.Key
                             End If
                         Next

@@ -19,7 +19,7 @@ Namespace Framework
         ''' These three folder defaults are resolved once, under the user's documents folder, when
         ''' the class is first used. Values from the file replace them.
         ''' </summary>
-        Private Shared _projectLocationFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007\Projects")
+        Private Shared _projectLocationFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007", "Projects")
         Private Shared _projectTemplateFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007\Templates\Projects")
         Private Shared _itemTemplateFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007\Templates\Items")
         Private Shared _openStartupFiles As Boolean = True

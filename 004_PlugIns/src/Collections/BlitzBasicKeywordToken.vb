@@ -59,11 +59,11 @@ Public Class BlitzBasicKeywordToken
             ' not stored, so File.Exists runs on every read. HelpCommandsPath must end in a
             ' separator because none is added here.
             If MyBase.ContextHelp Is Nothing Then
-                result = Internal.HelpCommandsPath & "2d_commands\" & Name & ".htm"
+                result = Internal.HelpCommandsPath & "2d_commands/" & Name & ".htm"
                 If IO.File.Exists(result) Then
                     Return result
                 Else
-                    result = Internal.HelpCommandsPath & "3d_commands\" & Name & ".htm"
+                    result = Internal.HelpCommandsPath & "3d_commands/" & Name & ".htm"
                     If IO.File.Exists(result) Then
                         Return result
                     End If

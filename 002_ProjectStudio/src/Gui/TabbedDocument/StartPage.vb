@@ -172,13 +172,13 @@ Public Class StartPage
         If e.Url.Scheme.Equals("solutionname", StringComparison.CurrentCultureIgnoreCase) Then
             e.Cancel = True
 
-            Dim filename As String = e.Url.LocalPath.Replace("/", "\").Replace("\\\", "\\")
+            Dim filename As String = e.Url.LocalPath.Replace("/"c, Path.DirectorySeparatorChar).Replace("\\\", "\\")
 
             Buttons.OpenRecentProjectSelected(filename)
         ElseIf e.Url.Scheme.Equals("filename", StringComparison.CurrentCultureIgnoreCase) Then
             e.Cancel = True
 
-            Dim filename As String = e.Url.LocalPath.Replace("/", "\").Replace("\\\", "\\")
+            Dim filename As String = e.Url.LocalPath.Replace("/"c, Path.DirectorySeparatorChar).Replace("\\\", "\\")
 
             Functions.OpenFile(filename)
         ElseIf e.Url.Scheme.Equals("system", StringComparison.CurrentCultureIgnoreCase) Then

@@ -83,14 +83,12 @@ Public Class Startup
         ' Clear items just in case called multiple times
         Me.cboAtStartup.Items.Clear()
 
-        ' Add the items to the combo
-        For i As Integer = 0 To ProjectStudio.Framework.Startup.Items.Count - 1
-            Dim item As StartupItem
-
-            item = ProjectStudio.Framework.Startup.Items.Item(i)
+        ' Add the items to the combo. Startup.Items.Item looks up by Id, so the list is walked in
+        ' order instead.
+        For Each item As StartupItem In ProjectStudio.Framework.Startup.Items
 
             ' Items are added in list order, so a combo index matches the index in Startup.Items.
-            Me.cboAtStartup.Items.Add(item.Name)
+            Dim i As Integer = Me.cboAtStartup.Items.Add(item.Name)
 
             If ProjectStudio.Framework.Startup.SelectedItem = item.Id Then
                 selectedItemIndex = i
@@ -112,10 +110,7 @@ Public Class Startup
 
     Private Sub SetStartupInformation()
 
-        For i As Integer = 0 To ProjectStudio.Framework.Startup.Items.Count - 1
-            Dim item As StartupItem
-
-            item = ProjectStudio.Framework.Startup.Items.Item(i)
+        For Each item As StartupItem In ProjectStudio.Framework.Startup.Items
             ' Matches by display name: if no name matches, SelectedItem is left as is; if names
             ' repeat, the last match wins.
             If item.Name.Equals(Me.cboAtStartup.Text) Then ProjectStudio.Framework.Startup.SelectedItem = CType(item.Id, ProjectStudio.Framework.Startup.StartupTypes)

@@ -95,7 +95,7 @@ Public Class Compiler
     Private Sub SaveCompilerInformation()
         ' The lookup is by name, so it depends on the combo items coming from this same
         ' collection.
-        Internal.CompileOutputType = _compilerOutputTypes(cboCompilerOutput.Text)
+        Internal.CompileOutputType = _compilerOutputTypes.Item(cboCompilerOutput.Text)
     End Sub
 
     Private Sub SaveDebuggerInformation()

@@ -19,7 +19,7 @@ Namespace Languages.BlitzBasic
 
             ' Every new instance resets the shared verbosity to "Default", which adds no flag to
             ' the compiler command line.
-            Internal.CompileOutputType = _compilerOutputTypes("Default")
+            Internal.CompileOutputType = _compilerOutputTypes.Item("Default")
         End Sub
 
         Public ReadOnly Property Collection() As CompilerOutputTypeCollection Implements ICompilerOutputTypes.Collection

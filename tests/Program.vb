@@ -1,0 +1,61 @@
+Imports System.Threading
+Imports ProjectStudio.Gui.Forms
+
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the program once per test run as My.MyApplication does (the splash screen's set-up,
+''' then the main window) on a window thread of its own, and runs the tests' steps on that thread
+''' as a user's clicks would run.
+''' </summary>
+Public Module Program
+
+    Private _ide As Ide
+    Private ReadOnly _shown As New ManualResetEvent(False)
+
+    Public Function Ide() As Ide
+        If _ide Is Nothing Then
+            Dim windowThread As New Thread(
+                Sub()
+                    Using splash As New SplashScreen
+                        splash.ShowDialog()
+                    End Using
+                    _ide = New Ide
+                    AddHandler _ide.Shown, Sub() _shown.Set()
+                    Application.Run(_ide)
+                End Sub)
+            windowThread.SetApartmentState(ApartmentState.STA)
+            windowThread.IsBackground = True
+            windowThread.Start()
+            _shown.WaitOne()
+        End If
+        Return _ide
+    End Function
+
+    ''' <summary>
+    ''' Runs the step on the window thread, lets the window handle what it queued, and passes on
+    ''' any exception.
+    ''' </summary>
+    Public Sub OnUi(ByVal stepToRun As Action)
+        OnUi(Function()
+                 stepToRun()
+                 Return True
+             End Function)
+    End Sub
+
+    Public Function OnUi(Of T)(ByVal stepToRun As Func(Of T)) As T
+        Dim result As T = Nothing
+        Dim failure As Exception = Nothing
+        Ide().Invoke(CType(Sub()
+                               Try
+                                   result = stepToRun()
+                                   Application.DoEvents()
+                               Catch ex As Exception
+                                   failure = ex
+                               End Try
+                           End Sub, MethodInvoker))
+        If failure IsNot Nothing Then Throw New InvalidOperationException(failure.Message, failure)
+        Return result
+    End Function
+
+End Module
