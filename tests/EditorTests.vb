@@ -112,6 +112,16 @@ Public Class EditorTests
                  Click(ide, "mbiDelete_Activate")
              End Sub)
         Assert.Equal("one two ", editor.SyntaxEditor.Document.Text)
+        Dim standard = ToolBars.Items.OfType(Of ProjectStudio.Gui.ToolBar.Standard)().Single()
+        OnUi(Sub()
+                 SelectText(editor, "one")
+                 Click(standard, "btiCopy_Activate")
+                 SelectText(editor, "two")
+                 Click(standard, "btiCut_Activate")
+                 editor.SyntaxEditor.Caret.Offset = 0
+                 Click(standard, "btiPaste_Activate")
+             End Sub)
+        Assert.Equal("twoone  ", editor.SyntaxEditor.Document.Text)
     End Sub
 
     <Fact>
@@ -127,29 +137,157 @@ Public Class EditorTests
                  Buttons.IncreaseIndent()
                  Buttons.MakeUppercase()
              End Sub)
-        Console.WriteLine("[" & editor.SyntaxEditor.Document.Text & "]")
+        Assert.Equal(vbTab & "  HELLO WORLD" & vbLf & vbTab & "X = 1" & vbLf, editor.SyntaxEditor.Document.Text)
         OnUi(Sub()
                  Buttons.DecreaseIndent()
                  Buttons.Capitalise()
              End Sub)
         Assert.Equal("  Hello World" & vbLf & "X = 1" & vbLf, editor.SyntaxEditor.Document.Text)
         OnUi(Sub()
-                 Buttons.TabifySelectedLines()
+                 Buttons.UntabifySelectedLines()
                  Buttons.DeleteHorizontalWhiteSpace()
              End Sub)
-        Console.WriteLine("[" & editor.SyntaxEditor.Document.Text & "]")
+        Assert.Equal("HelloWorld" & vbLf & "X=1" & vbLf, editor.SyntaxEditor.Document.Text)
+        OnUi(Sub() Click(Program.Ide(), "mbiWordWrap_Activate"))
+        Try
+            Assert.Equal(ActiproSoftware.SyntaxEditor.WordWrapType.Word, editor.SyntaxEditor.WordWrap)
+        Finally
+            OnUi(Sub() Click(Program.Ide(), "mbiWordWrap_Activate"))
+        End Try
+        OnUi(Sub() Click(Program.Ide(), "mbiViewWhiteSpace_Activate"))
+        Try
+            Assert.True(editor.SyntaxEditor.WhitespaceSpacesVisible)
+        Finally
+            OnUi(Sub() Click(Program.Ide(), "mbiViewWhiteSpace_Activate"))
+        End Try
     End Sub
 
     <Fact>
-    Public Sub Probe()
-        Dim editor = OpenNew("find.txt", "alpha beta Alpha" & vbLf)
-        OnUi(Sub() Buttons.ActivateFind())
-        OnUi(Sub()
-                 For Each w As TD.SandDock.DockControl In Environment.DockingManager.GetDockControls()
-                     Console.WriteLine(w.Text & " tag=" & If(w.Tag, "").ToString() & " open=" & w.IsOpen & " vis=" & w.Visible & " float=" & w.IsFloating & " bounds=" & w.Bounds.ToString())
-                 Next
-                 Dim f = DockableWindows.FindAndReplace()
-                 Console.WriteLine("find visible " & f.Visible & " " & f.Parent.ToString())
-             End Sub)
+    Public Sub SaveAllCloseAllButThisAndCloseAllDocuments()
+        Dim startPage As Boolean = OnUi(Function() Environment.DockingManager.Documents.Any(Function(d) TypeOf d.Controls(0) Is StartPage))
+        Dim first = OpenNew("c1.txt", "1")
+        Dim second = OpenNew("c2.txt", "2")
+        Try
+            OnUi(Sub()
+                     first.SyntaxEditor.Document.AppendText("+")
+                     Buttons.SaveAll()
+                 End Sub)
+            Assert.False(first.Modified)
+            Assert.Equal("1+", IO.File.ReadAllText(first.File.FilePath))
+            OnUi(Sub() Buttons.CloseAllButActive())
+            Assert.Equal({second}, OnUi(Function() Environment.DockingManager.Documents.Select(Function(d) d.Controls(0)).ToArray()))
+            OnUi(Sub() Click(Program.Ide(), "mbiCloseAllDocuments_Activate"))
+            Assert.Equal(0, OnUi(Function() TabbedDocuments.Count()))
+        Finally
+            If startPage Then OnUi(Sub() TabbedDocuments.OpenStartPage())
+        End Try
     End Sub
+
+    <Fact>
+    Public Sub GoToLineAndBookmarksMoveTheCaret()
+        Dim editor = OpenNew("goto.txt", "a" & vbLf & "b" & vbLf & "c" & vbLf & "d" & vbLf)
+        Dim line As Func(Of Integer) = Function() editor.SyntaxEditor.Caret.DocumentPosition.Line
+        OnUi(Sub()
+                 Using form As New ProjectStudio.Gui.Forms.GoToLine(editor.SyntaxEditor)
+                     form.Controls.Find("txtLineNumber", True)(0).Text = "3"
+                     Click(form, "btnOk_Click")
+                 End Using
+                 Buttons.ToggleBookmark()
+                 editor.SyntaxEditor.SelectedView.GoToLine(0)
+                 Buttons.ToggleBookmark()
+                 Buttons.NextBookmark()
+             End Sub)
+        Assert.Equal(2, OnUi(line))
+        OnUi(Sub() Buttons.NextBookmark())
+        Assert.Equal(0, OnUi(line))
+        OnUi(Sub() Buttons.PreviousBookmark())
+        Assert.Equal(2, OnUi(line))
+        OnUi(Sub()
+                 Buttons.ToggleBookmark()
+                 Buttons.NextBookmark()
+             End Sub)
+        Assert.Equal(0, OnUi(line))
+        OnUi(Sub() Buttons.ClearBookmark())
+        Assert.False(editor.SyntaxEditor.Document.Lines(0).LineIndicators.Contains(ActiproSoftware.SyntaxEditor.BookmarkLineIndicator.DefaultName))
+    End Sub
+
+    ''' <summary>Sets a Find and Replace pane control by name, as the user fills it in.</summary>
+    Private Shared Function PaneControl(Of T As Control)(ByVal name As String) As T
+        Return DirectCast(DockableWindows.FindAndReplace().Controls.Find(name, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub FindAndReplacePaneFindsReplacesAndBookmarks()
+        Dim editor = OpenNew("find.txt", "alpha beta" & vbLf & "Alpha alphabet beta" & vbLf)
+        Dim pane = OnUi(Function()
+                            Buttons.ActivateFind()
+                            Return DockableWindows.FindAndReplace()
+                        End Function)
+        Dim selected As Func(Of String) = Function() editor.SyntaxEditor.Caret.Offset & ":" & editor.SyntaxEditor.SelectedView.Selection.StartOffset
+        Try
+            OnUi(Sub()
+                     PaneControl(Of ComboBox)("cboFindWhat").Text = "Alpha"
+                     PaneControl(Of CheckBox)("chkMatchCase").Checked = True
+                     Click(pane, "btnFindNext_Click")
+                 End Sub)
+            Assert.Equal("16:11", OnUi(selected))
+            OnUi(Sub()
+                     PaneControl(Of CheckBox)("chkMatchCase").Checked = False
+                     PaneControl(Of CheckBox)("chkSearchUp").Checked = True
+                     Click(pane, "btnFindNext_Click")
+                 End Sub)
+            Assert.Equal("0:5", OnUi(selected))
+            OnUi(Sub()
+                     PaneControl(Of CheckBox)("chkSearchUp").Checked = False
+                     PaneControl(Of CheckBox)("chkUse").Checked = True
+                     PaneControl(Of ComboBox)("cboFindWhat").Text = "a\w{7}"
+                     Click(pane, "btnFindNext_Click")
+                 End Sub)
+            Assert.Equal("25:17", OnUi(selected))
+            OnUi(Sub()
+                     PaneControl(Of CheckBox)("chkUse").Checked = False
+                     PaneControl(Of ComboBox)("cboFindWhat").Text = "beta"
+                     Click(pane, "btnBookmarkAll_Click")
+                     Buttons.ActivateReplace()
+                     PaneControl(Of ComboBox)("cboReplaceWith").Text = "gamma"
+                     Click(pane, "btnReplace_Click")
+                     Click(pane, "btnReplace_Click")
+                 End Sub)
+            Assert.Equal("alpha beta" & vbLf & "Alpha alphabet gamma" & vbLf, editor.SyntaxEditor.Document.Text)
+            Assert.True(editor.SyntaxEditor.Document.Lines(1).LineIndicators.Contains(ActiproSoftware.SyntaxEditor.BookmarkLineIndicator.DefaultName))
+        Finally
+            OnUi(Sub()
+                     PaneControl(Of CheckBox)("chkMatchCase").Checked = False
+                     PaneControl(Of CheckBox)("chkSearchUp").Checked = False
+                     PaneControl(Of CheckBox)("chkUse").Checked = False
+                     PaneControl(Of ComboBox)("cboFindWhat").Text = ""
+                     PaneControl(Of ComboBox)("cboReplaceWith").Text = ""
+                     pane.FormType = ProjectStudio.Gui.DockableWindow.FindAndReplace.FormTypes.Find
+                 End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FindInAllOpenDocumentsMovesToTheDocumentWithTheMatch()
+        Dim other = OpenNew("other.txt", "the needle")
+        Dim editor = OpenNew("start.txt", "nothing here")
+        Dim pane = OnUi(Function()
+                            Buttons.ActivateFind()
+                            Return DockableWindows.FindAndReplace()
+                        End Function)
+        Try
+            OnUi(Sub()
+                     PaneControl(Of ComboBox)("cboLookIn").SelectedIndex = 1
+                     PaneControl(Of ComboBox)("cboFindWhat").Text = "needle"
+                     Click(pane, "btnFindNext_Click")
+                 End Sub)
+            Assert.Same(other, OnUi(Function() TabbedDocuments.ActiveEditor()))
+        Finally
+            OnUi(Sub()
+                     PaneControl(Of ComboBox)("cboLookIn").SelectedIndex = 0
+                     PaneControl(Of ComboBox)("cboFindWhat").Text = ""
+                 End Sub)
+        End Try
+    End Sub
+
 End Class

@@ -28,6 +28,9 @@ Public Module Program
             windowThread.IsBackground = True
             windowThread.Start()
             _shown.WaitOne()
+            ' The window is disposed on its own thread when the run ends; left to the finalizer
+            ' thread, its controls' clean-up stalls the unload.
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() _ide.Invoke(CType(Sub() _ide.Dispose(), MethodInvoker))
         End If
         Return _ide
     End Function

@@ -1,15 +1,86 @@
+Imports System.Reflection
 Imports ProjectStudio.Framework
+Imports ProjectStudio.Gui.Controls.TaskList
 Imports Xunit
 
 ''' <summary>
-''' J01, J31, J32: the start sequence, the licence check and the settings file.
+''' J01, J31, J32: the start sequence, the licence check and the settings file; J19 Task List,
+''' J24 Plug-in Manager, J30 auto save, and Window > Windows... (WindowList).
 ''' </summary>
 Public Class StartAndSettingsTests
+    Implements IDisposable
+
+    Private ReadOnly _folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "StartAndSettingsTests-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _settings As String = If(IO.File.Exists(FilesAndFolders.UserSettings), IO.File.ReadAllText(FilesAndFolders.UserSettings), Nothing)
+
+    Public Sub New()
+        Program.Ide()
+        IO.Directory.CreateDirectory(_folder)
+    End Sub
+
+    ''' <summary>Puts the user settings file back as it was before the test.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If _settings Is Nothing Then IO.File.Delete(FilesAndFolders.UserSettings) Else IO.File.WriteAllText(FilesAndFolders.UserSettings, _settings)
+        IO.Directory.Delete(_folder, True)
+    End Sub
+
+    ''' <summary>Runs a form's private click handler as the click does.</summary>
+    Private Shared Sub Click(ByVal target As Object, ByVal handler As String)
+        target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>Opens a solution of one BlitzBasic file with the given code; returns the file's path.</summary>
+    Private Function OpenSolution(ByVal code As String) As String
+        Dim project As String = "<ProjectStudioProject><Properties><GUID>11111111-1111-1111-1111-111111111111</GUID><Name>P</Name><Language>Blitz3d/Basic</Language><ApplicationType>Windows</ApplicationType></Properties>" &
+            "<Files><File><GUID>22222222-2222-2222-2222-222222222222</GUID><RelPath>P.bb</RelPath><BuildAction>Compile</BuildAction><IsOpen>True</IsOpen></File></Files></ProjectStudioProject>"
+        Dim solution As String = "<ProjectStudioSolution><Properties><GUID>33333333-3333-3333-3333-333333333333</GUID><ActiveConfig>Debug</ActiveConfig></Properties>" &
+            "<Configurations><Configuration><Name>Debug</Name></Configuration></Configurations>" &
+            "<Projects><Project><GUID>11111111-1111-1111-1111-111111111111</GUID><RelPath>P.psproj</RelPath><Loaded>True</Loaded></Project></Projects></ProjectStudioSolution>"
+        IO.File.WriteAllText(IO.Path.Combine(_folder, "P.psproj"), project)
+        IO.File.WriteAllText(IO.Path.Combine(_folder, "P.bb"), code)
+        Dim path As String = IO.Path.Combine(_folder, "S.pssln")
+        IO.File.WriteAllText(path, solution)
+        OnUi(Sub() Manager.OpenSolution(path))
+        Return IO.Path.Combine(_folder, "P.bb")
+    End Function
+
+    ''' <summary>Closes the solution with nothing left to save, so no prompt shows.</summary>
+    Private Shared Sub CloseSolution()
+        OnUi(Sub()
+                 Dim editor = TabbedDocuments.ActiveEditor()
+                 If editor IsNot Nothing Then editor.SyntaxEditor.Document.Modified = False
+                 Manager.Solution.Saved = True
+                 For Each project As Collections.Project In Manager.Solution.Projects : project.Saved = True : Next
+                 Manager.CloseSolution()
+                 Tasks.UserCategoryList.Clear()
+                 For Each path As String In Environment.RecentProjectsList.Cast(Of String).ToList()
+                     If path.Contains("StartAndSettingsTests-") Then Environment.RecentProjectsList.Remove(path)
+                 Next
+             End Sub)
+    End Sub
+
+    ''' <summary>Points the BlitzBasic plug-in at a compiler folder, as Options does; returns the old one.</summary>
+    Private Shared Function BlitzBasicPath(ByVal path As String) As String
+        Dim plugIn = PlugIns.Collection.Cast(Of Collections.PlugIn).First(Function(p) p.ClassName = "PlugIns.BlitzBasicPlugIn").Assembly
+        Dim saved As New IO.StringWriter
+        Using writer As New Xml.XmlTextWriter(saved)
+            plugIn.Settings.Save(writer)
+        End Using
+        Dim settings As New Xml.XmlDocument
+        settings.LoadXml("<General><BlitzBasic><Path>" & path & "</Path></BlitzBasic></General>")
+        OnUi(Sub() plugIn.Settings.Load(settings))
+        Return New Xml.XmlDocument With {.InnerXml = saved.ToString()}.SelectSingleNode("//Path").InnerText
+    End Function
 
     <Fact>
     Public Sub StartLoadsThePlugInsAndOpensTheMainWindowWithTheStartPage()
         Dim ide = Program.Ide()
         Assert.Contains(PlugIns.Collection.Cast(Of Collections.PlugIn), Function(p) p.ClassName = "PlugIns.BlitzBasicPlugIn")
+        Assert.Contains("Blitz3d/Basic Language Plug-in", PlugIns.PlugInListSplash())
         Assert.True(OnUi(Function() ide.Visible))
         Assert.Contains(OnUi(Function() Environment.DockingManager.Documents.Select(Function(d) d.Text).ToList()), Function(t) t.Contains("Start Page"))
     End Sub
@@ -18,6 +89,158 @@ Public Class StartAndSettingsTests
     Public Sub NoLicenceKeyRunsAsExpress()
         Licence.Initialise()
         Assert.Equal(Licence.EnvironmentTypes.Express, Licence.EnvironmentType)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheEditionKeyTheUserAndThePlugIns()
+        OnUi(Sub()
+                 Using about As New Gui.Forms.About
+                     Assert.Equal(Licence.LicenceKey(), Find(Of Label)(about, "lblProgramLicence").Text)
+                     Assert.Equal(Licence.Username, Find(Of Label)(about, "lblLicenceName").Text)
+                     Assert.Equal(PlugIns.Collection.Count, Find(Of ListBox)(about, "lstInstalledPlugins").Items.Count)
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub InvalidLicenceKeysAreRefused()
+        Assert.False(Licence.IsKeyValid("XXXXX-XXXXX-XXXXX-XXXXX-XXXXX"))
+        Assert.False(Licence.IsKeyValid(Licence.LicenceKey()))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingSavesTheSettingsFileAndTheNextStartReadsItBack()
+        Dim tabSize As Integer = Settings.TabSize
+        Try
+            Settings.TabSize = tabSize + 3
+            Assert.True(OnUi(Function() Settings.Save()))
+            Assert.Equal(IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007", "Settings", "UserSettings.pssettings"), FilesAndFolders.UserSettings)
+            Settings.TabSize = tabSize
+            OnUi(Sub() Settings.Load())
+            Assert.Equal(tabSize + 3, Settings.TabSize)
+        Finally
+            Settings.TabSize = tabSize
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoadRegistersTheSolutionFileTypeWhileResetFileAssociationsIsOn()
+        Environment.ResetFileAssociations = True
+        OnUi(Sub() Settings.Save())
+        OnUi(Sub() Settings.Load())
+        Assert.False(Environment.ResetFileAssociations)
+        Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Classes\.pssln")
+            Assert.Equal("Project Studio Solution", key.GetValue(""))
+        End Using
+        Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Classes\Project Studio Solution\shell\open\command")
+            Assert.Contains(Application.ExecutablePath, CStr(key.GetValue("")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlugInManagerChoiceIsSavedForTheNextStart()
+        Dim general = PlugIns.Collection.Cast(Of Collections.PlugIn).First(Function(p) p.ClassName = "PlugIns.GeneralPlugIn")
+        Try
+            general.StatusOnReboot = False
+            OnUi(Sub()
+                     Using manager As New Gui.Forms.PlugInManager
+                         Dim row = Find(Of DataGridView)(manager, "dgvPlugIns").Rows.Cast(Of DataGridViewRow).First(Function(r) r.Tag Is general)
+                         Assert.Equal(general.Assembly.Name & " (will be disabled on restart)", row.Cells(0).Value)
+                         Assert.False(CBool(row.Cells(1).Value))
+                     End Using
+                     Settings.Save()
+                 End Sub)
+            Assert.False(Settings.GetPlugInStatus(general.Assembly.Name))
+            Assert.True(general.Enabled)
+        Finally
+            general.StatusOnReboot = True
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TaskListShowsCommentTasksGoesToTheirLineAndKeepsUserTasks()
+        Dim saved = BlitzBasicPath(IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Blitz3D")))
+        Try
+            OpenSolution("Graphics 640, 480" & vbLf & vbLf & "; TODO fix this" & vbLf & "End" & vbLf)
+            Dim taskList = DockableWindows.TaskList()
+            Dim grid = taskList.DataGridView
+            OnUi(Sub()
+                     taskList.LoadTasks(TaskListTypes.Comments)
+                     Tasks.RefreshCommentTokens()
+                 End Sub)
+            For i = 1 To 100
+                If OnUi(Function() grid.Rows.Count) > 0 Then Exit For
+                Threading.Thread.Sleep(50)
+            Next
+            OnUi(Sub()
+                     Assert.Equal("TODO fix this", CStr(grid.Rows(0).Cells("Description").Value).Trim())
+                     Assert.Equal(3, grid.Rows(0).Cells("Line").Value)
+                     TabbedDocuments.ActiveEditor().SetLine(0)
+                     grid.CurrentCell = grid.Rows(0).Cells("Description")
+                     Click(taskList, "dgvTaskList_DoubleClick")
+                     Assert.Equal(2, TabbedDocuments.ActiveEditor().SyntaxEditor.Caret.DocumentPosition.Line)
+
+                     taskList.LoadTasks(TaskListTypes.UserTasks)
+                     For Each task In {"b task", "a task", "c task"}
+                         grid.CreateTask()
+                         grid.Rows(0).Cells("Description").Value = task
+                     Next
+                     grid.EndEdit()
+                     grid.Rows(0).Cells("Completed").Value = True
+                     grid.Sort(grid.Columns("Description"), System.ComponentModel.ListSortDirection.Ascending)
+                     grid.ClearSelection()
+                     grid.Rows(1).Selected = True
+                     grid.RemoveSelectedTasks()
+                     taskList.SaveTasks()
+                     Assert.Equal({"a task", "c task"}, Tasks.UserCategoryList.Cast(Of Collections.TaskCategoryItem).Select(Function(t) t.Description))
+                     Assert.True(Tasks.UserCategoryList(1).Completed)
+                 End Sub)
+        Finally
+            CloseSolution()
+            BlitzBasicPath(saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AutoSaveTimerSavesChangedFilesOnTheWindowThread()
+        Dim bb = OpenSolution("End" & vbLf)
+        Dim timer = CType(GetType(AutoSave).GetProperty("_tmrAutoSave", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Timers.Timer)
+        Try
+            Assert.Same(Program.Ide(), timer.SynchronizingObject)
+            OnUi(Sub()
+                     TabbedDocuments.ActiveEditor().SyntaxEditor.Document.Text = "Cls" & vbLf & "End" & vbLf
+                     timer.Interval = 100
+                 End Sub)
+            For i = 1 To 100
+                If IO.File.ReadAllText(bb).StartsWith("Cls") Then Exit For
+                Threading.Thread.Sleep(50)
+            Next
+            Assert.StartsWith("Cls", IO.File.ReadAllText(bb))
+            Assert.False(OnUi(Function() TabbedDocuments.ActiveEditor().Modified))
+        Finally
+            AutoSave.Interval = AutoSave.Interval
+            CloseSolution()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WindowsListActivatesAndClosesTheChosenDocuments()
+        Dim path As String = IO.Path.Combine(_folder, "a.txt")
+        IO.File.WriteAllText(path, "text")
+        OnUi(Sub()
+                 Functions.OpenFile(path)
+                 Using list As New Gui.Forms.WindowList
+                     Dim box = list.Controls.OfType(Of ListBox).First()
+                     box.SelectedItem = box.Items.Cast(Of TD.SandDock.TabbedDocument).First(Function(d) d.Text.Contains("Start Page"))
+                     Click(list, "ActivateSelected")
+                     Assert.Contains("Start Page", Environment.DockingManager.ActiveTabbedDocument.Text)
+                     box.SelectedItem = box.Items.Cast(Of TD.SandDock.TabbedDocument).First(Function(d) d.Text.Contains("a.txt"))
+                     Click(list, "CloseSelected")
+                     Assert.DoesNotContain(Environment.DockingManager.Documents, Function(d) d.Text.Contains("a.txt"))
+                     Assert.Equal(Environment.DockingManager.Documents.Length, box.Items.Count)
+                 End Using
+                 Environment.RecentFilesList.Remove(path)
+             End Sub)
     End Sub
 
 End Class

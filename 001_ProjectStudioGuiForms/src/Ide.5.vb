@@ -308,7 +308,7 @@ Partial Public Class Ide
     End Sub
 
     Private Sub mbiCloseAllDocuments_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles mbiCloseAllDocuments.Activate
-        TabbedDocuments.CloseAll()
+        If Manager.SavePrompt(TabbedDocuments.DocumentFileTypes.All) Then TabbedDocuments.CloseAll()
     End Sub
 
     Private Sub mbiResetWindowsLayout_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles mbiResetWindowsLayout.Activate

@@ -102,18 +102,18 @@ Public Class GeneralPlugIn
     End Property
 
     ''' <summary>
-    ''' The environment cannot run without the common options, so the plug-in is neither listed in
-    ''' the Plug-in Manager nor disabled.
+    ''' Listed in the Plug-in Manager, which shows only plug-ins that are visible and can be
+    ''' disabled.
     ''' </summary>
     Public ReadOnly Property Visible() As Boolean Implements IPlugIn.Visible
         Get
-            Return False
+            Return True
         End Get
     End Property
 
     Public ReadOnly Property CanDisable() As Boolean Implements IPlugIn.CanDisable
         Get
-            Return False
+            Return True
         End Get
     End Property
 

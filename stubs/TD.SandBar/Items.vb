@@ -283,6 +283,7 @@ Namespace TD.SandBar
 
         Protected Overrides Sub ApplyVisible()
             MyBase.ApplyVisible()
+            ComboBox.Visible = Visible
             _label.Available = Visible AndAlso Text.Length > 0
         End Sub
 

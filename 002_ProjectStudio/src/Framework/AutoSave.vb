@@ -16,8 +16,8 @@ Namespace Framework
 #Region " Member Variables "
 
         ''' <summary>
-        ''' One shared timer serves the whole process. Timers.Timer raises Elapsed on a thread pool
-        ''' thread, not the UI thread.
+        ''' One shared timer serves the whole process. Initialise hands Elapsed to the main window's
+        ''' thread, as the save touches the editors.
         ''' </summary>
         Private Shared WithEvents _tmrAutoSave As New Timers.Timer
 
@@ -42,6 +42,7 @@ Namespace Framework
             _tmrAutoSave.Interval = CType(_interval * 60 * 1000, Double)
             ' Keeps the timer firing every interval instead of only once.
             _tmrAutoSave.AutoReset = True
+            _tmrAutoSave.SynchronizingObject = Environment.IdeForm
 
             Start()
         End Sub

@@ -25,13 +25,13 @@ Namespace Framework
       ' ----------
 
       Public Shared Sub Clear()
-        ' ExceptionLocation is not reset here, so it keeps the value from the previous run.
         Success = 0
         Failed = 0
         Skipped = 0
         Cancelled = False
 
         Exception = Nothing
+        ExceptionLocation = Nothing
 
         DebugPlugIn = Nothing
         DebugExe = Nothing

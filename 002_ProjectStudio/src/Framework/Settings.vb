@@ -20,8 +20,8 @@ Namespace Framework
         ''' the class is first used. Values from the file replace them.
         ''' </summary>
         Private Shared _projectLocationFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007", "Projects")
-        Private Shared _projectTemplateFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007\Templates\Projects")
-        Private Shared _itemTemplateFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007\Templates\Items")
+        Private Shared _projectTemplateFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007", "Templates", "Projects")
+        Private Shared _itemTemplateFolder As String = Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007", "Templates", "Items")
         Private Shared _openStartupFiles As Boolean = True
         Private Shared _openExistingFiles As Boolean = True
         Private Shared _trackActiveItemSolutionExplorer As Boolean = True

@@ -60,10 +60,10 @@ Public Class ObjectBrowser
                     Dim lang As Collections.Language
                     For Each lang In plug.Assembly.Languages.Collection
                         If lang.HasObjectBrowser Then
-                            ' Only the BlitzBasic key adds items. Other languages with
+                            ' Only the Blitz3d/Basic key adds items. Other languages with
                             ' HasObjectBrowser contribute nothing.
                             Select Case lang.Key
-                                Case "BlitzBasic"
+                                Case "Blitz3d/Basic"
                                     AddBlitzBasicLanguageItems(lang.SyntaxLanguage.LanguageKeywords)
                             End Select
                         End If
@@ -81,7 +81,7 @@ Public Class ObjectBrowser
 
                         ' Branch
                         Select Case p.Properties.Language
-                            Case "BlitzBasic"
+                            Case "Blitz3d/Basic"
                                 AddBlitzBasicProjectItems(p)
                         End Select
 

@@ -163,12 +163,14 @@ Namespace Languages.BlitzBasic
         End Property
 
         ''' <summary>
-        ''' The per-build error state is reset so Exception and UserCancelled describe only this
-        ''' run. compilerService is created in InitialiseCompile, which must come first.
+        ''' The per-build error state is reset so Exception, ExceptionLocation and UserCancelled
+        ''' describe only this run. compilerService is created in InitialiseCompile, which must come
+        ''' first.
         ''' </summary>
         Public Sub Compile() Implements ICompiler.Compile
             _isCompiling = True
             _exception = Nothing
+            _exceptionLocation = Nothing
             _readException = False
             _userCancelled = False
 
@@ -177,10 +179,9 @@ Namespace Languages.BlitzBasic
 
         ''' <summary>
         ''' Kill can throw when the process has already exited; that exception is swallowed.
-        ''' UserCancelled is left False here.
         ''' </summary>
         Public Sub [Stop]() Implements ICompiler.Stop
-            _userCancelled = False
+            _userCancelled = True
             _isCompiling = False
             Try
                 compilerService.Kill()

@@ -1,0 +1,241 @@
+Imports System.IO
+Imports System.Reflection
+Imports ProjectStudio.Collections
+Imports ProjectStudio.Framework
+Imports ProjectStudio.Gui.Controls
+Imports ProjectStudio.Gui.Forms
+Imports Xunit
+
+''' <summary>
+''' J11 New Solution from a project template and SaveProject, J12 open and close a solution,
+''' J13 Solution Explorer, J14 Configuration Manager, J15 the Professional-only items in Express
+''' and the Import Existing Project wizard's pages, J22 Properties pane; and the .pssln/.psproj
+''' formats that Manager saves and loads.
+''' </summary>
+Public Class SolutionTests
+
+    ''' <summary>A Friend designer control or a private member of a form, as its own code reaches it.</summary>
+    Private Shared Function Part(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Return CType(owner.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), T)
+    End Function
+
+    Private Shared Sub Click(ByVal owner As Object, ByVal handler As String)
+        owner.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, New Object() {Nothing, Nothing})
+    End Sub
+
+    Private Shared Function NewFolder() As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "solutiontests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>A solution with one project (startup) and one file (startup object), in the documented format.</summary>
+    Private Shared Function WriteSolution() As String
+        Dim folder As String = NewFolder()
+        Dim projectGuid As Guid = Guid.NewGuid(), fileGuid As Guid = Guid.NewGuid()
+        IO.File.WriteAllText(Path.Combine(folder, "Main.bb"), "Print 1")
+        IO.File.WriteAllText(Path.Combine(folder, "App.psproj"),
+            $"<ProjectStudioProject><Properties><GUID>{projectGuid}</GUID><Name>App</Name><Language>Blitz3d/Basic</Language><StartupObject>{fileGuid}</StartupObject><ApplicationType>Windows</ApplicationType></Properties>" &
+            $"<Files><File><GUID>{fileGuid}</GUID><RelPath>Main.bb</RelPath><BuildAction>Compile</BuildAction><IsOpen>False</IsOpen></File></Files></ProjectStudioProject>")
+        IO.File.WriteAllText(Path.Combine(folder, "App.pssln"),
+            $"<ProjectStudioSolution><Properties><GUID>{Guid.NewGuid()}</GUID><ActiveConfig>Release</ActiveConfig><StartupProject>{projectGuid}</StartupProject></Properties>" &
+            "<Configurations><Configuration><Name>Debug</Name></Configuration><Configuration><Name>Release</Name></Configuration></Configurations>" &
+            $"<ProjectConfigurations><Project>{projectGuid},Release,Release,x86,False</Project></ProjectConfigurations>" &
+            $"<Projects><Project><GUID>{projectGuid}</GUID><RelPath>App.psproj</RelPath><Loaded>True</Loaded></Project></Projects></ProjectStudioSolution>")
+        Return Path.Combine(folder, "App.pssln")
+    End Function
+
+    Private Shared Function Tree() As TreeView
+        Return Part(Of TreeView)(DockableWindows.SolutionExplorer, "tvwSolutionExplorer")
+    End Function
+
+    ''' <summary>Opens as the command line, the recent list and LoadLastSolution do.</summary>
+    Private Shared Sub Open(ByVal solutionPath As String)
+        Program.Ide()
+        OnUi(Sub() Manager.OpenSolution(solutionPath))
+        Assert.True(Manager.Solution.IsOpen)
+    End Sub
+
+    ''' <summary>Saves first so Close Solution has nothing to prompt for, and keeps the recent list as it was.</summary>
+    Private Shared Sub Close(ByVal solutionPath As String)
+        OnUi(Sub()
+                 Manager.SaveSolutionToXmlFile()
+                 Assert.True(Manager.CloseSolution())
+             End Sub)
+        Environment.RecentProjectsList.Remove(solutionPath)
+    End Sub
+
+    <Fact>
+    Public Sub NewSolutionWritesTheTemplateAndSaveProjectMovesItToTheChosenFolder()
+        Dim location As String = NewFolder(), chosen As String = NewFolder()
+        Program.Ide()
+        OnUi(Sub()
+                 Using form As New NewProject
+                     form.Show()
+                     Dim types As TreeView = Part(Of TreeView)(form, "tvwProjectType")
+                     types.SelectedNode = types.Nodes(0)
+                     Assert.NotEmpty(Part(Of ListView)(form, "lvwTemplates").Items)
+                     Part(Of TextBox)(form, "txtName").Text = "App"
+                     Part(Of ComboBox)(form, "cboLocation").Text = location
+                     Part(Of Button)(form, "btnOk").PerformClick()
+                 End Using
+             End Sub)
+        Assert.True(Manager.Solution.IsOpen)
+        Assert.False(Manager.Solution.Created)
+        For Each name As String In {"App.pssln", "App.psproj"}
+            Assert.True(IO.File.Exists(Path.Combine(location, "App", name)), name)
+        Next
+        Assert.Equal("App", OnUi(Function() Tree().Nodes(0).Nodes(0).Text))
+
+        OnUi(Sub()
+                 Using form As New SaveProject
+                     form.Show()
+                     Part(Of ComboBox)(form, "cboLocation").Text = chosen
+                     Part(Of Button)(form, "btnSave").PerformClick()
+                 End Using
+             End Sub)
+        Dim saved As String = Path.Combine(chosen, "App", "App.pssln")
+        Assert.True(Manager.Solution.Created)
+        Assert.Equal(saved, Manager.Solution.Properties.SolutionPath)
+        Assert.True(IO.File.Exists(Path.Combine(chosen, "App", "App.psproj")))
+        Assert.False(Directory.Exists(Path.Combine(location, "App")))
+        Close(saved)
+        Environment.RecentProjectsLocationList.Remove(chosen)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningASolutionShowsItsProjectAndCloseSolutionClearsIt()
+        Dim solutionPath As String = WriteSolution()
+        Open(solutionPath)
+        Assert.Equal("Release", Manager.Solution.Properties.ActiveConfig)
+        Assert.Equal("App", OnUi(Function() Tree().Nodes(0).Nodes(0).Text))
+        Assert.Single(Manager.Files.Cast(Of Collections.File))
+        Close(solutionPath)
+        Assert.False(Manager.Solution.IsOpen)
+        Assert.Empty(Manager.Files.Cast(Of Collections.File))
+        Assert.Equal(0, OnUi(Function() Tree().Nodes.Count))
+    End Sub
+
+    <Fact>
+    Public Sub SolutionAndProjectFilesRoundTripThroughSaveAndLoad()
+        Dim solutionPath As String = WriteSolution()
+        Program.Ide()
+        Dim first As New Solution, firstFiles As New FileCollection
+        Assert.True(OnUi(Function() Manager.LoadSolutionFromXmlFile(solutionPath, first, firstFiles)))
+        Assert.True(OnUi(Function() Manager.SaveSolutionToXmlFile(first, firstFiles)))
+
+        Dim second As New Solution, secondFiles As New FileCollection
+        Assert.True(OnUi(Function() Manager.LoadSolutionFromXmlFile(solutionPath, second, secondFiles)))
+        Assert.Equal(first.Guid, second.Guid)
+        Assert.Equal("Release", second.Properties.ActiveConfig)
+        Dim project As Project = Assert.Single(second.Projects)
+        Assert.Same(project, second.Properties.StartupProjectRef)
+        Assert.Equal("App", project.Properties.Name)
+        Assert.False(project.Configurations.Item("Release").Build)
+        Assert.True(project.Configurations.Item("Debug").Build)
+        Dim codeFile As Collections.File = Assert.Single(secondFiles.Cast(Of Collections.File))
+        Assert.Equal(Path.Combine(Path.GetDirectoryName(solutionPath), "Main.bb"), codeFile.FilePath)
+        Assert.Same(codeFile, project.Properties.StartupObject)
+    End Sub
+
+    <Fact>
+    Public Sub SolutionExplorerFolderShowAllFilesExcludeIncludeUnloadReloadAndProperties()
+        Dim solutionPath As String = WriteSolution()
+        Open(solutionPath)
+        Dim explorer = DockableWindows.SolutionExplorer
+        Dim grid As PropertyGrid = DockableWindows.Properties.PropertyGrid
+        Dim project As Project = Manager.Solution.Projects(0)
+        Try
+            OnUi(Sub()
+                     Dim view As TreeView = Tree()
+                     Dim projectNode = CType(view.Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+                     explorer.SetPropertyGridFromNode(CType(view.Nodes(0), SolutionExplorerTreeNode), False)
+                     Assert.Same(Manager.Solution.Properties, grid.SelectedObject)
+
+                     view.SelectedNode = projectNode
+                     Click(explorer, "mbiProjectUnloadProject_Activate")
+                     Assert.False(project.Loaded)
+                     projectNode = CType(view.SelectedNode, SolutionExplorerTreeNode)
+                     explorer.SetPropertyGridFromNode(projectNode, False)
+                     Assert.IsType(Of ProjectNotLoaded)(grid.SelectedObject)
+                     Click(explorer, "mnuUnloadedReloadProject_Activate")
+                     Assert.True(project.Loaded)
+                     projectNode = CType(view.SelectedNode, SolutionExplorerTreeNode)
+                     explorer.SetPropertyGridFromNode(projectNode, False)
+                     Assert.Same(project.Properties, grid.SelectedObject)
+
+                     explorer.CreateFolderNode(projectNode)
+                     view.SelectedNode.EndEdit(True)
+                     Assert.True(Directory.Exists(Path.Combine(project.Properties.Folder, "NewFolder1")))
+                     Assert.Single(project.Folders)
+
+                     view.SelectedNode = projectNode
+                     Click(explorer, "btiShowAllFiles_Activate")
+                     Assert.True(project.ShowAllFiles)
+                     Dim fileNode = projectNode.Nodes.Cast(Of SolutionExplorerTreeNode).First(Function(n) n.Text = "Main.bb")
+                     Dim codeFile As Collections.File = CType(fileNode.Properties, Collections.File)
+                     Assert.True(explorer.ExcludeFileNode(fileNode, False))
+                     Assert.Equal(Collections.File.StatusType.Available, codeFile.Status)
+                     explorer.IncludeNode(fileNode)
+                     Assert.Equal(Collections.File.StatusType.Standard, codeFile.Status)
+                 End Sub)
+        Finally
+            Close(solutionPath)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationManagerListsTheProjectsAndSetsTheActiveConfiguration()
+        Dim solutionPath As String = WriteSolution()
+        Open(solutionPath)
+        Dim project As Project = Manager.Solution.Projects(0)
+        Try
+            OnUi(Sub()
+                     Using form As New ConfigurationManager
+                         Dim rows As DataGridView = Part(Of DataGridView)(form, "dgvConfiguration")
+                         Assert.Equal(1, rows.Rows.Count)
+                         Assert.Equal(False, rows.Rows(0).Cells(3).Value)
+                         Part(Of ComboBox)(form, "cboConfiguration").SelectedItem = "Debug"
+                         Assert.Equal("Debug", Manager.Solution.Properties.ActiveConfig)
+                         rows.Rows(0).Cells(3).Value = False
+                         Assert.False(project.Configurations.Item("Debug").Build)
+                         Assert.False(Manager.Solution.Saved)
+                     End Using
+                 End Sub)
+        Finally
+            Close(solutionPath)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExpressHidesTheProfessionalSolutionItems()
+        Dim ide = Program.Ide()
+        OnUi(Sub()
+                 Click(ide, "mbrFile_BeforePopup")
+                 Assert.False(Part(Of TD.SandBar.MenuButtonItem)(ide, "mbiImportExistingProject").Visible)
+                 Assert.False(Part(Of TD.SandBar.MenuButtonItem)(ide, "mbiNewSolution").Visible)
+                 Assert.False(Part(Of TD.SandBar.MenuButtonItem)(ide, "mbiOpenSolution").Visible)
+                 Assert.False(Part(Of TD.SandBar.MenuButtonItem)(ide, "mbiBuildSolution").Visible)
+                 Assert.False(Part(Of TD.SandBar.MenuBarItem)(ide, "mbrProject").Visible)
+                 Dim standard As Object = ToolBars.ToolBar("Standard")
+                 Assert.False(Part(Of TD.SandBar.ComboBoxItem)(standard, "cboConfiguration").ComboBox.Visible)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImportExistingProjectWizardMovesThroughItsPages()
+        Program.Ide()
+        OnUi(Sub()
+                 Using form As New Gui.Wizards.ImportExistingProject
+                     form.Show()
+                     Dim wizard As Control = Part(Of Control)(form, "wzdImportExistingProject")
+                     Dim nextButton As Button = wizard.Controls.OfType(Of Button)().First(Function(b) b.Text = "&Next >")
+                     For Each page As String In {"wpgSelectLocation", "wpgAboutNewProject", "wpgFileTypes", "wpgReady", "wpgInProgress", "wfpFinish"}
+                         nextButton.PerformClick()
+                         Assert.True(Part(Of Control)(form, page).Visible, page)
+                     Next
+                 End Using
+             End Sub)
+    End Sub
+
+End Class
