@@ -169,7 +169,7 @@ Public Class StartAndSettingsTests
                      Tasks.RefreshCommentTokens()
                  End Sub)
             For i = 1 To 100
-                If OnUi(Function() grid.Rows.Count) > 0 Then Exit For
+                If OnUi(Function() grid.Rows.Count > 0 AndAlso CStr(grid.Rows(0).Cells("Description").Value).Trim() = "TODO fix this") Then Exit For
                 Threading.Thread.Sleep(50)
             Next
             OnUi(Sub()
@@ -183,9 +183,9 @@ Public Class StartAndSettingsTests
                      taskList.LoadTasks(TaskListTypes.UserTasks)
                      For Each task In {"b task", "a task", "c task"}
                          grid.CreateTask()
-                         grid.Rows(0).Cells("Description").Value = task
+                         grid.EditingControl.Text = task
+                         grid.EndEdit()
                      Next
-                     grid.EndEdit()
                      grid.Rows(0).Cells("Completed").Value = True
                      grid.Sort(grid.Columns("Description"), System.ComponentModel.ListSortDirection.Ascending)
                      grid.ClearSelection()

@@ -2,10 +2,11 @@ Imports ProjectStudio.Gui.Controls
 Imports ProjectStudio.Interfaces
 
 ''' <summary>
-''' The general plug-in's option pages. They are made on first use and kept, because the Options
-''' form detaches them when it closes, and each call is passed on to every page.
+''' The plug-in's option pages, which its entry class's file lists in NewPages. They are made on
+''' first use and kept, because the Options form detaches them when it closes, and each call is
+''' passed on to every page.
 ''' </summary>
-Public Class PlugInOptions
+Partial Public Class PlugInOptions
     Implements IOptions
 
     Private _pages As List(Of UserOptions)
@@ -13,11 +14,7 @@ Public Class PlugInOptions
     Private ReadOnly Property Pages() As List(Of UserOptions)
         Get
             If _pages Is Nothing Then
-                _pages = New List(Of UserOptions)(New UserOptions() { _
-                    New Gui.Options.Environment, New Gui.Options.Documents, New Gui.Options.ProjectSolutions, _
-                    New Gui.Options.Editor, New Gui.Options.Tabs, New Gui.Options.FontsAndColors, _
-                    New Gui.Options.FileExtension, New Gui.Options.ImportAndExport, New Gui.Options.Languages, _
-                    New Gui.Options.TaskList, New Gui.Options.Startup, New Gui.Options.WebBrowser})
+                _pages = New List(Of UserOptions)(NewPages())
             End If
             Return _pages
         End Get
@@ -75,7 +72,7 @@ Public Class PlugInOptions
 
     Public ReadOnly Property Items() As String Implements IOptions.Items
         Get
-            Return GeneralPlugIn.ReadXml("/PlugIn/Options")
+            Return PlugInBase.ReadXml("/PlugIn/Options")
         End Get
     End Property
 

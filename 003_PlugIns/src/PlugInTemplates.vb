@@ -1,8 +1,8 @@
 Imports ProjectStudio.Interfaces
 
 ''' <summary>
-''' The general plug-in's item templates, one starter file per language, read from the embedded
-''' PlugIn.xml. It offers no project types, so its NewProjects list is empty.
+''' The plug-in's project types and item templates, read from its embedded PlugIn.xml. The general
+''' plug-in offers no project types, so its NewProjects list is empty.
 ''' </summary>
 Public Class PlugInTemplates
     Implements ITemplates, INewItems, INewProjects
@@ -21,18 +21,18 @@ Public Class PlugInTemplates
 
     Public ReadOnly Property ItemList() As String Implements INewItems.Items
         Get
-            Return GeneralPlugIn.ReadXml("/PlugIn/NewItems")
+            Return PlugInBase.ReadXml("/PlugIn/NewItems")
         End Get
     End Property
 
     Public ReadOnly Property ProjectList() As String Implements INewProjects.Items
         Get
-            Return GeneralPlugIn.ReadXml("/PlugIn/NewProjects")
+            Return PlugInBase.ReadXml("/PlugIn/NewProjects")
         End Get
     End Property
 
     Public Function Component(ByVal componentName As String) As String Implements INewProjects.Component
-        Return GeneralPlugIn.ReadXml(String.Format("/PlugIn/ComponentNewProjects[@Name='{0}']", componentName))
+        Return PlugInBase.ReadXml(String.Format("/PlugIn/ComponentNewProjects[@Name='{0}']", componentName))
     End Function
 
     ''' <summary>
@@ -40,7 +40,7 @@ Public Class PlugInTemplates
     ''' children NewItem and NewProject read, or Nothing.
     ''' </summary>
     Public Function Template(ByVal templateName As String) As String Implements INewItems.Template, INewProjects.Template
-        Return GeneralPlugIn.ReadXml(String.Format("/PlugIn/Template[@Name='{0}']", templateName))
+        Return PlugInBase.ReadXml(String.Format("/PlugIn/Template[@Name='{0}']", templateName))
     End Function
 
     ''' <summary>

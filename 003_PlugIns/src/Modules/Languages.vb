@@ -6,7 +6,7 @@ Namespace Modules
 ''' Registers the built-in languages in the shared Internal.Languages collection, which Collection,
 ''' Exists and Dispose all read.
 ''' </summary>
-Public Class Languages
+Partial Public Class Languages
     Implements ILanguages
 
     Public Sub New()
@@ -25,32 +25,6 @@ Public Class Languages
         Me.CreateCPPLanguage()
         Me.CreateCLanguage()
     End Sub
-
-    ''' <summary>
-    ''' Disposes every entry in the shared collection, whatever added it, not only the ones created
-    ''' here.
-    ''' </summary>
-    Public Sub Dispose() Implements ILanguages.Dispose
-        For Each l As Language In Internal.Languages
-            l.Dispose()
-        Next
-    End Sub
-
-    Public ReadOnly Property Collection() As LanguageCollection Implements ILanguages.Collection
-        Get
-            Return Internal.Languages
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Checks the shared collection, so a language registered by other code also counts as
-    ''' existing.
-    ''' </summary>
-    Public ReadOnly Property Exists(ByVal languageKey As String) As Boolean Implements ILanguages.Exists
-        Get
-            Return Internal.Languages.Contains(languageKey)
-        End Get
-    End Property
 
     ''' <summary>
     ''' Every Create method has the same shape: a name, then syntax, filter and drop-down objects

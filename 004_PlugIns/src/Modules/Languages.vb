@@ -6,11 +6,8 @@ Namespace Modules
 ''' Registers the Blitz3d/Basic language, with all its parts, in the shared Internal.Languages
 ''' collection, which the plug-in's own files read by key.
 ''' </summary>
-Public Class Languages
+Partial Public Class Languages
     Implements ILanguages
-
-    Public Sub New()
-    End Sub
 
     Public Sub Initialise() Implements ILanguages.Initialise
         If Internal.Languages.Contains(Internal.Blitz3dBasicLanguageKey) Then Return
@@ -27,24 +24,6 @@ Public Class Languages
         l.ObjectBrowser = New PlugIns.Languages.BlitzBasic.ObjectBrowser
         Internal.Languages.Add(l)
     End Sub
-
-    Public Sub Dispose() Implements ILanguages.Dispose
-        For Each l As Language In Internal.Languages
-            l.Dispose()
-        Next
-    End Sub
-
-    Public ReadOnly Property Collection() As LanguageCollection Implements ILanguages.Collection
-        Get
-            Return Internal.Languages
-        End Get
-    End Property
-
-    Public ReadOnly Property Exists(ByVal languageKey As String) As Boolean Implements ILanguages.Exists
-        Get
-            Return Internal.Languages.Contains(languageKey)
-        End Get
-    End Property
 
 End Class
 End Namespace

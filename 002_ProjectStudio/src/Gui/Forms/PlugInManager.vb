@@ -222,7 +222,7 @@ Public Class PlugInManager
         ''''''''''''''''''''''''''''''''''''''''
         'Close the form
         ''''''''''''''''''''''''''''''''''''''''
-        Me.Dispose()
+        Me.Close()
 
     End Sub
 

@@ -209,7 +209,7 @@ Namespace Gui.Controls.TaskList
 			_insertedRow = New DataGridViewRow()
 			' The new row always goes to the top, whatever the current sort.
 			Me.Rows.Insert(0, _insertedRow)
-			_insertedRow.Cells("Description").Selected = True
+			Me.CurrentCell = _insertedRow.Cells("Description")
 			Me.BeginEdit(True)
 		End Sub
 
