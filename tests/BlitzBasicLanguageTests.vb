@@ -205,6 +205,32 @@ Public Class BlitzBasicLanguageTests
     End Sub
 
     <Fact>
+    Public Sub InsertSnippetListsTheSnippetsAndEnterInsertsTheChosenOne()
+        Dim snippet As String = IO.Path.Combine(FilesAndFolders.UserCodeSnippetsFolder, "BlitzBasic", "BlitzBasicInsertTests.snippet")
+        IO.File.WriteAllText(snippet, "<CodeSnippets><CodeSnippet><Header><Title>Zz loop</Title><Description>A loop</Description></Header><Snippet><Code>Repeat" & vbLf & "$end$" & vbLf & "Until KeyHit(1)</Code></Snippet></CodeSnippet></CodeSnippets>")
+        Try
+            Dim editor = OpenProgram("Global g" & vbLf)
+            OnUi(Sub()
+                     Dim se = editor.SyntaxEditor
+                     se.Caret.Offset = se.Document.Text.Length
+                     Buttons.DisplayCodeSnippets()
+                     Dim popup = DirectCast(GetType(IntelliPromptCodeSnippets).GetField("_popup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(se.IntelliPrompt.CodeSnippets), Control)
+                     Dim list = popup.Controls.OfType(Of ListBox).Single()
+                     Assert.True(popup.Visible AndAlso list.ClientSize.Height >= list.ItemHeight)
+                     ' Down moves to this test's snippet, in the "My Code Snippets" folder after the program's own.
+                     For Each item As Object In list.Items.Cast(Of Object).TakeWhile(Function(i) Not i.ToString().EndsWith("My Code Snippets\Zz loop"))
+                         Press(se, Keys.Down)
+                     Next
+                     Press(se, Keys.Enter)
+                     Assert.False(popup.Visible)
+                     Assert.Matches("^Global g\s+Repeat\s+Until KeyHit\(1\)$", se.Document.Text)
+                 End Sub)
+        Finally
+            IO.File.Delete(snippet)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub KeywordsComeFromTheCompilersDumpAndFillTheReservedWords()
         Dim keywords As KeywordTokenCollection = Language().SyntaxLanguage.LanguageKeywords
         Dim graphics = keywords("Graphics")

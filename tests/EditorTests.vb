@@ -112,14 +112,15 @@ Public Class EditorTests
                  Click(ide, "mbiDelete_Activate")
              End Sub)
         Assert.Equal("one two ", editor.SyntaxEditor.Document.Text)
-        Dim standard = ToolBars.Items.OfType(Of ProjectStudio.Gui.ToolBar.Standard)().Single()
+        ' The Standard toolbar's buttons are clicked as a user clicks them.
+        Dim buttons = ToolBars.Items.OfType(Of ProjectStudio.Gui.ToolBar.Standard)().Single().ToolBar.Controls.OfType(Of ToolStrip)().Single().Items
         OnUi(Sub()
                  SelectText(editor, "one")
-                 Click(standard, "btiCopy_Activate")
+                 buttons.Cast(Of ToolStripItem).Single(Function(b) b.ToolTipText = "Copy").PerformClick()
                  SelectText(editor, "two")
-                 Click(standard, "btiCut_Activate")
+                 buttons.Cast(Of ToolStripItem).Single(Function(b) b.ToolTipText = "Cut").PerformClick()
                  editor.SyntaxEditor.Caret.Offset = 0
-                 Click(standard, "btiPaste_Activate")
+                 buttons.Cast(Of ToolStripItem).Single(Function(b) b.ToolTipText = "Paste").PerformClick()
              End Sub)
         Assert.Equal("twoone  ", editor.SyntaxEditor.Document.Text)
     End Sub

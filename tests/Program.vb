@@ -4,7 +4,7 @@ Imports ProjectStudio.Gui.Forms
 <Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Starts the program once per test run as My.MyApplication does (the splash screen's set-up,
+''' Starts the program as My.MyApplication does (the splash screen's set-up,
 ''' then the main window) on a window thread of its own, and runs the tests' steps on that thread
 ''' as a user's clicks would run.
 ''' </summary>
@@ -13,8 +13,17 @@ Public Module Program
     Private _ide As Ide
     Private ReadOnly _shown As New ManualResetEvent(False)
 
+    ''' <summary>
+    ''' The shown main window, started anew when a test has closed the last one.
+    ''' </summary>
     Public Function Ide() As Ide
-        If _ide Is Nothing Then
+        If _ide Is Nothing OrElse _ide.IsDisposed Then
+            If _ide Is Nothing Then
+                ' The window is disposed on its own thread when the run ends; left to the
+                ' finalizer thread, its controls' clean-up stalls the unload.
+                AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() If Not _ide.IsDisposed Then _ide.Invoke(CType(Sub() _ide.Dispose(), MethodInvoker))
+            End If
+            _shown.Reset()
             Dim windowThread As New Thread(
                 Sub()
                     Using splash As New SplashScreen
@@ -28,9 +37,6 @@ Public Module Program
             windowThread.IsBackground = True
             windowThread.Start()
             _shown.WaitOne()
-            ' The window is disposed on its own thread when the run ends; left to the finalizer
-            ' thread, its controls' clean-up stalls the unload.
-            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() _ide.Invoke(CType(Sub() _ide.Dispose(), MethodInvoker))
         End If
         Return _ide
     End Function

@@ -49,6 +49,14 @@ Public Class SolutionTests
         Return Part(Of TreeView)(DockableWindows.SolutionExplorer, "tvwSolutionExplorer")
     End Function
 
+    Private Shared Sub Raise(ByVal owner As Object, ByVal handler As String, ByVal e As EventArgs)
+        owner.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, New Object() {Tree(), e})
+    End Sub
+
+    Private Shared Function Child(ByVal node As TreeNode, ByVal text As String) As SolutionExplorerTreeNode
+        Return node.Nodes.Cast(Of SolutionExplorerTreeNode).FirstOrDefault(Function(n) n.Text = text)
+    End Function
+
     ''' <summary>Opens as the command line, the recent list and LoadLastSolution do.</summary>
     Private Shared Sub Open(ByVal solutionPath As String)
         Program.Ide()
@@ -178,6 +186,175 @@ Public Class SolutionTests
                      Assert.Equal(Collections.File.StatusType.Available, codeFile.Status)
                      explorer.IncludeNode(fileNode)
                      Assert.Equal(Collections.File.StatusType.Standard, codeFile.Status)
+                 End Sub)
+        Finally
+            Close(solutionPath)
+        End Try
+    End Sub
+
+    ''' <summary>Add Existing Item as Buttons.AddExistingItem does once its file dialog returns.</summary>
+    <Fact>
+    Public Sub SolutionExplorerAddExistingItemCopiesTheFileIntoTheSelectedFolder()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        Dim outside As String = Path.Combine(NewFolder(), "Extra.bb")
+        IO.File.WriteAllText(outside, "Print 2")
+        Open(solutionPath)
+        Dim explorer = DockableWindows.SolutionExplorer
+        Try
+            OnUi(Sub()
+                     explorer.CreateFolderNode(CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode))
+                     Tree().SelectedNode.EndEdit(True)
+                     Assert.True(explorer.AddExistingItemAsFileNode(outside))
+                     Dim added = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
+                     Assert.Equal("NewFolder1", added.Parent.Text)
+                     Assert.Equal(Path.Combine(folder, "NewFolder1", "Extra.bb"), CType(added.Properties, Collections.File).FilePath)
+                     Assert.True(IO.File.Exists(Path.Combine(folder, "NewFolder1", "Extra.bb")))
+                     Assert.Equal(2, Manager.Files.Count)
+                 End Sub)
+        Finally
+            Close(solutionPath)
+        End Try
+    End Sub
+
+    ''' <summary>Rename through the tree's label edit: the file, then the folder it was cut and pasted into.</summary>
+    <Fact>
+    Public Sub SolutionExplorerRenameMovesTheFileAndTheFolderOnDisk()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        Open(solutionPath)
+        Dim explorer = DockableWindows.SolutionExplorer
+        Try
+            OnUi(Sub()
+                     Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+                     Dim fileNode = Child(projectNode, "Main.bb")
+                     Dim codeFile = CType(fileNode.Properties, Collections.File)
+                     Tree().SelectedNode = fileNode
+                     Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(fileNode, "Start.bb"))
+                     Assert.Equal(Path.Combine(folder, "Start.bb"), codeFile.FilePath)
+                     Assert.True(IO.File.Exists(codeFile.FilePath))
+
+                     explorer.CreateFolderNode(projectNode)
+                     Dim folderNode = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
+                     folderNode.EndEdit(True)
+                     Tree().SelectedNode = fileNode
+                     Click(explorer, "mnuPopupCut_Activate")
+                     Tree().SelectedNode = folderNode
+                     Click(explorer, "mnuPopupPaste_Activate")
+                     Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(folderNode, "Code"))
+                     Assert.Equal("Code", CType(folderNode.Properties, Folder).FolderName)
+                     Assert.Equal(Path.Combine(folder, "Code", "Start.bb"), codeFile.FilePath)
+                     Assert.True(IO.File.Exists(codeFile.FilePath))
+                 End Sub)
+        Finally
+            Close(solutionPath)
+        End Try
+    End Sub
+
+    ''' <summary>Delete past its confirming message box (left to a screen check): the file and the folder go from disk and tree.</summary>
+    <Fact>
+    Public Sub SolutionExplorerDeleteRemovesTheFileAndTheFolderAndResetsTheStartupObject()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        Open(solutionPath)
+        Dim explorer = DockableWindows.SolutionExplorer
+        Dim project As Project = Manager.Solution.Projects(0)
+        Try
+            OnUi(Sub()
+                     Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+                     Assert.True(explorer.ExcludeFileNode(Child(projectNode, "Main.bb"), True))
+                     Assert.False(IO.File.Exists(Path.Combine(folder, "Main.bb")))
+                     Assert.Null(Child(projectNode, "Main.bb"))
+                     Assert.Empty(Manager.Files.Cast(Of Collections.File))
+                     Assert.Null(project.Properties.StartupObject)
+
+                     explorer.CreateFolderNode(projectNode)
+                     Dim folderNode = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
+                     folderNode.EndEdit(True)
+                     explorer.ExcludeFolderNode(folderNode, True)
+                     Assert.False(Directory.Exists(Path.Combine(folder, "NewFolder1")))
+                     Assert.Null(Child(projectNode, "NewFolder1"))
+                     Assert.Empty(project.Folders)
+                 End Sub)
+        Finally
+            Close(solutionPath)
+        End Try
+    End Sub
+
+    ''' <summary>Copy and paste a file, cut and paste a folder, drag a file onto a folder.</summary>
+    <Fact>
+    Public Sub SolutionExplorerCopyCutPasteAndDragDropMoveFilesAndFoldersBetweenFolders()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        Open(solutionPath)
+        Dim explorer = DockableWindows.SolutionExplorer
+        Try
+            OnUi(Sub()
+                     Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+                     Dim fileNode = Child(projectNode, "Main.bb")
+                     explorer.CreateFolderNode(projectNode)
+                     Dim first = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
+                     first.EndEdit(True)
+                     explorer.CreateFolderNode(projectNode)
+                     Dim second = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
+                     second.EndEdit(True)
+
+                     Tree().SelectedNode = fileNode
+                     Click(explorer, "mnuPopupCopy_Activate")
+                     Tree().SelectedNode = first
+                     Click(explorer, "mnuPopupPaste_Activate")
+                     Assert.Equal(CutCopyPasteTreeNode.EditStatusTypes.Empty, CutCopyPasteTreeNode.EditStatus)
+                     Assert.NotNull(Child(first, "Main.bb"))
+                     Assert.True(IO.File.Exists(Path.Combine(folder, "NewFolder1", "Main.bb")))
+                     Assert.Equal(2, Manager.Files.Count)
+
+                     Tree().SelectedNode = first
+                     Click(explorer, "mnuPopupCut_Activate")
+                     Tree().SelectedNode = second
+                     Click(explorer, "mnuPopupPaste_Activate")
+                     Assert.NotNull(Child(Child(second, "NewFolder1"), "Main.bb"))
+                     Assert.Null(Child(projectNode, "NewFolder1"))
+                     Assert.True(IO.File.Exists(Path.Combine(folder, "NewFolder2", "NewFolder1", "Main.bb")))
+
+                     explorer.GetType().GetField("_allowDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(explorer, True)
+                     Tree().SelectedNode = second
+                     Raise(explorer, "tvwSolutionExplorer_DragDrop", New DragEventArgs(New DataObject(fileNode), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
+                     Assert.NotNull(Child(second, "Main.bb"))
+                     Assert.Null(Child(projectNode, "Main.bb"))
+                     Assert.True(IO.File.Exists(Path.Combine(folder, "NewFolder2", "Main.bb")))
+                     Assert.False(IO.File.Exists(Path.Combine(folder, "Main.bb")))
+                 End Sub)
+        Finally
+            Close(solutionPath)
+        End Try
+    End Sub
+
+    ''' <summary>Set As Startup Project and Set As Startup Object, which the file menu offers only for a project member.</summary>
+    <Fact>
+    Public Sub SolutionExplorerSetsTheStartupProjectAndTheStartupObject()
+        Dim solutionPath As String = WriteSolution()
+        IO.File.WriteAllText(Path.Combine(Path.GetDirectoryName(solutionPath), "Other.bb"), "Print 2")
+        Open(solutionPath)
+        Dim explorer = DockableWindows.SolutionExplorer
+        Dim project As Project = Manager.Solution.Projects(0)
+        Try
+            OnUi(Sub()
+                     Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+                     Manager.Solution.Properties.StartupProjectRef = Nothing
+                     Tree().SelectedNode = projectNode
+                     Click(explorer, "mbiProjectSetAsStartupProject_Activate")
+                     Assert.Same(project, Manager.Solution.Properties.StartupProjectRef)
+                     Assert.True(projectNode.NodeFont.Bold)
+
+                     Click(explorer, "btiShowAllFiles_Activate")
+                     Dim otherNode = Child(projectNode, "Other.bb")
+                     Dim menuItem = Part(Of TD.SandBar.MenuButtonItem)(explorer, "mbiFileSetAsStartupObject")
+                     Tree().SelectedNode = otherNode
+                     Raise(explorer, "mbrPopupFile_BeforePopup", New TD.SandBar.MenuPopupEventArgs)
+                     Assert.False(menuItem.Visible)
+                     explorer.IncludeNode(otherNode)
+                     Raise(explorer, "mbrPopupFile_BeforePopup", New TD.SandBar.MenuPopupEventArgs)
+                     Assert.True(menuItem.Visible)
+                     Click(explorer, "mbiFileSetAsStartupObject_Activate")
+                     Assert.Same(otherNode.Properties, project.Properties.StartupObject)
+                     Assert.True(otherNode.NodeFont.Bold)
+                     Assert.False(Child(projectNode, "Main.bb").NodeFont.Bold)
                  End Sub)
         Finally
             Close(solutionPath)

@@ -158,7 +158,7 @@ Namespace Collections
 
                 ' For example, FullPath "S\P\A\B" gives "A\B". A node with two segments or fewer
                 ' gives an empty string.
-                Dim segments() As String = _node.FullPath.Split(Path.DirectorySeparatorChar)
+                Dim segments() As String = _node.FullPath.Split("\"c)
                 If segments.Length - 1 > 1 Then
                     For index As Integer = 2 To segments.Length - 1
                         If str.Length > 0 Then str.Append(Path.DirectorySeparatorChar)

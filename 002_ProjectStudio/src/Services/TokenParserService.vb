@@ -23,6 +23,7 @@ Namespace Services
             ' The interval is in milliseconds, and the timer stays stopped until the first text
             ' change.
             Me._tmrKeyPress.Interval = refreshInterval
+            Me._tmrKeyPress.SynchronizingObject = syntaxEditor
             Me._tmrKeyPress.Stop()
 
             Me._bkwTokenParser.WorkerSupportsCancellation = True
@@ -41,8 +42,9 @@ Namespace Services
         End Sub
 
         ''' <summary>
-        ''' This runs on a thread-pool thread. RunWorkerAsync throws while the worker is busy, so a
-        ''' running parse is cancelled and the timer restarted to retry after another interval.
+        ''' This runs on the editor's window thread, so the parse completes there. RunWorkerAsync throws
+        ''' while the worker is busy, so a running parse is cancelled and the timer restarted to retry
+        ''' after another interval.
         ''' </summary>
         Private Sub _tmrKeyPress_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _tmrKeyPress.Elapsed
             Me._tmrKeyPress.Stop()

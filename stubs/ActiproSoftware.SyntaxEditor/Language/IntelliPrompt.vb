@@ -737,10 +737,10 @@ Namespace ActiproSoftware.SyntaxEditor
       FitHeight()
     End Sub
 
-    ''' <summary>Up to ten rows, with the heading and the description.</summary>
+    ''' <summary>Up to ten rows, with the heading and the description (shown when they have text: Visible reads False while the popup is hidden).</summary>
     Private Sub FitHeight()
       Dim rows As Integer = Math.Max(1, Math.Min(_list.Items.Count, 10))
-      Height = rows * _list.ItemHeight + If(_heading.Visible, _heading.Height, 0) + If(_description.Visible, _description.Height, 0) + 4
+      Height = rows * _list.ItemHeight + If(_heading.Text.Length > 0, _heading.Height, 0) + If(_description.Text.Length > 0, _description.Height, 0) + 4
     End Sub
 
     Friend Sub SelectFirst(ByVal match As Func(Of IPopupItem, Boolean))

@@ -346,7 +346,7 @@ Partial Public Class SolutionExplorer
 				
 				draggedNode.EnsureVisible()
 				
-				tvwSolutionExplorer.SelectedNode = draggedNode
+				If draggedNode.TreeView IsNot Nothing Then tvwSolutionExplorer.SelectedNode = draggedNode
 				
 				' This runs after every internal move or copy so that dependent state and open tab
 				' captions follow the changed tree.
@@ -403,8 +403,9 @@ Partial Public Class SolutionExplorer
 		_allowDragDrop = True
 		Me.DoDragDrop(e.Item, DragDropEffects.Move)
 		' DoDragDrop blocks until the drop ends or is cancelled. Meanwhile DragOver moves the
-		' selection onto each hover target, so the dragged item is selected again here.
-		tvwSolutionExplorer.SelectedNode = CType(e.Item, TreeNode)
+		' selection onto each hover target, so the dragged item is selected again here, unless a
+		' move took it out of the tree.
+		If CType(e.Item, TreeNode).TreeView IsNot Nothing Then tvwSolutionExplorer.SelectedNode = CType(e.Item, TreeNode)
 	End Sub
 	
 	#End Region

@@ -123,11 +123,11 @@ Partial Public Class SolutionExplorer
         If Project IsNot Nothing Then
             Dim projectFolder As String = Project.Properties.Folder
             Dim subPath As String
-            ' FullPath is split on the directory separator, which matches the tree's path
-            ' separator only while that stays the default backslash. Segment 0 is the solution
+            ' FullPath is split on the tree's path separator, the default backslash.
+            ' Segment 0 is the solution
             ' node and segment 1 the project node, so the walk starts at 2. This relies on the
             ' solution node being the root.
-            Dim pathSegments As String() = Split(node.FullPath, Path.DirectorySeparatorChar)
+            Dim pathSegments As String() = Split(node.FullPath, "\")
             Dim segment As Integer
 
             subPath = ""

@@ -138,7 +138,7 @@ Partial Public Class SolutionExplorer
         ' Only relative paths with a separator after the first character get folder nodes.
         ' Example: "Forms\Main.vb" goes under a "Forms" folder node. "Main.vb" and rooted paths go
         ' straight under the project.
-        If filePath.IndexOf("\") > 0 And Path.IsPathRooted(filePath) = False Then
+        If filePath.IndexOf(Path.DirectorySeparatorChar) > 0 And Path.IsPathRooted(filePath) = False Then
             parent = AddFolderNode(parent, Path.GetDirectoryName(filePath), file.Status)
         End If
 
@@ -260,7 +260,7 @@ Partial Public Class SolutionExplorer
         Dim filePath As String = file.RelativePath
         ' Every folder on the file's path is promoted to Standard, because the file now exists as
         ' a project member.
-        If filePath.IndexOf("\") > 0 And Path.IsPathRooted(filePath) = False Then
+        If filePath.IndexOf(Path.DirectorySeparatorChar) > 0 And Path.IsPathRooted(filePath) = False Then
             parent = UpdateFolderNode(parent, Path.GetDirectoryName(filePath), SolutionExplorerStatusTypes.Standard)
         End If
 
