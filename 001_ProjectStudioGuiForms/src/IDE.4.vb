@@ -467,6 +467,10 @@ Partial Public Class Ide
         Buttons.ActivateTaskListWindow()
     End Sub
 
+    Private Sub mbiViewDocumentTokens_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbiViewDocumentTokens.Activate
+        Buttons.ActivateDocumentTokensWindow()
+    End Sub
+
     Private Sub mbiViewStartPage_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbiViewStartPage.Activate
         Buttons.ActivateStartPage()
     End Sub

@@ -16,6 +16,7 @@ Partial Public Class Ide
         Me.DockContainer1 = New TD.SandDock.DockContainer
         Me.dwSolutionExplorer = New TD.SandDock.DockableWindow
         Me.dwLocals = New TD.SandDock.DockableWindow
+        Me.dwDocumentTokens = New TD.SandDock.DockableWindow
         Me.dwProperties = New TD.SandDock.DockableWindow
         Me.dwFindAndReplace = New TD.SandDock.DockableWindow
         Me.dwOutput = New TD.SandDock.DockableWindow
@@ -97,6 +98,7 @@ Partial Public Class Ide
         Me.mbiOtherWindows = New TD.SandBar.MenuButtonItem
         Me.mbiViewOutput = New TD.SandBar.MenuButtonItem
         Me.mbiViewTaskList = New TD.SandBar.MenuButtonItem
+        Me.mbiViewDocumentTokens = New TD.SandBar.MenuButtonItem
         Me.mbiViewStartPage = New TD.SandBar.MenuButtonItem
         Me.mbiViewWebBrowser = New TD.SandBar.MenuButtonItem
         Me.mbiToolbars = New TD.SandBar.MenuButtonItem
@@ -215,10 +217,11 @@ Partial Public Class Ide
         '
         Me.DockContainer1.Controls.Add(Me.dwSolutionExplorer)
         Me.DockContainer1.Controls.Add(Me.dwLocals)
+        Me.DockContainer1.Controls.Add(Me.dwDocumentTokens)
         Me.DockContainer1.Controls.Add(Me.dwProperties)
         Me.DockContainer1.Controls.Add(Me.dwFindAndReplace)
         Me.DockContainer1.Dock = System.Windows.Forms.DockStyle.Right
-        Me.DockContainer1.LayoutSystem = New TD.SandDock.SplitLayoutSystem(253, 260, System.Windows.Forms.Orientation.Horizontal, New TD.SandDock.LayoutSystemBase() {New TD.SandDock.ControlLayoutSystem(253, 128, New TD.SandDock.DockControl() {Me.dwSolutionExplorer, Me.dwLocals}, Me.dwSolutionExplorer), New TD.SandDock.ControlLayoutSystem(253, 128, New TD.SandDock.DockControl() {Me.dwProperties, Me.dwFindAndReplace}, Me.dwProperties)})
+        Me.DockContainer1.LayoutSystem = New TD.SandDock.SplitLayoutSystem(253, 260, System.Windows.Forms.Orientation.Horizontal, New TD.SandDock.LayoutSystemBase() {New TD.SandDock.ControlLayoutSystem(253, 128, New TD.SandDock.DockControl() {Me.dwSolutionExplorer, Me.dwLocals, Me.dwDocumentTokens}, Me.dwSolutionExplorer), New TD.SandDock.ControlLayoutSystem(253, 128, New TD.SandDock.DockControl() {Me.dwProperties, Me.dwFindAndReplace}, Me.dwProperties)})
         Me.DockContainer1.Location = New System.Drawing.Point(518, 23)
         Me.DockContainer1.Manager = Me.sdManager
         Me.DockContainer1.Name = "DockContainer1"
@@ -249,6 +252,17 @@ Partial Public Class Ide
         Me.dwLocals.TabIndex = 2
         Me.dwLocals.Tag = "Locals"
         Me.dwLocals.Text = "Locals"
+        '
+        'dwDocumentTokens
+        '
+        Me.dwDocumentTokens.BorderStyle = TD.SandDock.Rendering.BorderStyle.Flat
+        Me.dwDocumentTokens.Guid = New System.Guid("c2557a42-7e04-444c-8fa8-5c00a1224d06")
+        Me.dwDocumentTokens.Location = New System.Drawing.Point(4, 18)
+        Me.dwDocumentTokens.Name = "dwDocumentTokens"
+        Me.dwDocumentTokens.Size = New System.Drawing.Size(253, 70)
+        Me.dwDocumentTokens.TabIndex = 4
+        Me.dwDocumentTokens.Tag = "DocumentTokens"
+        Me.dwDocumentTokens.Text = "Document Tokens"
         '
         'dwProperties
         '
@@ -755,7 +769,7 @@ Partial Public Class Ide
         '
         'mbiOtherWindows
         '
-        Me.mbiOtherWindows.Items.AddRange(New TD.SandBar.ToolbarItemBase() {Me.mbiViewOutput, Me.mbiViewTaskList, Me.mbiViewStartPage, Me.mbiViewWebBrowser})
+        Me.mbiOtherWindows.Items.AddRange(New TD.SandBar.ToolbarItemBase() {Me.mbiViewOutput, Me.mbiViewTaskList, Me.mbiViewDocumentTokens, Me.mbiViewStartPage, Me.mbiViewWebBrowser})
         Me.mbiOtherWindows.Text = "Other Windows"
         '
         'mbiViewOutput
@@ -767,6 +781,10 @@ Partial Public Class Ide
         '
         Me.mbiViewTaskList.Image = CType(resources.GetObject("mbiViewTaskList.Image"), System.Drawing.Image)
         Me.mbiViewTaskList.Text = "Task List"
+        '
+        'mbiViewDocumentTokens
+        '
+        Me.mbiViewDocumentTokens.Text = "Document Tokens"
         '
         'mbiViewStartPage
         '

@@ -69,12 +69,14 @@ Partial Public Class Ide
         dwOutput.Controls.Add(New Gui.DockableWindow.Output)
         dwTaskList.Controls.Add(New Gui.DockableWindow.TaskList)
         dwLocals.Controls.Add(New Gui.DockableWindow.Locals)
+        dwDocumentTokens.Controls.Add(New Gui.DockableWindow.DocumentTokens)
         dwFindAndReplace.Controls.Add(New Gui.DockableWindow.FindAndReplace)
 
         dwSolutionExplorer.Close()
         dwProperties.Close()
         dwTaskList.Close()
         dwLocals.Close()
+        dwDocumentTokens.Close()
         dwFindAndReplace.Close()
         dwToolBox.Close()
         dwOutput.Close()
@@ -408,6 +410,7 @@ Partial Public Class Ide
 
 
         Environment.ActiveDockControl = e.DockControl
+        If Framework.DockableWindows.DocumentTokens IsNot Nothing Then Framework.DockableWindows.DocumentTokens.UpdateDocumentTokens()
 
         'Set status bar
 

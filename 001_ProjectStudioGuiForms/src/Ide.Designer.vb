@@ -85,6 +85,7 @@ Partial Class Ide
     Friend WithEvents mbiViewOutput As TD.SandBar.MenuButtonItem
     Friend WithEvents mbiToolbox As TD.SandBar.MenuButtonItem
     Friend WithEvents mbiViewTaskList As TD.SandBar.MenuButtonItem
+    Friend WithEvents mbiViewDocumentTokens As TD.SandBar.MenuButtonItem
     Friend WithEvents mbiViewStartPage As TD.SandBar.MenuButtonItem
     Friend WithEvents mbiViewWebBrowser As TD.SandBar.MenuButtonItem
     Friend WithEvents mbiToolbars As TD.SandBar.MenuButtonItem
@@ -132,6 +133,7 @@ Partial Class Ide
     Friend WithEvents mbiHelpContents As TD.SandBar.MenuButtonItem
     Friend WithEvents mbiSetAsStartupProject As TD.SandBar.MenuButtonItem
     Friend WithEvents dwLocals As TD.SandDock.DockableWindow
+    Friend WithEvents dwDocumentTokens As TD.SandDock.DockableWindow
     Friend WithEvents mbiHelpIndex As TD.SandBar.MenuButtonItem
     Friend WithEvents mbiHelpContext As TD.SandBar.MenuButtonItem
     Friend WithEvents mbiBuildBlitzMaxModules As TD.SandBar.MenuButtonItem

@@ -103,6 +103,9 @@ Public Class DocumentTokens
             Me._keywordTokens = Nothing
         End If
 
+        ' Start the tree build
+        If rebuildNeeded Then Me.CallBuildTokenTree()
+
     End Sub
 
     ''' <summary>
@@ -175,6 +178,17 @@ Public Class DocumentTokens
     End Sub
 
     Private Sub AddTokens(ByVal tokenType As KeywordToken.TokenTypes)
+
+        ' Add each token of this type under its parent's node, or at the root
+        For Each keyword As KeywordToken In Me._keywordTokens
+            If keyword.TokenType = tokenType Then
+                Dim node As New DocumentTokenTreeNode(keyword.Name, CInt(keyword.Image), CInt(keyword.Image))
+                node.Keyword = keyword
+                Dim parentNode As TreeNode = Nothing
+                Me.FindParentNode(keyword.ParentB, Nothing, parentNode)
+                If parentNode Is Nothing Then Me.tvwDocumentTokens.Nodes.Add(node) Else parentNode.Nodes.Add(node)
+            End If
+        Next
 
     End Sub
 

@@ -886,6 +886,7 @@ Namespace Gui.TabbedDocument
     Private Sub TokenParserService_OnTokenParsingComplete() Handles TokenParserService.OnTokenParsingComplete
       ' Refresh the member drop down list...
       TypeMemberDropDownList.RefreshSelectors()
+      If ProjectStudio.Framework.DockableWindows.DocumentTokens IsNot Nothing Then ProjectStudio.Framework.DockableWindows.DocumentTokens.UpdateDocumentTokens()
 
       ' NOTE: HACK
       ' Only want to refresh the task list if the comments are displayed.

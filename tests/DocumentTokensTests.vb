@@ -1,0 +1,100 @@
+Imports ProjectStudio.Framework
+Imports ProjectStudio.Gui.Controls
+Imports Xunit
+
+''' <summary>
+''' J21 Document Tokens pane: the active BlitzBasic document's types, functions and variables as a
+''' tree that follows edits, and a double-click on a node moving the caret to its line.
+''' </summary>
+Public Class DocumentTokensTests
+    Implements IDisposable
+
+    Private Const Source As String = "Type Foo" & vbLf & " Field x" & vbLf & "End Type" & vbLf & vbLf &
+        "Function Bar(a)" & vbLf & " Local y = a" & vbLf & "End Function" & vbLf & vbLf &
+        "Function Baz()" & vbLf & " Print ""hi""" & vbLf & "End Function" & vbLf & vbLf & "Global g = Bar(1)" & vbLf
+    Private ReadOnly _folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "DocumentTokensTests-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _saved As New Xml.XmlDocument
+    Private ReadOnly _editor As ProjectStudio.Gui.TabbedDocument.Editor
+    Private ReadOnly _tree As TreeView
+
+    ''' <summary>Points the BlitzBasic path at the stand-in, opens the program and the pane, and waits for the tree.</summary>
+    Public Sub New()
+        Program.Ide()
+        IO.Directory.CreateDirectory(_folder)
+        Dim text As New IO.StringWriter
+        Using writer As New Xml.XmlTextWriter(text)
+            writer.WriteStartElement("General")
+            OnUi(Sub() PlugIn().Settings.Save(writer))
+            writer.WriteEndElement()
+        End Using
+        _saved.LoadXml(text.ToString())
+        Dim stubs As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Blitz3D"))
+        Dim settings As New Xml.XmlDocument
+        settings.LoadXml("<General><BlitzBasic><Path>" & stubs & "</Path></BlitzBasic></General>")
+        OnUi(Sub() PlugIn().Settings.Load(settings))
+
+        Dim path As String = IO.Path.Combine(_folder, "main.bb")
+        IO.File.WriteAllText(path, Source)
+        _editor = OnUi(Function()
+                           Functions.OpenFile(path)
+                           Return TabbedDocuments.ActiveEditor()
+                       End Function)
+        _tree = OnUi(Function()
+                         Buttons.ActivateDocumentTokensWindow()
+                         Return DirectCast(DockableWindows.DocumentTokens().Controls.Find("tvwDocumentTokens", True)(0), TreeView)
+                     End Function)
+        WaitFor(Function() _tree.Nodes.Count >= 4)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        OnUi(Sub()
+                 DockableWindows.Item(DockableWindows.BuiltInWindows.DocumentTokens).Close()
+                 _editor.SyntaxEditor.Document.Modified = False
+                 _editor.ParentDockControl.Close()
+                 For Each path As String In Environment.RecentFilesList.Cast(Of String).ToList()
+                     If path.StartsWith(_folder) Then Environment.RecentFilesList.Remove(path)
+                 Next
+                 PlugIn().Settings.Load(_saved)
+             End Sub)
+        IO.Directory.Delete(_folder, True)
+    End Sub
+
+    Private Shared Function PlugIn() As ProjectStudio.Interfaces.IPlugIn
+        Return PlugIns.Collection.Cast(Of ProjectStudio.Collections.PlugIn).First(Function(p) p.ClassName = "PlugIns.BlitzBasicPlugIn").Assembly
+    End Function
+
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        For i As Integer = 1 To 50
+            If OnUi(condition) Then Exit Sub
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.True(OnUi(condition))
+    End Sub
+
+    Private Function Node(ByVal text As String) As DocumentTokenTreeNode
+        Return _tree.Nodes.Cast(Of DocumentTokenTreeNode).First(Function(n) n.Text = text)
+    End Function
+
+    <Fact>
+    Public Sub PaneListsTokensUnderTheirParentsAndDoubleClickGoesToTheLine()
+        OnUi(Sub()
+                 Assert.Equal({"Bar", "Baz", "Foo", "g"}, _tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+                 Assert.Equal("y", Node("Bar").Nodes(0).Text)
+                 Assert.Equal("x", Node("Foo").Nodes(0).Text)
+                 _tree.SelectedNode = Node("Baz")
+                 GetType(ProjectStudio.Gui.DockableWindow.DocumentTokens).GetMethod("tvwDocumentTokens_DoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(DockableWindows.DocumentTokens(), {_tree, EventArgs.Empty})
+                 Assert.Equal(8, _editor.SyntaxEditor.SelectedView.CurrentDocumentLine.Index)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EditRebuildsTheTreeAfterParsingAndKeepsExpandedNodes()
+        OnUi(Sub()
+                 Node("Bar").Expand()
+                 _editor.SyntaxEditor.Document.Text = Source & "Function Qux()" & vbLf & "End Function" & vbLf
+             End Sub)
+        WaitFor(Function() _tree.Nodes.Cast(Of TreeNode).Any(Function(n) n.Text = "Qux"))
+        OnUi(Sub() Assert.True(Node("Bar").IsExpanded AndAlso Not Node("Foo").IsExpanded))
+    End Sub
+
+End Class
