@@ -40,17 +40,13 @@ Public Class BlitzBasicLanguageTests
                  For Each path As String In Environment.RecentFilesList.Cast(Of String).ToList()
                      If path.StartsWith(_folder) Then Environment.RecentFilesList.Remove(path)
                  Next
-                 PlugIn().Settings.Load(_saved)
+                 BlitzBasicPlugIn().Settings.Load(_saved)
              End Sub)
         IO.Directory.Delete(_folder, True)
     End Sub
 
-    Private Shared Function PlugIn() As ProjectStudio.Interfaces.IPlugIn
-        Return PlugIns.Collection.Cast(Of Collections.PlugIn).First(Function(p) p.ClassName = "PlugIns.BlitzBasicPlugIn").Assembly
-    End Function
-
     Private Shared Function PlugInType(ByVal name As String) As Type
-        Return PlugIn().GetType().Assembly.GetType(name, True)
+        Return BlitzBasicPlugIn().GetType().Assembly.GetType(name, True)
     End Function
 
     ''' <summary>Reads, or with a value sets, a shared property of the plug-in's Internal class.</summary>
@@ -68,7 +64,7 @@ Public Class BlitzBasicLanguageTests
         Dim text As New IO.StringWriter
         Using writer As New Xml.XmlTextWriter(text)
             writer.WriteStartElement("General")
-            PlugIn().Settings.Save(writer)
+            BlitzBasicPlugIn().Settings.Save(writer)
             writer.WriteEndElement()
         End Using
         Dim document As New Xml.XmlDocument
@@ -79,7 +75,7 @@ Public Class BlitzBasicLanguageTests
     Private Shared Sub LoadSettings(ByVal elements As String)
         Dim document As New Xml.XmlDocument
         document.LoadXml("<General><BlitzBasic>" & elements & "</BlitzBasic></General>")
-        OnUi(Sub() PlugIn().Settings.Load(document))
+        OnUi(Sub() BlitzBasicPlugIn().Settings.Load(document))
     End Sub
 
     ''' <summary>Opens the program as File > Open does and waits until its tokens are parsed.</summary>
@@ -110,10 +106,6 @@ Public Class BlitzBasicLanguageTests
     Private Shared Sub Press(ByVal editor As SyntaxEditor, ByVal key As Keys)
         GetType(SyntaxEditor).GetMethod("Box_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(editor, {editor, New KeyEventArgs(key)})
     End Sub
-
-    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
-        Return DirectCast(parent.Controls.Find(name, True)(0), T)
-    End Function
 
     <Fact>
     Public Sub DefinitionTokensAndOutliningNodesWithCollapsedLabels()
@@ -276,7 +268,7 @@ Public Class BlitzBasicLanguageTests
         LoadSettings("<CompileOutputType>Loud</CompileOutputType><FontAndColor>No such colours</FontAndColor>")
         Assert.Equal("Default", DirectCast(Internal("CompileOutputType"), CompilerOutputType).Name)
 
-        OnUi(Sub() PlugIn().Settings.Load(saved))
+        OnUi(Sub() BlitzBasicPlugIn().Settings.Load(saved))
         Assert.Equal(_stubs, Internal("BlitzBasicPath"))
         Assert.Equal("Quite", DirectCast(Internal("CompileOutputType"), CompilerOutputType).Name)
         Assert.Same(colours, Internal("SelectedFontAndColor"))

@@ -24,14 +24,14 @@ Public Class DocumentTokensTests
         Dim text As New IO.StringWriter
         Using writer As New Xml.XmlTextWriter(text)
             writer.WriteStartElement("General")
-            OnUi(Sub() PlugIn().Settings.Save(writer))
+            OnUi(Sub() BlitzBasicPlugIn().Settings.Save(writer))
             writer.WriteEndElement()
         End Using
         _saved.LoadXml(text.ToString())
         Dim stubs As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Blitz3D"))
         Dim settings As New Xml.XmlDocument
         settings.LoadXml("<General><BlitzBasic><Path>" & stubs & "</Path></BlitzBasic></General>")
-        OnUi(Sub() PlugIn().Settings.Load(settings))
+        OnUi(Sub() BlitzBasicPlugIn().Settings.Load(settings))
 
         Dim path As String = IO.Path.Combine(_folder, "main.bb")
         IO.File.WriteAllText(path, Source)
@@ -54,14 +54,10 @@ Public Class DocumentTokensTests
                  For Each path As String In Environment.RecentFilesList.Cast(Of String).ToList()
                      If path.StartsWith(_folder) Then Environment.RecentFilesList.Remove(path)
                  Next
-                 PlugIn().Settings.Load(_saved)
+                 BlitzBasicPlugIn().Settings.Load(_saved)
              End Sub)
         IO.Directory.Delete(_folder, True)
     End Sub
-
-    Private Shared Function PlugIn() As ProjectStudio.Interfaces.IPlugIn
-        Return PlugIns.Collection.Cast(Of ProjectStudio.Collections.PlugIn).First(Function(p) p.ClassName = "PlugIns.BlitzBasicPlugIn").Assembly
-    End Function
 
     Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
         For i As Integer = 1 To 50

@@ -45,10 +45,6 @@ Public Class EditorTests
     End Sub
 
     ''' <summary>Runs a window's private handler (a menu item's or button's) as its click does.</summary>
-    Private Shared Sub Click(ByVal target As Object, ByVal handler As String, Optional ByVal sender As Object = Nothing)
-        target.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {sender, EventArgs.Empty})
-    End Sub
-
     Private Shared Sub SelectText(ByVal editor As Editor, ByVal text As String)
         editor.SyntaxEditor.Caret.Offset = 0
         editor.SyntaxEditor.SelectedView.FindReplace.Find(New ActiproSoftware.SyntaxEditor.FindReplaceOptions With {.FindText = text, .MatchCase = True})

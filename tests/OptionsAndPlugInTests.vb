@@ -9,10 +9,6 @@ Imports Xunit
 ''' </summary>
 Public Class OptionsAndPlugInTests
 
-    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
-        Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
     Private Shared Function Nodes(ByVal list As TreeNodeCollection) As IEnumerable(Of OptionsTreeNode)
         Return list.Cast(Of OptionsTreeNode).SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
     End Function

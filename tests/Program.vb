@@ -67,4 +67,19 @@ Public Module Program
         Return result
     End Function
 
+    ''' <summary>
+    ''' Runs a window's private event handler as its event would, with no event data.
+    ''' </summary>
+    Public Sub Click(ByVal target As Object, ByVal handler As String, Optional ByVal sender As Object = Nothing)
+        target.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {sender, Nothing})
+    End Sub
+
+    Public Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
+        Return CType(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    Public Function BlitzBasicPlugIn() As ProjectStudio.Interfaces.IPlugIn
+        Return ProjectStudio.Framework.PlugIns.Collection.Cast(Of ProjectStudio.Collections.PlugIn).First(Function(p) p.ClassName = "PlugIns.BlitzBasicPlugIn").Assembly
+    End Function
+
 End Module

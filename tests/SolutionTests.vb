@@ -19,14 +19,18 @@ Public Class SolutionTests
         Return CType(owner.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), T)
     End Function
 
-    Private Shared Sub Click(ByVal owner As Object, ByVal handler As String)
-        owner.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(owner, New Object() {Nothing, Nothing})
-    End Sub
-
     Private Shared Function NewFolder() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "solutiontests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Return folder
+    End Function
+
+    ''' <summary>New Folder on the node, its name taken as it stands.</summary>
+    Private Shared Function AddFolder(ByVal explorer As ProjectStudio.Gui.DockableWindow.SolutionExplorer, ByVal parent As SolutionExplorerTreeNode) As SolutionExplorerTreeNode
+        explorer.CreateFolderNode(parent)
+        Dim folderNode = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
+        folderNode.EndEdit(True)
+        Return folderNode
     End Function
 
     ''' <summary>A solution with one project (startup) and one file (startup object), in the documented format.</summary>
@@ -202,8 +206,7 @@ Public Class SolutionTests
         Dim explorer = DockableWindows.SolutionExplorer
         Try
             OnUi(Sub()
-                     explorer.CreateFolderNode(CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode))
-                     Tree().SelectedNode.EndEdit(True)
+                     AddFolder(explorer, CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode))
                      Assert.True(explorer.AddExistingItemAsFileNode(outside))
                      Dim added = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
                      Assert.Equal("NewFolder1", added.Parent.Text)
@@ -232,9 +235,7 @@ Public Class SolutionTests
                      Assert.Equal(Path.Combine(folder, "Start.bb"), codeFile.FilePath)
                      Assert.True(IO.File.Exists(codeFile.FilePath))
 
-                     explorer.CreateFolderNode(projectNode)
-                     Dim folderNode = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
-                     folderNode.EndEdit(True)
+                     Dim folderNode = AddFolder(explorer, projectNode)
                      Tree().SelectedNode = fileNode
                      Click(explorer, "mnuPopupCut_Activate")
                      Tree().SelectedNode = folderNode
@@ -265,9 +266,7 @@ Public Class SolutionTests
                      Assert.Empty(Manager.Files.Cast(Of Collections.File))
                      Assert.Null(project.Properties.StartupObject)
 
-                     explorer.CreateFolderNode(projectNode)
-                     Dim folderNode = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
-                     folderNode.EndEdit(True)
+                     Dim folderNode = AddFolder(explorer, projectNode)
                      explorer.ExcludeFolderNode(folderNode, True)
                      Assert.False(Directory.Exists(Path.Combine(folder, "NewFolder1")))
                      Assert.Null(Child(projectNode, "NewFolder1"))
@@ -288,12 +287,8 @@ Public Class SolutionTests
             OnUi(Sub()
                      Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
                      Dim fileNode = Child(projectNode, "Main.bb")
-                     explorer.CreateFolderNode(projectNode)
-                     Dim first = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
-                     first.EndEdit(True)
-                     explorer.CreateFolderNode(projectNode)
-                     Dim second = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
-                     second.EndEdit(True)
+                     Dim first = AddFolder(explorer, projectNode)
+                     Dim second = AddFolder(explorer, projectNode)
 
                      Tree().SelectedNode = fileNode
                      Click(explorer, "mnuPopupCopy_Activate")

@@ -24,15 +24,6 @@ Public Class StartAndSettingsTests
         IO.Directory.Delete(_folder, True)
     End Sub
 
-    ''' <summary>Runs a form's private click handler as the click does.</summary>
-    Private Shared Sub Click(ByVal target As Object, ByVal handler As String)
-        target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {Nothing, EventArgs.Empty})
-    End Sub
-
-    Private Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True)(0), T)
-    End Function
-
     ''' <summary>Opens a solution of one BlitzBasic file with the given code; returns the file's path.</summary>
     Private Function OpenSolution(ByVal code As String) As String
         Dim project As String = "<ProjectStudioProject><Properties><GUID>11111111-1111-1111-1111-111111111111</GUID><Name>P</Name><Language>Blitz3d/Basic</Language><ApplicationType>Windows</ApplicationType></Properties>" &

@@ -113,9 +113,7 @@ Namespace TD.SandDock
                 Return _allowTop
             End Get
             Set(ByVal value As Boolean)
-                Dim could As Boolean = CanDock
-                _allowTop = value
-                DockingAllowed(could)
+                SetDockingAllowed(_allowTop, value)
             End Set
         End Property
 
@@ -124,9 +122,7 @@ Namespace TD.SandDock
                 Return _allowBottom
             End Get
             Set(ByVal value As Boolean)
-                Dim could As Boolean = CanDock
-                _allowBottom = value
-                DockingAllowed(could)
+                SetDockingAllowed(_allowBottom, value)
             End Set
         End Property
 
@@ -135,9 +131,7 @@ Namespace TD.SandDock
                 Return _allowLeft
             End Get
             Set(ByVal value As Boolean)
-                Dim could As Boolean = CanDock
-                _allowLeft = value
-                DockingAllowed(could)
+                SetDockingAllowed(_allowLeft, value)
             End Set
         End Property
 
@@ -146,9 +140,7 @@ Namespace TD.SandDock
                 Return _allowRight
             End Get
             Set(ByVal value As Boolean)
-                Dim could As Boolean = CanDock
-                _allowRight = value
-                DockingAllowed(could)
+                SetDockingAllowed(_allowRight, value)
             End Set
         End Property
 
@@ -159,7 +151,9 @@ Namespace TD.SandDock
         End Property
 
         ''' <summary>A floating window that may dock nowhere goes back to its dock once it may.</summary>
-        Private Sub DockingAllowed(ByVal could As Boolean)
+        Private Sub SetDockingAllowed(ByRef allowSide As Boolean, ByVal value As Boolean)
+            Dim could As Boolean = CanDock
+            allowSide = value
             If Not could AndAlso CanDock AndAlso Opened AndAlso IsFloating Then
                 Manager?.Run(Sub() Manager.Show(Me, WindowOpenMethod.OnScreenActivate, Placement.Docked))
             End If
