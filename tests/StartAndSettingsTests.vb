@@ -155,12 +155,13 @@ Public Class StartAndSettingsTests
             OpenSolution("Graphics 640, 480" & vbLf & vbLf & "; TODO fix this" & vbLf & "End" & vbLf)
             Dim taskList = DockableWindows.TaskList()
             Dim grid = taskList.DataGridView
+            Dim worker = CType(GetType(Tasks).GetProperty("bkgComments", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), ComponentModel.BackgroundWorker)
             OnUi(Sub()
                      taskList.LoadTasks(TaskListTypes.Comments)
                      Tasks.RefreshCommentTokens()
                  End Sub)
             For i = 1 To 100
-                If OnUi(Function() grid.Rows.Count > 0 AndAlso CStr(grid.Rows(0).Cells("Description").Value).Trim() = "TODO fix this") Then Exit For
+                If OnUi(Function() Not worker.IsBusy AndAlso grid.Rows.Count > 0 AndAlso CStr(grid.Rows(0).Cells("Description").Value).Trim() = "TODO fix this") Then Exit For
                 Threading.Thread.Sleep(50)
             Next
             OnUi(Sub()
