@@ -203,12 +203,13 @@ Public Class StartAndSettingsTests
                      TabbedDocuments.ActiveEditor().SyntaxEditor.Document.Text = "Cls" & vbLf & "End" & vbLf
                      timer.Interval = 100
                  End Sub)
+            ' The file is read once the editor is saved: a read while it is written makes the save fail.
             For i = 1 To 100
-                If IO.File.ReadAllText(bb).StartsWith("Cls") Then Exit For
+                If Not OnUi(Function() TabbedDocuments.ActiveEditor().Modified) Then Exit For
                 Threading.Thread.Sleep(50)
             Next
-            Assert.StartsWith("Cls", IO.File.ReadAllText(bb))
             Assert.False(OnUi(Function() TabbedDocuments.ActiveEditor().Modified))
+            Assert.StartsWith("Cls", IO.File.ReadAllText(bb))
         Finally
             AutoSave.Interval = AutoSave.Interval
             CloseSolution()

@@ -116,13 +116,17 @@ Namespace Services
 
         End Sub
 
+        ''' <summary>
+        ''' A reader still ending after the process has exited gets a second to end by itself:
+        ''' aborting a thread as it exits brings the Mono runtime down.
+        ''' </summary>
         Public Sub Dispose()
 
-            If Not Me.OutputDataThread Is Nothing Then
+            If Not Me.OutputDataThread Is Nothing AndAlso Not Me.OutputDataThread.Join(1000) Then
                 Me.OutputDataThread.Abort()
             End If
 
-            If Not Me.ErrorDataThread Is Nothing Then
+            If Not Me.ErrorDataThread Is Nothing AndAlso Not Me.ErrorDataThread.Join(1000) Then
                 Me.ErrorDataThread.Abort()
             End If
 
