@@ -16,32 +16,19 @@ Public Class BlitzBasicLanguageTests
         ";#Region ""Setup""" & vbLf & "Function Bar(a, b$)" & vbLf & " Plot a, 1" & vbLf & "End Function" & vbLf &
         ";#End Region" & vbLf & "Global g = Bar(1, ""x"")" & vbLf
     Private ReadOnly _folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "BlitzBasicTests-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _stubs As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Blitz3D"))
     Private ReadOnly _saved As Xml.XmlDocument
 
     ''' <summary>Keeps the plug-in's settings and points its BlitzBasic path at the stand-in.</summary>
     Public Sub New()
         Program.Ide()
         IO.Directory.CreateDirectory(_folder)
-        _saved = SaveSettings()
-        LoadSettings("<Path>" & _stubs & "</Path>")
+        _saved = BlitzBasicSettings()
+        LoadBlitzBasicSettings("<Path>" & BlitzBasicStandIn & "</Path>")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        OnUi(Sub()
-                 For Each d As TD.SandDock.DockControl In Environment.DockingManager.Documents.Cast(Of TD.SandDock.DockControl).ToList()
-                     Dim content As Control = If(d.Controls.Count > 0, d.Controls(0), Nothing)
-                     Dim editor = TryCast(content, ProjectStudio.Gui.TabbedDocument.Editor)
-                     If (editor IsNot Nothing AndAlso editor.File.FilePath.StartsWith(_folder)) OrElse TypeOf content Is ProjectStudio.Gui.TabbedDocument.HelpBrowser OrElse TypeOf content Is ProjectStudio.Gui.TabbedDocument.ObjectBrowser Then
-                         If editor IsNot Nothing Then editor.SyntaxEditor.Document.Modified = False
-                         d.Close()
-                     End If
-                 Next
-                 For Each path As String In Environment.RecentFilesList.Cast(Of String).ToList()
-                     If path.StartsWith(_folder) Then Environment.RecentFilesList.Remove(path)
-                 Next
-                 BlitzBasicPlugIn().Settings.Load(_saved)
-             End Sub)
+        CloseDocumentsFrom(_folder, Function(content) TypeOf content Is ProjectStudio.Gui.TabbedDocument.HelpBrowser OrElse TypeOf content Is ProjectStudio.Gui.TabbedDocument.ObjectBrowser)
+        OnUi(Sub() BlitzBasicPlugIn().Settings.Load(_saved))
         IO.Directory.Delete(_folder, True)
     End Sub
 
@@ -60,25 +47,6 @@ Public Class BlitzBasicLanguageTests
         Return Languages.GetLanguageFromKey("Blitz3d/Basic")
     End Function
 
-    Private Shared Function SaveSettings() As Xml.XmlDocument
-        Dim text As New IO.StringWriter
-        Using writer As New Xml.XmlTextWriter(text)
-            writer.WriteStartElement("General")
-            BlitzBasicPlugIn().Settings.Save(writer)
-            writer.WriteEndElement()
-        End Using
-        Dim document As New Xml.XmlDocument
-        document.LoadXml(text.ToString())
-        Return document
-    End Function
-
-    Private Shared Sub LoadSettings(ByVal elements As String)
-        Dim document As New Xml.XmlDocument
-        document.LoadXml("<General><BlitzBasic>" & elements & "</BlitzBasic></General>")
-        OnUi(Sub() BlitzBasicPlugIn().Settings.Load(document))
-    End Sub
-
-    ''' <summary>Opens the program as File > Open does and waits until its tokens are parsed.</summary>
     Private Function OpenProgram(Optional ByVal text As String = Source) As ProjectStudio.Gui.TabbedDocument.Editor
         Dim path As String = IO.Path.Combine(_folder, "main.bb")
         IO.File.WriteAllText(path, text)
@@ -228,7 +196,7 @@ Public Class BlitzBasicLanguageTests
         Dim graphics = keywords("Graphics")
         Assert.Equal({"width", "height", "depth", "mode"}, graphics.Parameters.Cast(Of KeywordToken).Select(Function(p) p.Name).ToArray())
         Assert.Equal({False, False, True, True}, graphics.Parameters.Cast(Of KeywordToken).Select(Function(p) p.IsOptional).ToArray())
-        Assert.Equal(IO.Path.Combine(_stubs, "help", "commands", "2d_commands", "Graphics.htm"), graphics.ContextHelp)
+        Assert.Equal(IO.Path.Combine(BlitzBasicStandIn, "help", "commands", "2d_commands", "Graphics.htm"), graphics.ContextHelp)
         Assert.NotNull(keywords("While"))
 
         ' The same dump, tokenised and read by the plug-in's TokenParser as SyntaxLanguage does.
@@ -260,16 +228,16 @@ Public Class BlitzBasicLanguageTests
                  Internal("CompileOutputType", Language().CompilerOutputTypes.Collection.Item("Quite"))
                  Internal("SelectedFontAndColor", colours)
              End Sub)
-        Dim saved = SaveSettings()
-        LoadSettings("<Path>" & _folder & "</Path><CompileOutputType>Default</CompileOutputType>")
+        Dim saved = BlitzBasicSettings()
+        LoadBlitzBasicSettings("<Path>" & _folder & "</Path><CompileOutputType>Default</CompileOutputType>")
         ' A path without the compiler leaves the language without keywords, as plain text.
         Assert.Same(SyntaxLanguage.PlainText, Language().SyntaxLanguage.Language)
         ' An output type or colour template that does not exist keeps the current one.
-        LoadSettings("<CompileOutputType>Loud</CompileOutputType><FontAndColor>No such colours</FontAndColor>")
+        LoadBlitzBasicSettings("<CompileOutputType>Loud</CompileOutputType><FontAndColor>No such colours</FontAndColor>")
         Assert.Equal("Default", DirectCast(Internal("CompileOutputType"), CompilerOutputType).Name)
 
         OnUi(Sub() BlitzBasicPlugIn().Settings.Load(saved))
-        Assert.Equal(_stubs, Internal("BlitzBasicPath"))
+        Assert.Equal(BlitzBasicStandIn, Internal("BlitzBasicPath"))
         Assert.Equal("Quite", DirectCast(Internal("CompileOutputType"), CompilerOutputType).Name)
         Assert.Same(colours, Internal("SelectedFontAndColor"))
         Assert.True(Language().SyntaxLanguage.LanguageKeywords.Count > 100)
@@ -288,7 +256,7 @@ Public Class BlitzBasicLanguageTests
                  commands.SelectedNode = commands.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text.StartsWith("Plot%("))
                  Dim help = Find(Of Madisoft.Controls.WebBrowser)(browser, "wbrHelp")
                  Assert.True(help.Visible)
-                 Assert.Equal(New Uri(IO.Path.Combine(_stubs, "help", "commands", "2d_commands", "Plot.htm")), help.Url)
+                 Assert.Equal(New Uri(IO.Path.Combine(BlitzBasicStandIn, "help", "commands", "2d_commands", "Plot.htm")), help.Url)
              End Sub)
     End Sub
 
@@ -319,11 +287,11 @@ Public Class BlitzBasicLanguageTests
                  Assert.Equal("Plot%(x%,y%)", Environment.StatusBar.Items.Item("StatusInformation").Text)
                  Assert.Same(editor, TabbedDocuments.ActiveEditor())
                  Buttons.ActivateHelpContext()
-                 Assert.Equal(New Uri(IO.Path.Combine(_stubs, "help", "commands", "2d_commands", "Plot.htm")), TabbedDocuments.ActiveHelpBrowser().Browser.Url)
+                 Assert.Equal(New Uri(IO.Path.Combine(BlitzBasicStandIn, "help", "commands", "2d_commands", "Plot.htm")), TabbedDocuments.ActiveHelpBrowser().Browser.Url)
                  Buttons.ActivateHelpContents()
-                 Assert.Equal(New Uri(IO.Path.Combine(_stubs, "help", "index.html")), TabbedDocuments.ActiveHelpBrowser().Browser.Url)
+                 Assert.Equal(New Uri(IO.Path.Combine(BlitzBasicStandIn, "help", "index.html")), TabbedDocuments.ActiveHelpBrowser().Browser.Url)
                  Buttons.ActivateHelpIndex()
-                 Assert.Equal(New Uri(IO.Path.Combine(_stubs, "help", "commands", "index.htm")), TabbedDocuments.ActiveHelpBrowser().Browser.Url)
+                 Assert.Equal(New Uri(IO.Path.Combine(BlitzBasicStandIn, "help", "commands", "index.htm")), TabbedDocuments.ActiveHelpBrowser().Browser.Url)
              End Sub)
     End Sub
 

@@ -22,19 +22,11 @@ Public Class BuildAndRunTests
         IO.Directory.CreateDirectory(_folder)
         _blitzPath = BlitzBasic().Compiler.GetType().Assembly.GetType("PlugIns.Internal").GetProperty("BlitzBasicPath")
         _savedPath = CStr(_blitzPath.GetValue(Nothing))
-        SetBlitzPath(IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(BuildAndRunTests).Assembly.Location), "..", "..", "stubs", "Blitz3D")))
+        SetBlitzPath(BlitzBasicStandIn)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        OnUi(Sub()
-                 For Each d As TD.SandDock.DockControl In Environment.DockingManager.Documents
-                     Dim editor = TryCast(If(d.Controls.Count > 0, d.Controls(0), Nothing), Gui.TabbedDocument.Editor)
-                     If editor IsNot Nothing AndAlso editor.File.FilePath.StartsWith(_folder) Then d.Close()
-                 Next
-                 For Each path As String In Environment.RecentFilesList.Cast(Of String).ToList()
-                     If path.StartsWith(_folder) Then Environment.RecentFilesList.Remove(path)
-                 Next
-             End Sub)
+        CloseDocumentsFrom(_folder)
         SetBlitzPath(_savedPath)
         IO.Directory.SetCurrentDirectory(_directory)
         IO.Directory.Delete(_folder, True)

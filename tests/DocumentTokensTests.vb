@@ -13,7 +13,7 @@ Public Class DocumentTokensTests
         "Function Bar(a)" & vbLf & " Local y = a" & vbLf & "End Function" & vbLf & vbLf &
         "Function Baz()" & vbLf & " Print ""hi""" & vbLf & "End Function" & vbLf & vbLf & "Global g = Bar(1)" & vbLf
     Private ReadOnly _folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "DocumentTokensTests-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _saved As New Xml.XmlDocument
+    Private ReadOnly _saved As Xml.XmlDocument
     Private ReadOnly _editor As ProjectStudio.Gui.TabbedDocument.Editor
     Private ReadOnly _tree As TreeView
 
@@ -21,17 +21,8 @@ Public Class DocumentTokensTests
     Public Sub New()
         Program.Ide()
         IO.Directory.CreateDirectory(_folder)
-        Dim text As New IO.StringWriter
-        Using writer As New Xml.XmlTextWriter(text)
-            writer.WriteStartElement("General")
-            OnUi(Sub() BlitzBasicPlugIn().Settings.Save(writer))
-            writer.WriteEndElement()
-        End Using
-        _saved.LoadXml(text.ToString())
-        Dim stubs As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Blitz3D"))
-        Dim settings As New Xml.XmlDocument
-        settings.LoadXml("<General><BlitzBasic><Path>" & stubs & "</Path></BlitzBasic></General>")
-        OnUi(Sub() BlitzBasicPlugIn().Settings.Load(settings))
+        _saved = BlitzBasicSettings()
+        LoadBlitzBasicSettings("<Path>" & BlitzBasicStandIn & "</Path>")
 
         Dim path As String = IO.Path.Combine(_folder, "main.bb")
         IO.File.WriteAllText(path, Source)
@@ -43,28 +34,14 @@ Public Class DocumentTokensTests
                          Buttons.ActivateDocumentTokensWindow()
                          Return DirectCast(DockableWindows.DocumentTokens().Controls.Find("tvwDocumentTokens", True)(0), TreeView)
                      End Function)
-        WaitFor(Function() _tree.Nodes.Count >= 4)
+        Assert.True(WaitFor(Function() _tree.Nodes.Count >= 4))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        OnUi(Sub()
-                 DockableWindows.Item(DockableWindows.BuiltInWindows.DocumentTokens).Close()
-                 _editor.SyntaxEditor.Document.Modified = False
-                 _editor.ParentDockControl.Close()
-                 For Each path As String In Environment.RecentFilesList.Cast(Of String).ToList()
-                     If path.StartsWith(_folder) Then Environment.RecentFilesList.Remove(path)
-                 Next
-                 BlitzBasicPlugIn().Settings.Load(_saved)
-             End Sub)
+        OnUi(Sub() DockableWindows.Item(DockableWindows.BuiltInWindows.DocumentTokens).Close())
+        CloseDocumentsFrom(_folder)
+        OnUi(Sub() BlitzBasicPlugIn().Settings.Load(_saved))
         IO.Directory.Delete(_folder, True)
-    End Sub
-
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
-        For i As Integer = 1 To 50
-            If OnUi(condition) Then Exit Sub
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.True(OnUi(condition))
     End Sub
 
     Private Function Node(ByVal text As String) As DocumentTokenTreeNode
@@ -89,7 +66,7 @@ Public Class DocumentTokensTests
                  Node("Bar").Expand()
                  _editor.SyntaxEditor.Document.Text = Source & "Function Qux()" & vbLf & "End Function" & vbLf
              End Sub)
-        WaitFor(Function() _tree.Nodes.Cast(Of TreeNode).Any(Function(n) n.Text = "Qux"))
+        Assert.True(WaitFor(Function() _tree.Nodes.Cast(Of TreeNode).Any(Function(n) n.Text = "Qux")))
         OnUi(Sub() Assert.True(Node("Bar").IsExpanded AndAlso Not Node("Foo").IsExpanded))
     End Sub
 

@@ -29,22 +29,11 @@ Public Class EditorTests
 
     ''' <summary>Closes the editors this test opened, unmodified so no prompt shows.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        OnUi(Sub()
-                 For Each d As TD.SandDock.DockControl In Environment.DockingManager.Documents
-                     Dim editor As Editor = TryCast(If(d.Controls.Count > 0, d.Controls(0), Nothing), Editor)
-                     If editor IsNot Nothing AndAlso editor.File.FilePath.StartsWith(_folder) Then
-                         editor.SyntaxEditor.Document.Modified = False
-                         d.Close()
-                     End If
-                 Next
-                 For Each path As String In Environment.RecentFilesList.Cast(Of String).ToList()
-                     If path.StartsWith(_folder) Then Environment.RecentFilesList.Remove(path)
-                 Next
-             End Sub)
+        CloseDocumentsFrom(_folder)
         IO.Directory.Delete(_folder, True)
     End Sub
 
-    ''' <summary>Runs a window's private handler (a menu item's or button's) as its click does.</summary>
+    ''' <summary>Selects the first match of the text, as Find does.</summary>
     Private Shared Sub SelectText(ByVal editor As Editor, ByVal text As String)
         editor.SyntaxEditor.Caret.Offset = 0
         editor.SyntaxEditor.SelectedView.FindReplace.Find(New ActiproSoftware.SyntaxEditor.FindReplaceOptions With {.FindText = text, .MatchCase = True})

@@ -46,7 +46,6 @@ Public Class OptionsAndPlugInTests
     <Fact>
     Public Sub OkSavesAndAppliesEveryPageAndTheSettingsFileKeepsItAcrossARestart()
         Program.Ide()
-        Dim blitz As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Blitz3D"))
         Dim readers As Func(Of Object)() = {
             Function() Environment.ShowStatusBar, Function() Settings.StripSpacesOnSave, Function() Settings.TrackActiveItemSolutionExplorer,
             Function() Settings.LineNumbers, Function() Settings.TabSize, Function() FontAndColors.Collection.Cast(Of Collections.FontAndColor).First.FontSize,
@@ -78,9 +77,9 @@ Public Class OptionsAndPlugInTests
                                       box.SelectedIndex = If(box.SelectedIndex = 0, 1, 0)
                                   End Sub},
                 {"CommonWebBrowser", Sub(p) Find(Of TextBox)(p, "txtHomePage").Text = " http://example.org/home "},
-                {"BlitzBasicGeneral", Sub(p) Find(Of TextBox)(p, "txtBlitzBasicPath").Text = blitz}})
+                {"BlitzBasicGeneral", Sub(p) Find(Of TextBox)(p, "txtBlitzBasicPath").Text = BlitzBasicStandIn}})
             Dim after = readers.Select(Function(r) OnUi(r)).ToList()
-            Assert.Equal(New Object() {Not before(0), Not before(1), Not before(2), Not before(3), 7, 17, before(6) + 1, before(7) + 1, after(8), "http://example.org/home", blitz}, after)
+            Assert.Equal(New Object() {Not before(0), Not before(1), Not before(2), Not before(3), 7, 17, before(6) + 1, before(7) + 1, after(8), "http://example.org/home", BlitzBasicStandIn}, after)
             Assert.NotEqual(before(8), after(8))
             ' Applied: the status bar follows its box, and the User Libs page lists the new path's libraries.
             Assert.Equal(after(0), OnUi(Function() Environment.StatusBar.Visible))

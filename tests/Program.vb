@@ -82,4 +82,56 @@ Public Module Program
         Return ProjectStudio.Framework.PlugIns.Collection.Cast(Of ProjectStudio.Collections.PlugIn).First(Function(p) p.ClassName = "PlugIns.BlitzBasicPlugIn").Assembly
     End Function
 
+    ''' <summary>The compiler stand-in's install folder, stubs/Blitz3D, that the tests point the BlitzBasic path at.</summary>
+    Public ReadOnly BlitzBasicStandIn As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Blitz3D"))
+
+    ''' <summary>The BlitzBasic plug-in's settings as it writes them into the settings file.</summary>
+    Public Function BlitzBasicSettings() As Xml.XmlDocument
+        Dim text As New IO.StringWriter
+        Using writer As New Xml.XmlTextWriter(text)
+            writer.WriteStartElement("General")
+            OnUi(Sub() BlitzBasicPlugIn().Settings.Save(writer))
+            writer.WriteEndElement()
+        End Using
+        Dim document As New Xml.XmlDocument
+        document.LoadXml(text.ToString())
+        Return document
+    End Function
+
+    ''' <summary>Loads the BlitzBasic settings elements as the settings file does; a Path element points the plug-in at a compiler folder, as Options does.</summary>
+    Public Sub LoadBlitzBasicSettings(ByVal elements As String)
+        Dim document As New Xml.XmlDocument
+        document.LoadXml("<General><BlitzBasic>" & elements & "</BlitzBasic></General>")
+        OnUi(Sub() BlitzBasicPlugIn().Settings.Load(document))
+    End Sub
+
+    ''' <summary>
+    ''' Closes the documents opened from the test's folder, and those that close picks, unmodified so
+    ''' no prompt shows; takes the folder's files off the recent files list.
+    ''' </summary>
+    Public Sub CloseDocumentsFrom(ByVal folder As String, Optional ByVal close As Func(Of Control, Boolean) = Nothing)
+        OnUi(Sub()
+                 For Each d As TD.SandDock.DockControl In ProjectStudio.Framework.Environment.DockingManager.Documents.Cast(Of TD.SandDock.DockControl).ToList()
+                     Dim content As Control = If(d.Controls.Count > 0, d.Controls(0), Nothing)
+                     Dim editor = TryCast(content, ProjectStudio.Gui.TabbedDocument.Editor)
+                     If (editor IsNot Nothing AndAlso editor.File.FilePath.StartsWith(folder)) OrElse (close IsNot Nothing AndAlso close(content)) Then
+                         If editor IsNot Nothing Then editor.SyntaxEditor.Document.Modified = False
+                         d.Close()
+                     End If
+                 Next
+                 For Each path As String In ProjectStudio.Framework.Environment.RecentFilesList.Cast(Of String).ToList()
+                     If path.StartsWith(folder) Then ProjectStudio.Framework.Environment.RecentFilesList.Remove(path)
+                 Next
+             End Sub)
+    End Sub
+
+    ''' <summary>Runs check on the window thread until it holds, for up to 20 seconds; False when it never did.</summary>
+    Public Function WaitFor(ByVal check As Func(Of Boolean)) As Boolean
+        For i As Integer = 1 To 200
+            If OnUi(check) Then Return True
+            Thread.Sleep(100)
+        Next
+        Return False
+    End Function
+
 End Module

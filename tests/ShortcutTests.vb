@@ -18,18 +18,7 @@ Public Class ShortcutTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        OnUi(Sub()
-                 For Each d As TD.SandDock.DockControl In Environment.DockingManager.Documents.Cast(Of TD.SandDock.DockControl).ToList()
-                     Dim editor = TryCast(If(d.Controls.Count > 0, d.Controls(0), Nothing), ProjectStudio.Gui.TabbedDocument.Editor)
-                     If editor IsNot Nothing AndAlso editor.File.FilePath.StartsWith(_folder) Then
-                         editor.SyntaxEditor.Document.Modified = False
-                         d.Close()
-                     End If
-                 Next
-                 For Each path As String In Environment.RecentFilesList.Cast(Of String).ToList()
-                     If path.StartsWith(_folder) Then Environment.RecentFilesList.Remove(path)
-                 Next
-             End Sub)
+        CloseDocumentsFrom(_folder)
         IO.Directory.Delete(_folder, True)
     End Sub
 

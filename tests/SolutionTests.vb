@@ -77,6 +77,16 @@ Public Class SolutionTests
         Environment.RecentProjectsList.Remove(solutionPath)
     End Sub
 
+    ''' <summary>Opens the solution, runs the step on the window thread with the Solution Explorer, the project and its node, then closes it.</summary>
+    Private Shared Sub InSolution(ByVal solutionPath As String, ByVal stepToRun As Action(Of ProjectStudio.Gui.DockableWindow.SolutionExplorer, Project, SolutionExplorerTreeNode))
+        Open(solutionPath)
+        Try
+            OnUi(Sub() stepToRun(DockableWindows.SolutionExplorer, Manager.Solution.Projects(0), CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)))
+        Finally
+            Close(solutionPath)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub NewSolutionWritesTheTemplateAndSaveProjectMovesItToTheChosenFolder()
         Dim location As String = NewFolder(), chosen As String = NewFolder()
@@ -153,14 +163,9 @@ Public Class SolutionTests
     <Fact>
     Public Sub SolutionExplorerFolderShowAllFilesExcludeIncludeUnloadReloadAndProperties()
         Dim solutionPath As String = WriteSolution()
-        Open(solutionPath)
-        Dim explorer = DockableWindows.SolutionExplorer
-        Dim grid As PropertyGrid = DockableWindows.Properties.PropertyGrid
-        Dim project As Project = Manager.Solution.Projects(0)
-        Try
-            OnUi(Sub()
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Dim grid As PropertyGrid = DockableWindows.Properties.PropertyGrid
                      Dim view As TreeView = Tree()
-                     Dim projectNode = CType(view.Nodes(0).Nodes(0), SolutionExplorerTreeNode)
                      explorer.SetPropertyGridFromNode(CType(view.Nodes(0), SolutionExplorerTreeNode), False)
                      Assert.Same(Manager.Solution.Properties, grid.SelectedObject)
 
@@ -191,9 +196,6 @@ Public Class SolutionTests
                      explorer.IncludeNode(fileNode)
                      Assert.Equal(Collections.File.StatusType.Standard, codeFile.Status)
                  End Sub)
-        Finally
-            Close(solutionPath)
-        End Try
     End Sub
 
     ''' <summary>Add Existing Item as Buttons.AddExistingItem does once its file dialog returns.</summary>
@@ -202,11 +204,8 @@ Public Class SolutionTests
         Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
         Dim outside As String = Path.Combine(NewFolder(), "Extra.bb")
         IO.File.WriteAllText(outside, "Print 2")
-        Open(solutionPath)
-        Dim explorer = DockableWindows.SolutionExplorer
-        Try
-            OnUi(Sub()
-                     AddFolder(explorer, CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode))
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     AddFolder(explorer, projectNode)
                      Assert.True(explorer.AddExistingItemAsFileNode(outside))
                      Dim added = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
                      Assert.Equal("NewFolder1", added.Parent.Text)
@@ -214,20 +213,13 @@ Public Class SolutionTests
                      Assert.True(IO.File.Exists(Path.Combine(folder, "NewFolder1", "Extra.bb")))
                      Assert.Equal(2, Manager.Files.Count)
                  End Sub)
-        Finally
-            Close(solutionPath)
-        End Try
     End Sub
 
     ''' <summary>Rename through the tree's label edit: the file, then the folder it was cut and pasted into.</summary>
     <Fact>
     Public Sub SolutionExplorerRenameMovesTheFileAndTheFolderOnDisk()
         Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
-        Open(solutionPath)
-        Dim explorer = DockableWindows.SolutionExplorer
-        Try
-            OnUi(Sub()
-                     Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
                      Dim fileNode = Child(projectNode, "Main.bb")
                      Dim codeFile = CType(fileNode.Properties, Collections.File)
                      Tree().SelectedNode = fileNode
@@ -245,21 +237,13 @@ Public Class SolutionTests
                      Assert.Equal(Path.Combine(folder, "Code", "Start.bb"), codeFile.FilePath)
                      Assert.True(IO.File.Exists(codeFile.FilePath))
                  End Sub)
-        Finally
-            Close(solutionPath)
-        End Try
     End Sub
 
     ''' <summary>Delete past its confirming message box (left to a screen check): the file and the folder go from disk and tree.</summary>
     <Fact>
     Public Sub SolutionExplorerDeleteRemovesTheFileAndTheFolderAndResetsTheStartupObject()
         Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
-        Open(solutionPath)
-        Dim explorer = DockableWindows.SolutionExplorer
-        Dim project As Project = Manager.Solution.Projects(0)
-        Try
-            OnUi(Sub()
-                     Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
                      Assert.True(explorer.ExcludeFileNode(Child(projectNode, "Main.bb"), True))
                      Assert.False(IO.File.Exists(Path.Combine(folder, "Main.bb")))
                      Assert.Null(Child(projectNode, "Main.bb"))
@@ -272,20 +256,13 @@ Public Class SolutionTests
                      Assert.Null(Child(projectNode, "NewFolder1"))
                      Assert.Empty(project.Folders)
                  End Sub)
-        Finally
-            Close(solutionPath)
-        End Try
     End Sub
 
     ''' <summary>Copy and paste a file, cut and paste a folder, drag a file onto a folder.</summary>
     <Fact>
     Public Sub SolutionExplorerCopyCutPasteAndDragDropMoveFilesAndFoldersBetweenFolders()
         Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
-        Open(solutionPath)
-        Dim explorer = DockableWindows.SolutionExplorer
-        Try
-            OnUi(Sub()
-                     Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
                      Dim fileNode = Child(projectNode, "Main.bb")
                      Dim first = AddFolder(explorer, projectNode)
                      Dim second = AddFolder(explorer, projectNode)
@@ -315,9 +292,6 @@ Public Class SolutionTests
                      Assert.True(IO.File.Exists(Path.Combine(folder, "NewFolder2", "Main.bb")))
                      Assert.False(IO.File.Exists(Path.Combine(folder, "Main.bb")))
                  End Sub)
-        Finally
-            Close(solutionPath)
-        End Try
     End Sub
 
     ''' <summary>Set As Startup Project and Set As Startup Object, which the file menu offers only for a project member.</summary>
@@ -325,12 +299,7 @@ Public Class SolutionTests
     Public Sub SolutionExplorerSetsTheStartupProjectAndTheStartupObject()
         Dim solutionPath As String = WriteSolution()
         IO.File.WriteAllText(Path.Combine(Path.GetDirectoryName(solutionPath), "Other.bb"), "Print 2")
-        Open(solutionPath)
-        Dim explorer = DockableWindows.SolutionExplorer
-        Dim project As Project = Manager.Solution.Projects(0)
-        Try
-            OnUi(Sub()
-                     Dim projectNode = CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode)
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
                      Manager.Solution.Properties.StartupProjectRef = Nothing
                      Tree().SelectedNode = projectNode
                      Click(explorer, "mbiProjectSetAsStartupProject_Activate")
@@ -351,18 +320,12 @@ Public Class SolutionTests
                      Assert.True(otherNode.NodeFont.Bold)
                      Assert.False(Child(projectNode, "Main.bb").NodeFont.Bold)
                  End Sub)
-        Finally
-            Close(solutionPath)
-        End Try
     End Sub
 
     <Fact>
     Public Sub ConfigurationManagerListsTheProjectsAndSetsTheActiveConfiguration()
         Dim solutionPath As String = WriteSolution()
-        Open(solutionPath)
-        Dim project As Project = Manager.Solution.Projects(0)
-        Try
-            OnUi(Sub()
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
                      Using form As New ConfigurationManager
                          Dim rows As DataGridView = Part(Of DataGridView)(form, "dgvConfiguration")
                          Assert.Equal(1, rows.Rows.Count)
@@ -374,9 +337,6 @@ Public Class SolutionTests
                          Assert.False(Manager.Solution.Saved)
                      End Using
                  End Sub)
-        Finally
-            Close(solutionPath)
-        End Try
     End Sub
 
     <Fact>

@@ -54,19 +54,6 @@ Public Class StartAndSettingsTests
              End Sub)
     End Sub
 
-    ''' <summary>Points the BlitzBasic plug-in at a compiler folder, as Options does; returns the old one.</summary>
-    Private Shared Function BlitzBasicPath(ByVal path As String) As String
-        Dim plugIn = PlugIns.Collection.Cast(Of Collections.PlugIn).First(Function(p) p.ClassName = "PlugIns.BlitzBasicPlugIn").Assembly
-        Dim saved As New IO.StringWriter
-        Using writer As New Xml.XmlTextWriter(saved)
-            plugIn.Settings.Save(writer)
-        End Using
-        Dim settings As New Xml.XmlDocument
-        settings.LoadXml("<General><BlitzBasic><Path>" & path & "</Path></BlitzBasic></General>")
-        OnUi(Sub() plugIn.Settings.Load(settings))
-        Return New Xml.XmlDocument With {.InnerXml = saved.ToString()}.SelectSingleNode("//Path").InnerText
-    End Function
-
     <Fact>
     Public Sub StartLoadsThePlugInsAndOpensTheMainWindowWithTheStartPage()
         Dim ide = Program.Ide()
@@ -150,7 +137,8 @@ Public Class StartAndSettingsTests
 
     <Fact>
     Public Sub TaskListShowsCommentTasksGoesToTheirLineAndKeepsUserTasks()
-        Dim saved = BlitzBasicPath(IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Blitz3D")))
+        Dim saved = BlitzBasicSettings()
+        LoadBlitzBasicSettings("<Path>" & BlitzBasicStandIn & "</Path>")
         Try
             OpenSolution("Graphics 640, 480" & vbLf & vbLf & "; TODO fix this" & vbLf & "End" & vbLf)
             Dim taskList = DockableWindows.TaskList()
@@ -160,10 +148,7 @@ Public Class StartAndSettingsTests
                      taskList.LoadTasks(TaskListTypes.Comments)
                      Tasks.RefreshCommentTokens()
                  End Sub)
-            For i = 1 To 100
-                If OnUi(Function() Not worker.IsBusy AndAlso grid.Rows.Count > 0 AndAlso CStr(grid.Rows(0).Cells("Description").Value).Trim() = "TODO fix this") Then Exit For
-                Threading.Thread.Sleep(50)
-            Next
+            Assert.True(WaitFor(Function() Not worker.IsBusy AndAlso grid.Rows.Count > 0 AndAlso CStr(grid.Rows(0).Cells("Description").Value).Trim() = "TODO fix this"))
             OnUi(Sub()
                      Assert.Equal("TODO fix this", CStr(grid.Rows(0).Cells("Description").Value).Trim())
                      Assert.Equal(3, grid.Rows(0).Cells("Line").Value)
@@ -189,7 +174,7 @@ Public Class StartAndSettingsTests
                  End Sub)
         Finally
             CloseSolution()
-            BlitzBasicPath(saved)
+            OnUi(Sub() BlitzBasicPlugIn().Settings.Load(saved))
         End Try
     End Sub
 
@@ -204,11 +189,7 @@ Public Class StartAndSettingsTests
                      timer.Interval = 100
                  End Sub)
             ' The file is read once the editor is saved: a read while it is written makes the save fail.
-            For i = 1 To 100
-                If Not OnUi(Function() TabbedDocuments.ActiveEditor().Modified) Then Exit For
-                Threading.Thread.Sleep(50)
-            Next
-            Assert.False(OnUi(Function() TabbedDocuments.ActiveEditor().Modified))
+            Assert.True(WaitFor(Function() Not TabbedDocuments.ActiveEditor().Modified))
             Assert.StartsWith("Cls", IO.File.ReadAllText(bb))
         Finally
             AutoSave.Interval = AutoSave.Interval

@@ -19,15 +19,6 @@ Public Class WindowsAndWebTests
         Return folder
     End Function
 
-    ''' <summary>Runs check on the window thread until it holds, for up to 20 seconds.</summary>
-    Private Shared Function WaitFor(ByVal check As Func(Of Boolean)) As Boolean
-        For i As Integer = 1 To 200
-            If OnUi(check) Then Return True
-            Threading.Thread.Sleep(100)
-        Next
-        Return False
-    End Function
-
     Private Shared Function StartPageBrowser() As Madisoft.Controls.WebBrowser
         Dim page = Environment.DockingManager.Documents.Select(Function(d) d.Controls(0)).OfType(Of StartPage)().First()
         Return page.Controls.OfType(Of Madisoft.Controls.WebBrowser)().Single()

@@ -165,18 +165,24 @@ Namespace ActiproSoftware.SyntaxEditor
       ReplaceCore(offset, length, text, False, True, source, -1, typing)
     End Sub
 
+    ''' <summary>How many characters the two texts share at the start, and then at the end of what is left.</summary>
+    Friend Shared Sub CommonEnds(ByVal old As String, ByVal text As String, ByRef prefix As Integer, ByRef suffix As Integer)
+      prefix = 0
+      While prefix < old.Length AndAlso prefix < text.Length AndAlso old(prefix) = text(prefix)
+        prefix += 1
+      End While
+      suffix = 0
+      While suffix < old.Length - prefix AndAlso suffix < text.Length - prefix AndAlso old(old.Length - 1 - suffix) = text(text.Length - 1 - suffix)
+        suffix += 1
+      End While
+    End Sub
+
     ''' <summary>Replaces a range with new text, changing only the part that differs.</summary>
     Friend Sub ReplaceMinimal(ByVal offset As Integer, ByVal length As Integer, ByVal text As String)
       Dim old As String = _state.Text.Substring(offset, length)
       text = Normalize(text)
-      Dim prefix As Integer = 0
-      While prefix < old.Length AndAlso prefix < text.Length AndAlso old(prefix) = text(prefix)
-        prefix += 1
-      End While
-      Dim suffix As Integer = 0
-      While suffix < old.Length - prefix AndAlso suffix < text.Length - prefix AndAlso old(old.Length - 1 - suffix) = text(text.Length - 1 - suffix)
-        suffix += 1
-      End While
+      Dim prefix, suffix As Integer
+      CommonEnds(old, text, prefix, suffix)
       If old.Length - prefix - suffix > 0 OrElse text.Length - prefix - suffix > 0 Then
         ReplaceText(offset + prefix, old.Length - prefix - suffix, text.Substring(prefix, text.Length - prefix - suffix))
       End If

@@ -272,14 +272,8 @@ Namespace ActiproSoftware.SyntaxEditor
       Dim boxText As String = _box.Text
       Dim text As String = Document.Normalize(boxText)
       Dim old As String = _document.Text
-      Dim prefix As Integer = 0
-      While prefix < old.Length AndAlso prefix < text.Length AndAlso old(prefix) = text(prefix)
-        prefix += 1
-      End While
-      Dim suffix As Integer = 0
-      While suffix < old.Length - prefix AndAlso suffix < text.Length - prefix AndAlso old(old.Length - 1 - suffix) = text(text.Length - 1 - suffix)
-        suffix += 1
-      End While
+      Dim prefix, suffix As Integer
+      Document.CommonEnds(old, text, prefix, suffix)
       If _document.ReadOnly Then
         text = old
       ElseIf prefix + suffix < Math.Max(old.Length, text.Length) Then
