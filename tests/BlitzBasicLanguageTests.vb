@@ -191,6 +191,22 @@ Public Class BlitzBasicLanguageTests
     End Sub
 
     <Fact>
+    Public Sub InsertSnippetOffersTheSnippetsShippedWithTheProgram()
+        Dim editor = OpenProgram("Global g" & vbLf)
+        OnUi(Sub()
+                 Dim se = editor.SyntaxEditor
+                 se.Caret.Offset = se.Document.Text.Length
+                 Buttons.DisplayCodeSnippets()
+                 Dim popup = DirectCast(GetType(IntelliPromptCodeSnippets).GetField("_popup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(se.IntelliPrompt.CodeSnippets), Control)
+                 Dim list = popup.Controls.OfType(Of ListBox).Single()
+                 Assert.Subset(New HashSet(Of String)(list.Items.Cast(Of Object).Select(Function(i) i.ToString())), New HashSet(Of String)({"For ... Next", "Function ... End Function"}))
+                 list.SelectedIndex = list.FindStringExact("Function ... End Function")
+                 Press(se, Keys.Enter)
+                 Assert.Matches("^Global g\s+Function Name\(\)\s+End Function$", se.Document.Text)
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub KeywordsComeFromTheCompilersDumpAndFillTheReservedWords()
         Dim keywords As KeywordTokenCollection = Language().SyntaxLanguage.LanguageKeywords
         Dim graphics = keywords("Graphics")
