@@ -13,6 +13,10 @@ Public Class OptionsAndPlugInTests
         Return list.Cast(Of OptionsTreeNode).SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
     End Function
 
+    Private Shared Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controls(c)))
+    End Function
+
     ''' <summary>
     ''' Opens Tools > Options (shown without its modal loop), shows each page in turn as a click on
     ''' its tree node does, lets edit change it, and clicks OK.
@@ -105,6 +109,54 @@ Public Class OptionsAndPlugInTests
             IO.File.Delete(file & ".test")
             IO.File.Delete(file & ".saved")
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheBlitzBasicPathBoxKeepsEveryTypedCharacter()
+        Program.Ide()
+        Dim path As String = "/tmp/x-1.2/stubs/Blitz3D"
+        Dim typed = OnUi(Function()
+                             Dim dialog As New Gui.Forms.Options
+                             dialog.Show()
+                             Dim tree = Find(Of TreeView)(dialog, "tvwOptions")
+                             tree.SelectedNode = Nodes(tree.Nodes).First(Function(n) n.Nodes.Count = 0 AndAlso n.Component.Id = "BlitzBasicGeneral")
+                             Dim box = Find(Of TextBox)(dialog, "txtBlitzBasicPath")
+                             Dim before As String = box.Text
+                             box.Clear()
+                             ' Each key reaches the box as a keyboard's key-down and character messages do.
+                             Dim wndProc = GetType(TextBox).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                             For Each ch As Char In path
+                                 Dim key As Keys = If(Char.IsLetterOrDigit(ch), CType(AscW(Char.ToUpper(ch)), Keys), If(ch = "/"c, Keys.OemQuestion, If(ch = "-"c, Keys.OemMinus, Keys.OemPeriod)))
+                                 wndProc.Invoke(box, {Message.Create(box.Handle, &H100, CType(key, IntPtr), IntPtr.Zero)})
+                                 wndProc.Invoke(box, {Message.Create(box.Handle, &H102, CType(AscW(ch), IntPtr), IntPtr.Zero)})
+                             Next
+                             Dim result As String = box.Text
+                             box.Text = before
+                             dialog.Close()
+                             dialog.Dispose()
+                             Return result
+                         End Function)
+        Assert.Equal(path, typed)
+    End Sub
+
+    <Fact>
+    Public Sub EveryPageShowsAllItsControlsInsideTheDialog()
+        Program.Ide()
+        Dim cut = OnUi(Function()
+                           Dim dialog As New Gui.Forms.Options
+                           dialog.Show()
+                           Dim tree = Find(Of TreeView)(dialog, "tvwOptions")
+                           Dim result As New List(Of String)
+                           For Each node In Nodes(tree.Nodes).Where(Function(n) n.Nodes.Count = 0).ToList()
+                               tree.SelectedNode = node
+                               ' Each shown control, the page and its panel too, lies wholly inside what its parent shows.
+                               result.AddRange(From c In Controls(dialog) Where c.Visible AndAlso Not c.Parent.ClientRectangle.Contains(c.Bounds) Select node.Text & "/" & c.Name)
+                           Next
+                           dialog.Close()
+                           dialog.Dispose()
+                           Return result
+                       End Function)
+        Assert.Empty(cut)
     End Sub
 
     <Fact>

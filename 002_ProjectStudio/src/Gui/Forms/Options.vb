@@ -392,6 +392,10 @@ Public Class Options
       ' removed, so the count briefly reaches 2. If the selected panel is already the one showing,
       ' it is neither re-added nor selected.
       If Me.pnlComponent.Controls.Count = 0 Or (Me.pnlComponent.Controls.Count > 0 AndAlso Not Me.pnlComponent.Controls(0).Equals(node.Component)) Then
+        ' The page, designed with a fixed size, fills the panel, which grows with the dialog's font
+        ' as the page's controls do.
+        node.Component.MaximumSize = Drawing.Size.Empty
+        node.Component.Dock = DockStyle.Fill
         Me.pnlComponent.Controls.Add(node.Component)
         If pnlComponent.Controls.Count = 2 Then
           pnlComponent.Controls.RemoveAt(0)

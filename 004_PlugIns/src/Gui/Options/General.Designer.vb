@@ -70,7 +70,7 @@ Partial Class General
         Me.txtBlitzBasicPath.Name = "txtBlitzBasicPath"
         Me.txtBlitzBasicPath.Size = New System.Drawing.Size(336, 20)
         Me.txtBlitzBasicPath.TabIndex = 2
-        Me.txtBlitzBasicPath.TextEntryStyle = ProjectStudio.Gui.Controls.AdvancedTextBox.TextBoxStyle.Text
+        Me.txtBlitzBasicPath.TextEntryStyle = ProjectStudio.Gui.Controls.AdvancedTextBox.TextBoxStyle.Standard
         '
         'lblBlitzBasicPath
         '
