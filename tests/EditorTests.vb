@@ -276,4 +276,28 @@ Public Class EditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub OpenContainingFolderStartsTheFileExplorerStandInWithTheFilesFolder()
+        ' The README's start command puts the stand-in's folder on the PATH.
+        Dim standIn As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Explorer"))
+        System.Environment.SetEnvironmentVariable("PATH", standIn & IO.Path.PathSeparator & System.Environment.GetEnvironmentVariable("PATH"))
+        Dim editor = OpenNew("folder.txt", "x")
+        OnUi(Sub() Click(Program.Ide(), "mbiTabDocOpenContainingFolder_Activate"))
+        ' The stand-in's command line, as /proc shows it once the script has started it through mono.
+        Dim started As String = standIn & "/bin/explorer.exe" & vbNullChar & editor.File.Path & vbNullChar
+        Dim explorer As String = Nothing
+        Assert.True(WaitFor(Function()
+                                explorer = IO.Directory.GetDirectories("/proc").FirstOrDefault(
+                                    Function(p)
+                                        Try
+                                            Return IO.File.ReadAllText(p & "/cmdline").EndsWith(started)
+                                        Catch ex As Exception
+                                            Return False
+                                        End Try
+                                    End Function)
+                                Return explorer IsNot Nothing
+                            End Function))
+        Process.GetProcessById(CInt(IO.Path.GetFileName(explorer))).Kill()
+    End Sub
+
 End Class
