@@ -61,6 +61,25 @@ Public Class SolutionTests
         Return node.Nodes.Cast(Of SolutionExplorerTreeNode).FirstOrDefault(Function(n) n.Text = text)
     End Function
 
+    ''' <summary>Runs the steps, answering each modal box they show (message box or save prompt) with the answer as a click on its button would; gives the boxes' captions.</summary>
+    Private Shared Function Answering(ByVal answer As DialogResult, ByVal steps As Action) As List(Of String)
+        Dim captions As New List(Of String)
+        Dim timer As Windows.Forms.Timer = OnUi(Function() New Windows.Forms.Timer With {.Interval = 50})
+        AddHandler timer.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                                       captions.Add(box.Text)
+                                       box.DialogResult = answer
+                                   Next
+                               End Sub
+        OnUi(Sub() timer.Start())
+        Try
+            steps()
+        Finally
+            OnUi(Sub() timer.Dispose())
+        End Try
+        Return captions
+    End Function
+
     ''' <summary>Opens as the command line, the recent list and LoadLastSolution do.</summary>
     Private Shared Sub Open(ByVal solutionPath As String)
         Program.Ide()
@@ -256,6 +275,63 @@ Public Class SolutionTests
                      Assert.Null(Child(projectNode, "NewFolder1"))
                      Assert.Empty(project.Folders)
                  End Sub)
+    End Sub
+
+    ''' <summary>Unload and Reload rebuild the project's nodes; a property change and Save All then write the .psproj with its folder.</summary>
+    <Fact>
+    Public Sub SolutionExplorerReloadedProjectSavesItsFolders()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        Dim captions = Answering(DialogResult.No, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Dim folderNode = AddFolder(explorer, projectNode)
+                     Tree().SelectedNode = Child(projectNode, "Main.bb")
+                     Click(explorer, "mnuPopupCut_Activate")
+                     Tree().SelectedNode = folderNode
+                     Click(explorer, "mnuPopupPaste_Activate")
+                     Click(Program.Ide(), "mbiSaveAll_Activate")
+                     Tree().SelectedNode = projectNode
+                     Click(explorer, "mbiProjectUnloadProject_Activate")
+                     Click(explorer, "mnuUnloadedReloadProject_Activate")
+                     project.Properties.Description = "Reloaded"
+                     Click(Program.Ide(), "mbiSaveAll_Activate")
+                 End Sub))
+        Assert.Empty(captions)
+        Dim saved As String = IO.File.ReadAllText(Path.Combine(folder, "App.psproj"))
+        Assert.Contains("<Description>Reloaded</Description>", saved)
+        Assert.Contains("<Path>NewFolder1</Path>", saved)
+    End Sub
+
+    ''' <summary>Delete on a folder of four files, its box answered OK: none of them stays in the project.</summary>
+    <Fact>
+    Public Sub SolutionExplorerDeleteOnAFolderTakesAllItsFilesOutOfTheProject()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        Answering(DialogResult.OK, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Dim folderNode = AddFolder(explorer, projectNode)
+                     For Each name As String In {"A.bb", "B.bb", "C.bb", "D.bb"}
+                         IO.File.WriteAllText(Path.Combine(folder, "NewFolder1", name), "Print 1")
+                         Tree().SelectedNode = folderNode
+                         Assert.True(explorer.AddExistingItemAsFileNode(Path.Combine(folder, "NewFolder1", name)))
+                     Next
+                     Tree().SelectedNode = folderNode
+                     Click(explorer, "mnuPopupDelete_Activate")
+                     Assert.Null(Child(projectNode, "NewFolder1"))
+                     Assert.Single(Manager.Files.Cast(Of Collections.File))
+                 End Sub))
+        CloseDocumentsFrom(folder)
+        Assert.DoesNotContain("NewFolder1", IO.File.ReadAllText(Path.Combine(folder, "App.psproj")))
+    End Sub
+
+    ''' <summary>Remove on an unloaded project, its box answered Yes: the project leaves the solution, the tree and the .pssln.</summary>
+    <Fact>
+    Public Sub SolutionExplorerRemoveOnAnUnloadedProjectTakesItOutOfTheSolution()
+        Dim solutionPath As String = WriteSolution()
+        Answering(DialogResult.Yes, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Tree().SelectedNode = projectNode
+                     Click(explorer, "mbiProjectUnloadProject_Activate")
+                     Click(explorer, "mnuUnloadedRemove_Activate")
+                     Assert.Empty(Manager.Solution.Projects)
+                     Assert.Empty(Tree().Nodes(0).Nodes)
+                 End Sub))
+        Assert.DoesNotContain("App.psproj", IO.File.ReadAllText(solutionPath))
     End Sub
 
     ''' <summary>Copy and paste a file, cut and paste a folder, drag a file onto a folder.</summary>

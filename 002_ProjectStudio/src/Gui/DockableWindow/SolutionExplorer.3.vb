@@ -470,6 +470,8 @@ Partial Public Class SolutionExplorer
     Private Sub mnuUnloadedRemove_Activate(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles mnuUnloadedRemove.Activate
 
+        ExcludeNode(False)
+
     End Sub
 
 #End Region 'ProjectUnloaded popup menu items
@@ -645,6 +647,8 @@ Partial Public Class SolutionExplorer
     ''' </summary>
     Private Sub BuildProjectNode(ByVal project As Project, ByVal solutionNode As SolutionExplorerTreeNode)
         Dim projectNode As New SolutionExplorerTreeNode()
+        ' The folders of the nodes built before have left the tree; the build adds the current ones.
+        project.Folders.Clear()
 
         projectNode.Text = project.Properties.Name
         projectNode.NodeType = SolutionExplorerTreeNode.NodeTypes.Project

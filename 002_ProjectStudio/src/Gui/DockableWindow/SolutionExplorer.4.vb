@@ -537,7 +537,8 @@ Partial Public Class SolutionExplorer
     Sub ExcludeFolderNode(ByVal node As SolutionExplorerTreeNode, ByVal deleteItems As Boolean)
         ' Children are handled before the folder itself. The first file that cannot be excluded
         ' stops the whole walk, and the folder and its remaining children stay in place.
-        For Each childNode As SolutionExplorerTreeNode In node.Nodes
+        ' The walk goes over a copy, since each exclusion removes its child node.
+        For Each childNode As SolutionExplorerTreeNode In node.Nodes.Cast(Of SolutionExplorerTreeNode).ToList()
             Select Case childNode.NodeType
                 Case SolutionExplorerTreeNode.NodeTypes.Folder
                     ExcludeFolderNode(childNode, deleteItems)
