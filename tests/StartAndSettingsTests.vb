@@ -179,6 +179,36 @@ Public Class StartAndSettingsTests
     End Sub
 
     <Fact>
+    Public Sub TaskPriorityEditorSetsHighAndLowAndTheSolutionSavesThem()
+        OpenSolution("End" & vbLf)
+        Dim taskList = DockableWindows.TaskList()
+        Dim grid = taskList.DataGridView
+        Try
+            OnUi(Sub()
+                     taskList.LoadTasks(TaskListTypes.UserTasks)
+                     grid.CreateTask()
+                     grid.EditingControl.Text = "a task"
+                     grid.EndEdit()
+                 End Sub)
+            For Each priority In {Gui.Controls.TaskPriorityTypes.High, Gui.Controls.TaskPriorityTypes.Low}
+                OnUi(Sub()
+                         ' Entering the cell sends F2; BeginEdit is what F2 runs.
+                         grid.CurrentCell = grid.Rows(0).Cells("Priority")
+                         grid.BeginEdit(True)
+                         CType(grid.EditingControl, ComboBox).SelectedIndex = priority - 1
+                         grid.EndEdit()
+                         Assert.Equal(CInt(priority), grid.Rows(0).Cells("Priority").Value)
+                         taskList.SaveTasks()
+                         Manager.SaveSolutionToXmlFile()
+                     End Sub)
+                Assert.Contains("<Priority>" & CInt(priority) & "</Priority>", IO.File.ReadAllText(IO.Path.Combine(_folder, "S.pssln")))
+            Next
+        Finally
+            CloseSolution()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AutoSaveTimerSavesChangedFilesOnTheWindowThread()
         Dim bb = OpenSolution("End" & vbLf)
         Dim timer = CType(GetType(AutoSave).GetProperty("_tmrAutoSave", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Timers.Timer)

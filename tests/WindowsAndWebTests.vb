@@ -182,6 +182,24 @@ Public Class WindowsAndWebTests
     End Sub
 
     <Fact>
+    Public Sub NewTabGroupLeavesTheMovedDocumentActiveForTheMenusAndClose()
+        Program.Ide()
+        Try
+            OpenFiles("alpha.txt", "delta.xml")
+            OnUi(Sub() Buttons.NewVerticalTabGroup())
+            Assert.True(OnUi(Function() PopUp("mbrWindow")).Single(Function(i) i.Text.Contains("delta.xml")).Checked)
+            Dim items = OnUi(Function() PopUp("mbrTabbedDocument"))
+            Assert.Contains("delta.xml", items.Single(Function(i) i.Text.StartsWith("Save")).Text)
+            OnUi(Sub() Click(items.Single(Function(i) i.Text = "Close")))
+            Dim open = OnUi(Function() Environment.DockingManager.Documents.Select(Function(d) d.Text).ToArray())
+            Assert.DoesNotContain("delta.xml", open)
+            Assert.Contains("alpha.txt", open)
+        Finally
+            CloseDocuments()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TabMenuSavesAndClosesAllButTheActiveDocument()
         Program.Ide()
         Try

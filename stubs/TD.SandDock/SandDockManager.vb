@@ -247,10 +247,10 @@ Namespace TD.SandDock
         End Sub
 
         Friend Sub SetActive(ByVal dc As DockControl)
+            If dc.Group IsNot Nothing AndAlso dc.Group.IsDocument Then _activeDocumentGroup = dc.Group
             If dc Is _active Then Return
             Dim old As DockControl = _active
             _active = dc
-            If dc.Group IsNot Nothing AndAlso dc.Group.IsDocument Then _activeDocumentGroup = dc.Group
             If old?.Group IsNot Nothing Then old.Group.View.Invalidate()
             dc.Group?.View.Invalidate()
             If _popupGroup IsNot Nothing AndAlso dc.Group IsNot _popupGroup Then HidePopup()

@@ -50,7 +50,6 @@ Namespace Gui.Controls.TaskList
 		End Function
 
 		Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-			MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
 			Dim control As DataGridViewTaskPriorityEditingControl = CType(Me.DataGridView.EditingControl, DataGridViewTaskPriorityEditingControl)
 			' The editor receives the priority as the text form of its integer value.
 			control.ValueMember = CStr(Me.Value)
