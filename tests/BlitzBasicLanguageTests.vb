@@ -116,6 +116,35 @@ Public Class BlitzBasicLanguageTests
     End Sub
 
     <Fact>
+    Public Sub CollapsedNodesShowAsTheirLabelsAndTheCaretGoToLineAndSaveKeepToTheDocument()
+        Dim editor = OpenProgram()
+        Dim collapsed As String = " Type Foo ... " & vbLf & " Setup " & vbLf & "Global g = Bar(1, ""x"")" & vbLf
+        OnUi(Sub()
+                 Dim se = editor.SyntaxEditor, box = se.Controls.OfType(Of RichTextBox)().First()
+                 se.Caret.Offset = Source.IndexOf("Plot")
+                 Buttons.ToggleOutliningExpansion()
+                 Assert.Equal(Source.Replace("Function Bar(a, b$)" & vbLf & " Plot a, 1" & vbLf & "End Function", " Function Bar ... "), box.Text)
+                 Buttons.ToggleOutliningExpansion()
+                 Assert.Equal(Source, box.Text)
+                 Buttons.ToggleAllOutlining()
+                 Assert.Equal(collapsed, box.Text)
+                 Buttons.ToggleAllOutlining()
+                 Assert.Equal(Source, box.Text)
+                 Buttons.CollapseToDefinitions()
+                 Assert.Equal(collapsed, box.Text)
+                 Using form As New ProjectStudio.Gui.Forms.GoToLine(se)
+                     form.Controls.Find("txtLineNumber", True)(0).Text = "9"
+                     Click(form, "btnOk_Click")
+                 End Using
+                 Assert.Equal(collapsed.IndexOf("Global"), box.SelectionStart)
+                 GetType(SyntaxEditor).GetMethod("Box_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(se, {box, New KeyPressEventArgs("x"c)})
+                 Buttons.SaveFile()
+                 Assert.Equal(collapsed.Replace("Global", "xGlobal"), box.Text)
+             End Sub)
+        Assert.Equal(Source.Replace("Global", "xGlobal"), IO.File.ReadAllText(editor.File.FilePath).Replace(vbCr, ""))
+    End Sub
+
+    <Fact>
     Public Sub IntelliSenseListsQuickInfoParameterInfoAndGoesToDefinition()
         Dim editor = OpenProgram()
         OnUi(Sub()

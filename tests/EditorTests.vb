@@ -197,6 +197,34 @@ Public Class EditorTests
         Assert.False(editor.SyntaxEditor.Document.Lines(0).LineIndicators.Contains(ActiproSoftware.SyntaxEditor.BookmarkLineIndicator.DefaultName))
     End Sub
 
+    <Fact>
+    Public Sub ViewWhiteSpaceMarksSpacesAndTabsInTheViewOnly()
+        Dim editor = OpenNew("space.txt", "a b" & vbTab & "c" & vbLf)
+        OnUi(Sub()
+                 Dim box = editor.SyntaxEditor.Controls.OfType(Of RichTextBox)().First()
+                 Buttons.ToggleWhitespaceSpaces()
+                 Assert.Equal("a·b→c" & vbLf, box.Text)
+                 Assert.Equal("a b" & vbTab & "c" & vbLf, editor.SyntaxEditor.Document.Text)
+                 Buttons.ToggleWhitespaceSpaces()
+                 Assert.Equal("a b" & vbTab & "c" & vbLf, box.Text)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SplitShowsASecondViewOfTheDocumentAndRemoveSplitLeavesOne()
+        Dim editor = OpenNew("split.txt", "one" & vbLf)
+        Dim views = Function() editor.SyntaxEditor.Controls.Cast(Of Control)().SelectMany(Function(c) If(TypeOf c Is RichTextBox, {c}, c.Controls.Cast(Of Control)())).Where(Function(c) c.Visible).OrderBy(Function(c) c.PointToScreen(Point.Empty).Y).ToList()
+        OnUi(Sub()
+                 Buttons.Split()
+                 Dim shown = views()
+                 Assert.Equal(2, shown.Count)
+                 DirectCast(shown(1), RichTextBox).SelectedText = "two "
+                 Assert.Equal("two one" & vbLf, shown(0).Text)
+                 Buttons.Split()
+                 Assert.Single(views())
+             End Sub)
+    End Sub
+
     ''' <summary>Sets a Find and Replace pane control by name, as the user fills it in.</summary>
     Private Shared Function PaneControl(Of T As Control)(ByVal name As String) As T
         Return DirectCast(DockableWindows.FindAndReplace().Controls.Find(name, True)(0), T)

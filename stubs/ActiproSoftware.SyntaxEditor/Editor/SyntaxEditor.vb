@@ -1,7 +1,10 @@
 ' A small stand-in for ActiproSoftware SyntaxEditor 4.x, written from this project's callers,
 ' with only the members they use: the editor control. It shows its Document's text in a plain
 ' RichTextBox, which gives typing, selection, caret and scrolling; the Document holds the text
-' (with "\n" line ends, which the box keeps offset for offset) and the box is kept in step with it.
+' (with "\n" line ends) and the box is kept in step with it. The box shows the view of the text:
+' each collapsed outlining node as its label, and spaces and tabs as marks while they are visible;
+' box offsets and document offsets are mapped through the labels. A split shows a second editor
+' on the same document above the box.
 
 Namespace ActiproSoftware.SyntaxEditor
 
@@ -20,6 +23,13 @@ Namespace ActiproSoftware.SyntaxEditor
     Private _overwriteMode As Boolean
     Private _wordWrap As WordWrapType
     Private _scrollBarType As ScrollBarType
+    Private _spacesVisible As Boolean
+    Private _tabsVisible As Boolean
+    Private _splitPosition As Integer
+    Private _split As SyntaxEditor
+    ''' <summary>The text the box shows, and its collapsed nodes: document start and end, then box start and end of the label.</summary>
+    Private _viewText As String = ""
+    Private ReadOnly _folds As New List(Of Integer())
 
     Public Event DocumentTextChanged As EventHandler(Of DocumentModificationEventArgs)
     Public Event DocumentModifiedChanged As EventHandler
@@ -68,16 +78,49 @@ Namespace ActiproSoftware.SyntaxEditor
     Public Property IndicatorMarginVisible As Boolean = True
     Public Property SelectionMarginWidth As Integer
     Public Property ContentDividersVisible As Boolean
-    Public Property WhitespaceSpacesVisible As Boolean
-    Public Property WhitespaceTabsVisible As Boolean
     Public Property WhitespaceLineEndsVisible As Boolean
     Public Property WordWrapGlyphVisible As Boolean
     Public Property VirtualSpaceAtDocumentEndEnabled As Boolean
     Public Property VerticalScrollBarHintEnabled As Boolean
     Public Property SplitType As SyntaxEditorSplitType
-    Public Property HorizontalSplitPosition As Integer
     Public Property IndentType As IndentType = IndentType.Block
     Public Property Renderer As SyntaxEditorRenderer = New VisualStudio2005SyntaxEditorRenderer()
+
+    Public Property WhitespaceSpacesVisible As Boolean
+      Get
+        Return _spacesVisible
+      End Get
+      Set(ByVal value As Boolean)
+        _spacesVisible = value
+        RefreshView()
+      End Set
+    End Property
+
+    Public Property WhitespaceTabsVisible As Boolean
+      Get
+        Return _tabsVisible
+      End Get
+      Set(ByVal value As Boolean)
+        _tabsVisible = value
+        RefreshView()
+      End Set
+    End Property
+
+    ''' <summary>Above 0, a second view of the document shows above the box, that high.</summary>
+    Public Property HorizontalSplitPosition As Integer
+      Get
+        Return _splitPosition
+      End Get
+      Set(ByVal value As Integer)
+        _splitPosition = value
+        If _split Is Nothing AndAlso value > 0 Then
+          _split = New SyntaxEditor() With {.Dock = DockStyle.Top, .Padding = New Padding(0, 0, 0, 4), .Document = Document}
+          Controls.Add(_split)
+          RefreshView()
+        End If
+        If _split IsNot Nothing Then _split.Height = value : _split.Visible = value > 0
+      End Set
+    End Property
 
     Public ReadOnly Property HasHorizontalSplit As Boolean
       Get
@@ -145,29 +188,29 @@ Namespace ActiproSoftware.SyntaxEditor
           RemoveHandler _document.ModifiedChanged, AddressOf Document_ModifiedChanged
           RemoveHandler _document.ReadOnlyChanged, AddressOf Document_ReadOnlyChanged
           RemoveHandler _document.UndoRedoStateChanged, AddressOf Document_UndoRedoStateChanged
+          RemoveHandler _document.Outlining.Changed, AddressOf Outlining_Changed
         End If
         _document = value
         AddHandler _document.TextReplaced, AddressOf Document_TextReplaced
         AddHandler _document.ModifiedChanged, AddressOf Document_ModifiedChanged
         AddHandler _document.ReadOnlyChanged, AddressOf Document_ReadOnlyChanged
         AddHandler _document.UndoRedoStateChanged, AddressOf Document_UndoRedoStateChanged
-        _updatingBox = True
-        _box.Text = _document.Text
+        AddHandler _document.Outlining.Changed, AddressOf Outlining_Changed
         _box.ReadOnly = _document.ReadOnly
-        _updatingBox = False
-        SetSelection(0, 0)
+        UpdateBox(0, 0)
+        If _split IsNot Nothing Then _split.Document = value
       End Set
     End Property
 
     Friend ReadOnly Property CaretOffset As Integer
       Get
-        Return If(_caretAtStart, _box.SelectionStart, _box.SelectionStart + BoxSelectionLength)
+        Return ToDocument(If(_caretAtStart, _box.SelectionStart, _box.SelectionStart + BoxSelectionLength))
       End Get
     End Property
 
     Friend ReadOnly Property SelectionAnchor As Integer
       Get
-        Return If(_caretAtStart, _box.SelectionStart + BoxSelectionLength, _box.SelectionStart)
+        Return ToDocument(If(_caretAtStart, _box.SelectionStart + BoxSelectionLength, _box.SelectionStart))
       End Get
     End Property
 
@@ -178,14 +221,16 @@ Namespace ActiproSoftware.SyntaxEditor
       End Get
     End Property
 
-    ''' <summary>Selects from anchor to caret (the caret may come first).</summary>
-    Friend Sub SetSelection(ByVal anchor As Integer, ByVal caret As Integer)
+    ''' <summary>Selects from anchor to caret (the caret may come first); unless told not to, expands the collapsed nodes that hide either.</summary>
+    Friend Sub SetSelection(ByVal anchor As Integer, ByVal caret As Integer, Optional ByVal expand As Boolean = True)
+      While expand AndAlso ExpandFolds(anchor, caret, 0)
+      End While
       Dim length As Integer = _document.Length
       anchor = Math.Max(0, Math.Min(anchor, length))
       caret = Math.Max(0, Math.Min(caret, length))
       _caretAtStart = caret < anchor
       _updatingBox = True
-      _box.Select(Math.Min(anchor, caret), Math.Abs(caret - anchor))
+      _box.Select(Math.Min(ToView(anchor), ToView(caret)), Math.Abs(ToView(caret) - ToView(anchor)))
       _updatingBox = False
       NotifySelection()
     End Sub
@@ -206,7 +251,7 @@ Namespace ActiproSoftware.SyntaxEditor
     Friend ReadOnly Property FirstVisibleLine As Integer
       Get
         If Not _box.IsHandleCreated Then Return 0
-        Return _document.Lines.IndexOf(_box.GetCharIndexFromPosition(New Point(1, 1)))
+        Return _document.Lines.IndexOf(ToDocument(_box.GetCharIndexFromPosition(New Point(1, 1))))
       End Get
     End Property
 
@@ -218,7 +263,7 @@ Namespace ActiproSoftware.SyntaxEditor
       _updatingBox = True
       _box.Select(_box.TextLength, 0)
       _box.ScrollToCaret()
-      _box.Select(_document.Lines(line).StartOffset, 0)
+      _box.Select(ToView(_document.Lines(line).StartOffset), 0)
       _box.ScrollToCaret()
       _box.Select(start, length)
       _updatingBox = False
@@ -226,7 +271,7 @@ Namespace ActiproSoftware.SyntaxEditor
 
     ''' <summary>The screen point just below the character at the offset, where a popup for it goes.</summary>
     Friend Function GetScreenPointFromOffset(ByVal offset As Integer) As Point
-      Dim p As Point = _box.GetPositionFromCharIndex(Math.Max(0, Math.Min(offset, _box.TextLength)))
+      Dim p As Point = _box.GetPositionFromCharIndex(Math.Max(0, Math.Min(ToView(offset), _box.TextLength)))
       Return _box.PointToScreen(New Point(p.X, p.Y + Me.Font.Height))
     End Function
 
@@ -237,24 +282,12 @@ Namespace ActiproSoftware.SyntaxEditor
     Private Sub Document_TextReplaced(ByVal sender As Object, ByVal e As DocumentModificationEventArgs)
       If e.Source IsNot Me Then
         Dim anchor As Integer = SelectionAnchor, caret As Integer = CaretOffset
-        Dim wasReadOnly As Boolean = _box.ReadOnly
-        _updatingBox = True
-        _box.ReadOnly = False
-        If e.IsProgrammaticTextReplacement Then
-          _box.Text = _document.Text
-        Else
-          _box.Select(e.Offset, e.DeletedLength)
-          _box.SelectedText = e.InsertedText
-          If _box.TextLength <> _document.Length Then _box.Text = _document.Text
-        End If
-        _box.ReadOnly = wasReadOnly
-        _updatingBox = False
         If e.CaretHint >= 0 Then
           anchor = e.CaretHint : caret = e.CaretHint
         Else
           anchor = ShiftOffset(anchor, e) : caret = ShiftOffset(caret, e)
         End If
-        SetSelection(anchor, caret)
+        UpdateBox(anchor, caret)
       End If
       RaiseEvent DocumentTextChanged(Me, e)
     End Sub
@@ -266,35 +299,28 @@ Namespace ActiproSoftware.SyntaxEditor
       Return offset + e.InsertedText.Length - e.DeletedLength
     End Function
 
-    ''' <summary>An edit made in the box itself (Backspace, Delete, dropped text): the differing part goes to the document.</summary>
+    ''' <summary>
+    ''' An edit made in the box itself (Backspace, Delete, dropped text): the differing part goes to the
+    ''' document. An edit in a collapsed node's label expands the node instead.
+    ''' </summary>
     Private Sub Box_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
       If _updatingBox Then Return
-      Dim boxText As String = _box.Text
-      Dim text As String = Document.Normalize(boxText)
-      Dim old As String = _document.Text
+      Dim text As String = Document.Normalize(_box.Text)
+      Dim old As String = _viewText
       Dim prefix, suffix As Integer
       Document.CommonEnds(old, text, prefix, suffix)
-      If _document.ReadOnly Then
-        text = old
-      ElseIf prefix + suffix < Math.Max(old.Length, text.Length) Then
-        _document.ReplaceText(prefix, old.Length - prefix - suffix, text.Substring(prefix, text.Length - prefix - suffix), Me, False)
+      Dim start As Integer = ToDocument(prefix), inserted As String = text.Substring(prefix, text.Length - prefix - suffix)
+      If Not _document.ReadOnly AndAlso Not ExpandFolds(prefix, old.Length - suffix) AndAlso prefix + suffix < Math.Max(old.Length, text.Length) Then
+        _document.ReplaceText(start, ToDocument(old.Length - suffix) - start, inserted, Me, False)
       End If
-      If text <> boxText Then
-        Dim start As Integer = _box.SelectionStart
-        _updatingBox = True
-        _box.Text = _document.Text
-        _updatingBox = False
-        SetSelection(start, start)
-      End If
-      _caretAtStart = False
-      NotifySelection()
+      UpdateBox(start + inserted.Length, start + inserted.Length)
     End Sub
 
     Private Sub Box_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
       If _updatingBox Then Return
       ' The box does not tell which end holds the caret: the end away from the old anchor does.
       Dim start As Integer = _box.SelectionStart, length As Integer = BoxSelectionLength
-      _caretAtStart = length > 0 AndAlso start <> _lastAnchor AndAlso start + length = _lastAnchor
+      _caretAtStart = length > 0 AndAlso ToDocument(start) <> _lastAnchor AndAlso ToDocument(start + length) = _lastAnchor
       NotifySelection()
     End Sub
 
@@ -308,6 +334,91 @@ Namespace ActiproSoftware.SyntaxEditor
 
     Private Sub Document_UndoRedoStateChanged(ByVal sender As Object, ByVal e As EventArgs)
       RaiseEvent DocumentUndoRedoStateChanged(Me, New UndoRedoStateChangedEventArgs())
+    End Sub
+
+#End Region
+
+#Region " The view: collapsed nodes and white space marks "
+
+    ''' <summary>Shows the view of the document in the box, changing only the part that differs, and selects from anchor to caret.</summary>
+    Private Sub UpdateBox(ByVal anchor As Integer, ByVal caret As Integer)
+      Dim text As String = _document.Text, view As New System.Text.StringBuilder(), at As Integer = 0
+      _folds.Clear()
+      AddFolds(_document.Outlining.RootNode, text, view, at)
+      view.Append(Marked(text.Substring(at)))
+      Dim old As String = _box.Text, shown As String = view.ToString()
+      Dim prefix, suffix As Integer
+      Document.CommonEnds(old, shown, prefix, suffix)
+      Dim wasReadOnly As Boolean = _box.ReadOnly
+      _updatingBox = True
+      _box.ReadOnly = False
+      _box.Select(prefix, old.Length - prefix - suffix)
+      _box.SelectedText = shown.Substring(prefix, shown.Length - prefix - suffix)
+      If _box.TextLength <> shown.Length Then _box.Text = shown
+      _box.ReadOnly = wasReadOnly
+      _updatingBox = False
+      _viewText = shown
+      SetSelection(anchor, caret, False)
+    End Sub
+
+    ''' <summary>Adds the text up to each collapsed node below parent, then the node's label in place of the node.</summary>
+    Private Sub AddFolds(ByVal parent As OutliningNode, ByVal text As String, ByVal view As System.Text.StringBuilder, ByRef at As Integer)
+      For Each node As OutliningNode In parent
+        If node.Expanded Then
+          AddFolds(node, text, view, at)
+        Else
+          view.Append(Marked(text.Substring(at, node.StartOffset - at)))
+          _folds.Add({node.StartOffset, node.EndOffset, view.Length, view.Length + node.CollapsedText.Length})
+          view.Append(node.CollapsedText)
+          at = node.EndOffset
+        End If
+      Next
+    End Sub
+
+    Private Function Marked(ByVal text As String) As String
+      If _spacesVisible Then text = text.Replace(" "c, "·"c)
+      If _tabsVisible Then text = text.Replace(ControlChars.Tab, "→"c)
+      Return text
+    End Function
+
+    ''' <summary>The box offset of a document offset; an offset inside a collapsed node goes to its label's start.</summary>
+    Private Function ToView(ByVal offset As Integer) As Integer
+      Return MapOffset(offset, 0, 2)
+    End Function
+
+    ''' <summary>The document offset of a box offset; an offset inside a label goes to its node's start.</summary>
+    Private Function ToDocument(ByVal offset As Integer) As Integer
+      Return MapOffset(offset, 2, 0)
+    End Function
+
+    Private Function MapOffset(ByVal offset As Integer, ByVal from As Integer, ByVal [to] As Integer) As Integer
+      Dim shift As Integer = 0
+      For Each fold As Integer() In _folds
+        If offset <= fold(from) Then Exit For
+        If offset < fold(from + 1) Then Return fold([to])
+        shift = fold([to] + 1) - fold(from + 1)
+      Next
+      Return offset + shift
+    End Function
+
+    ''' <summary>Expands the collapsed nodes with either box offset inside their labels (or, from 0, document offset inside them); True when there were any.</summary>
+    Private Function ExpandFolds(ByVal start As Integer, ByVal [end] As Integer, Optional ByVal from As Integer = 2) As Boolean
+      Dim inside = Function(offset As Integer, fold As Integer()) offset > fold(from) AndAlso offset < fold(from + 1)
+      Dim nodes As List(Of Integer()) = _folds.FindAll(Function(fold) inside(start, fold) OrElse inside([end], fold))
+      For Each fold As Integer() In nodes
+        _document.Outlining.RootNode.FindNodeRecursive(fold(0)).Expanded = True
+      Next
+      Return nodes.Count > 0
+    End Function
+
+    ''' <summary>Shows the view again after a view setting changed, in the split's second view too.</summary>
+    Private Sub RefreshView()
+      UpdateBox(SelectionAnchor, CaretOffset)
+      If _split IsNot Nothing Then _split.WhitespaceSpacesVisible = _spacesVisible : _split.WhitespaceTabsVisible = _tabsVisible
+    End Sub
+
+    Private Sub Outlining_Changed(ByVal sender As Object, ByVal e As EventArgs)
+      UpdateBox(SelectionAnchor, CaretOffset)
     End Sub
 
 #End Region
@@ -362,6 +473,7 @@ Namespace ActiproSoftware.SyntaxEditor
     Private Sub Box_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
       If _document.ReadOnly OrElse Char.IsControl(e.KeyChar) Then Return
       e.Handled = True
+      ExpandFolds(_box.SelectionStart, _box.SelectionStart + BoxSelectionLength)
       SelectedView.TypeChar(e.KeyChar)
       OnLanguageKeyTyped(e.KeyChar)
     End Sub
@@ -384,7 +496,7 @@ Namespace ActiproSoftware.SyntaxEditor
 
     Private Sub HoverTimer_Tick(ByVal sender As Object, ByVal e As EventArgs)
       _hoverTimer.Stop()
-      If _box.TextLength > 0 Then OnLanguageMouseHover(_box.GetCharIndexFromPosition(_hoverPoint))
+      If _box.TextLength > 0 Then OnLanguageMouseHover(ToDocument(_box.GetCharIndexFromPosition(_hoverPoint)))
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

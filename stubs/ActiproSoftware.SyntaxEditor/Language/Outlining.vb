@@ -52,6 +52,13 @@ Namespace ActiproSoftware.SyntaxEditor
       _root = New OutliningNode(_document, Nothing, 0, _document.Length)
     End Sub
 
+    ''' <summary>Raised when a node is expanded or collapsed, for the editors that show the document.</summary>
+    Friend Event Changed As EventHandler
+
+    Friend Sub OnChanged()
+      RaiseEvent Changed(Me, EventArgs.Empty)
+    End Sub
+
     ''' <summary>
     ''' Builds the nodes from the starts and ends that the language reports for the tokens. A node
     ''' that was collapsed stays collapsed when its start token is still there.
@@ -76,7 +83,7 @@ Namespace ActiproSoftware.SyntaxEditor
         If action = OutliningNodeAction.Start Then
           Dim node As New OutliningNode(_document, key, token.StartOffset, length)
           node.IsOpen = True
-          node.Expanded = Not collapsed.Contains(key & ":" & token.StartOffset)
+          node._expanded = Not collapsed.Contains(key & ":" & token.StartOffset)
           Dim parent As OutliningNode = If(open.Count > 0, open(open.Count - 1), root)
           parent.Add(node)
           open.Add(node)
@@ -155,7 +162,18 @@ Namespace ActiproSoftware.SyntaxEditor
     End Property
     Private _isOpen As Boolean
 
-    Public Property Expanded As Boolean = True
+    ''' <summary>Setting it shows or hides the node's text in the editors that show the document.</summary>
+    Public Property Expanded As Boolean
+      Get
+        Return _expanded
+      End Get
+      Set(ByVal value As Boolean)
+        _expanded = value
+        _document.Outlining.OnChanged()
+      End Set
+    End Property
+    Friend _expanded As Boolean = True
+
     Public Property CollapsedText As String = "..."
 
     Public ReadOnly Property Document As Document

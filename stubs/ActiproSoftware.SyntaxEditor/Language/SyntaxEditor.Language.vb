@@ -33,7 +33,7 @@ Namespace ActiproSoftware.SyntaxEditor
     ''' <summary>Outlines the document again when its outlining is automatic.</summary>
     Public Sub RefreshOutlining()
       If Document.Outlining.Mode = OutliningMode.Automatic Then Document.PerformAutomaticOutlining(False)
-      Invalidate(True)
+      RefreshView()
     End Sub
 
     ''' <summary>Called before a key is handled; True cancels the key.</summary>
