@@ -114,7 +114,7 @@ Namespace ActiproSoftware.SyntaxEditor
       Set(ByVal value As Integer)
         _splitPosition = value
         If _split Is Nothing AndAlso value > 0 Then
-          _split = New SyntaxEditor() With {.Dock = DockStyle.Top, .Padding = New Padding(0, 0, 0, 4), .Document = Document}
+          _split = New SyntaxEditor() With {.Dock = DockStyle.Top, .Document = Document}
           Controls.Add(_split)
           RefreshView()
         End If
@@ -352,8 +352,12 @@ Namespace ActiproSoftware.SyntaxEditor
       Dim wasReadOnly As Boolean = _box.ReadOnly
       _updatingBox = True
       _box.ReadOnly = False
-      _box.Select(prefix, old.Length - prefix - suffix)
-      _box.SelectedText = shown.Substring(prefix, shown.Length - prefix - suffix)
+      If prefix + suffix < Math.Max(old.Length, shown.Length) Then
+        ' Mono's box repaints the lines below a changed line break only when asked to.
+        _box.Select(prefix, old.Length - prefix - suffix)
+        _box.SelectedText = shown.Substring(prefix, shown.Length - prefix - suffix)
+        _box.Invalidate()
+      End If
       If _box.TextLength <> shown.Length Then _box.Text = shown
       _box.ReadOnly = wasReadOnly
       _updatingBox = False
@@ -375,6 +379,7 @@ Namespace ActiproSoftware.SyntaxEditor
       Next
     End Sub
 
+    ''' <summary>The text with its spaces and tabs as marks while they are visible.</summary>
     Private Function Marked(ByVal text As String) As String
       If _spacesVisible Then text = text.Replace(" "c, "·"c)
       If _tabsVisible Then text = text.Replace(ControlChars.Tab, "→"c)

@@ -30,7 +30,7 @@ Namespace ActiproSoftware.SyntaxEditor
       End Get
     End Property
 
-    ''' <summary>Outlines the document again when its outlining is automatic.</summary>
+    ''' <summary>Outlines the document again when its outlining is automatic, and shows it again.</summary>
     Public Sub RefreshOutlining()
       If Document.Outlining.Mode = OutliningMode.Automatic Then Document.PerformAutomaticOutlining(False)
       RefreshView()
