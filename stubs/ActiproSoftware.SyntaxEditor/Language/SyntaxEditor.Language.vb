@@ -30,10 +30,10 @@ Namespace ActiproSoftware.SyntaxEditor
       End Get
     End Property
 
-    ''' <summary>Outlines the document again when its outlining is automatic.</summary>
+    ''' <summary>Outlines the document again when its outlining is automatic, and shows it again.</summary>
     Public Sub RefreshOutlining()
       If Document.Outlining.Mode = OutliningMode.Automatic Then Document.PerformAutomaticOutlining(False)
-      Invalidate(True)
+      RefreshView()
     End Sub
 
     ''' <summary>Called before a key is handled; True cancels the key.</summary>
