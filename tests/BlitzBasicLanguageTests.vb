@@ -75,6 +75,14 @@ Public Class BlitzBasicLanguageTests
         GetType(SyntaxEditor).GetMethod("Box_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(editor, {editor, New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>Edit > IntelliSense > Insert Snippet at the end of the editor's text; gives the list of its popup.</summary>
+    Private Shared Function InsertSnippet(ByVal se As SyntaxEditor) As ListBox
+        se.Caret.Offset = se.Document.Text.Length
+        Buttons.DisplayCodeSnippets()
+        Dim popup = DirectCast(GetType(IntelliPromptCodeSnippets).GetField("_popup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(se.IntelliPrompt.CodeSnippets), Control)
+        Return popup.Controls.OfType(Of ListBox).Single()
+    End Function
+
     <Fact>
     Public Sub DefinitionTokensAndOutliningNodesWithCollapsedLabels()
         Dim document As Document = OnUi(Function() ParsedDocument(Source))
@@ -201,17 +209,14 @@ Public Class BlitzBasicLanguageTests
             Dim editor = OpenProgram("Global g" & vbLf)
             OnUi(Sub()
                      Dim se = editor.SyntaxEditor
-                     se.Caret.Offset = se.Document.Text.Length
-                     Buttons.DisplayCodeSnippets()
-                     Dim popup = DirectCast(GetType(IntelliPromptCodeSnippets).GetField("_popup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(se.IntelliPrompt.CodeSnippets), Control)
-                     Dim list = popup.Controls.OfType(Of ListBox).Single()
-                     Assert.True(popup.Visible AndAlso list.ClientSize.Height >= list.ItemHeight)
+                     Dim list = InsertSnippet(se)
+                     Assert.True(list.Parent.Visible AndAlso list.ClientSize.Height >= list.ItemHeight)
                      ' Down moves to this test's snippet, in the "My Code Snippets" folder after the program's own.
                      For Each item As Object In list.Items.Cast(Of Object).TakeWhile(Function(i) Not i.ToString().EndsWith("My Code Snippets\Zz loop"))
                          Press(se, Keys.Down)
                      Next
                      Press(se, Keys.Enter)
-                     Assert.False(popup.Visible)
+                     Assert.False(list.Parent.Visible)
                      Assert.Matches("^Global g\s+Repeat\s+Until KeyHit\(1\)$", se.Document.Text)
                  End Sub)
         Finally
@@ -224,10 +229,7 @@ Public Class BlitzBasicLanguageTests
         Dim editor = OpenProgram("Global g" & vbLf)
         OnUi(Sub()
                  Dim se = editor.SyntaxEditor
-                 se.Caret.Offset = se.Document.Text.Length
-                 Buttons.DisplayCodeSnippets()
-                 Dim popup = DirectCast(GetType(IntelliPromptCodeSnippets).GetField("_popup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(se.IntelliPrompt.CodeSnippets), Control)
-                 Dim list = popup.Controls.OfType(Of ListBox).Single()
+                 Dim list = InsertSnippet(se)
                  Assert.Subset(New HashSet(Of String)(list.Items.Cast(Of Object).Select(Function(i) i.ToString())), New HashSet(Of String)({"For ... Next", "Function ... End Function"}))
                  list.SelectedIndex = list.FindStringExact("Function ... End Function")
                  Press(se, Keys.Enter)

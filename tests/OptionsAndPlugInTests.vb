@@ -35,6 +35,20 @@ Public Class OptionsAndPlugInTests
              End Sub)
     End Sub
 
+    ''' <summary>Opens Tools > Options (shown without its modal loop), runs use with the dialog and its tree, and closes it: closing (not only disposing) lets the form hand its pages back to the plug-ins.</summary>
+    Private Shared Function InOptions(Of T)(ByVal use As Func(Of Gui.Forms.Options, TreeView, T)) As T
+        Return OnUi(Function()
+                        Dim dialog As New Gui.Forms.Options
+                        dialog.Show()
+                        Try
+                            Return use(dialog, Find(Of TreeView)(dialog, "tvwOptions"))
+                        Finally
+                            dialog.Close()
+                            dialog.Dispose()
+                        End Try
+                    End Function)
+    End Function
+
     ''' <summary>The plug-ins' option page with that id, loaded from the current settings as Options opening does.</summary>
     Private Shared Function Reloaded(ByVal id As String) As UserOptions
         For Each item As Collections.PlugIn In PlugIns.Collection
@@ -115,10 +129,7 @@ Public Class OptionsAndPlugInTests
     Public Sub TheBlitzBasicPathBoxKeepsEveryTypedCharacter()
         Program.Ide()
         Dim path As String = "/tmp/x-1.2/stubs/Blitz3D"
-        Dim typed = OnUi(Function()
-                             Dim dialog As New Gui.Forms.Options
-                             dialog.Show()
-                             Dim tree = Find(Of TreeView)(dialog, "tvwOptions")
+        Dim typed = InOptions(Function(dialog, tree)
                              tree.SelectedNode = Nodes(tree.Nodes).First(Function(n) n.Nodes.Count = 0 AndAlso n.Component.Id = "BlitzBasicGeneral")
                              Dim box = Find(Of TextBox)(dialog, "txtBlitzBasicPath")
                              Dim before As String = box.Text
@@ -132,8 +143,6 @@ Public Class OptionsAndPlugInTests
                              Next
                              Dim result As String = box.Text
                              box.Text = before
-                             dialog.Close()
-                             dialog.Dispose()
                              Return result
                          End Function)
         Assert.Equal(path, typed)
@@ -142,18 +151,13 @@ Public Class OptionsAndPlugInTests
     <Fact>
     Public Sub EveryPageShowsAllItsControlsInsideTheDialog()
         Program.Ide()
-        Dim cut = OnUi(Function()
-                           Dim dialog As New Gui.Forms.Options
-                           dialog.Show()
-                           Dim tree = Find(Of TreeView)(dialog, "tvwOptions")
+        Dim cut = InOptions(Function(dialog, tree)
                            Dim result As New List(Of String)
                            For Each node In Nodes(tree.Nodes).Where(Function(n) n.Nodes.Count = 0).ToList()
                                tree.SelectedNode = node
                                ' Each shown control, the page and its panel too, lies wholly inside what its parent shows.
                                result.AddRange(From c In Controls(dialog) Where c.Visible AndAlso Not c.Parent.ClientRectangle.Contains(c.Bounds) Select node.Text & "/" & c.Name)
                            Next
-                           dialog.Close()
-                           dialog.Dispose()
                            Return result
                        End Function)
         Assert.Empty(cut)
@@ -171,15 +175,7 @@ Public Class OptionsAndPlugInTests
                                             End Using
                                         End Function))
         ' Its pages are in the Options tree, each under its own section.
-        Dim pages = OnUi(Function()
-                             Dim dialog As New Gui.Forms.Options
-                             dialog.Show()
-                             Dim found = Nodes(Find(Of TreeView)(dialog, "tvwOptions").Nodes).Where(Function(n) n.Nodes.Count = 0).Select(Function(n) n.Parent.Text & "/" & n.Text & "=" & n.Component.Id).ToList()
-                             ' Closing (not only disposing) lets the form hand its pages back to the plug-in.
-                             dialog.Close()
-                             dialog.Dispose()
-                             Return found
-                         End Function)
+        Dim pages = InOptions(Function(dialog, tree) Nodes(tree.Nodes).Where(Function(n) n.Nodes.Count = 0).Select(Function(n) n.Parent.Text & "/" & n.Text & "=" & n.Component.Id).ToList())
         Assert.Contains("Environment/Fonts and Colors=CommonFontsAndColors", pages)
         Assert.Contains("Languages/File Extensions=CommonFileExtension", pages)
         Assert.Contains("Blitz3d/Basic/User Libs=BlitzBasicUserLibs", pages)
