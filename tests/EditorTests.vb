@@ -276,4 +276,43 @@ Public Class EditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PrintPreviewThenPrintWritesEveryLineToThePdfPrinterOnPages()
+        Dim lines = Enumerable.Range(1, 150).Select(Function(i) "Print ""line " & i & """").ToList()
+        lines.Insert(75, "; a comment long enough to wrap: " & String.Join(" ", Enumerable.Range(1, 30).Select(Function(i) "word" & i)))
+        OpenNew("p.bb", String.Join(vbLf, lines) & vbLf)
+        ' cups-pdf writes each job into PDF in the home of the printing user's passwd entry.
+        Dim folder As String = IO.Path.Combine(IO.File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(f) f(0) = System.Environment.UserName)(5), "PDF")
+        IO.Directory.CreateDirectory(folder)
+        Dim before = IO.Directory.GetFiles(folder)
+        ' File > Print Preview, then File > Print: the preview is closed and the print dialog answered with
+        ' its OK button once they show, as a user does.
+        OnUi(Sub()
+                 Dim answer As New Timer With {.Interval = 200}
+                 AddHandler answer.Tick, Sub()
+                                             For Each dialog In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                                                 If TypeOf dialog Is PrintPreviewDialog Then dialog.Close() Else If dialog.AcceptButton IsNot Nothing Then dialog.AcceptButton.PerformClick()
+                                             Next
+                                         End Sub
+                 answer.Start()
+                 Click(Program.Ide(), "mbiPrintPreview_Activate")
+                 Click(Program.Ide(), "mbiPrint_Activate")
+                 answer.Dispose()
+             End Sub)
+        Dim output = Function(command As String, arguments As String)
+                         Using run = Process.Start(New ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                             Return run.StandardOutput.ReadToEnd()
+                         End Using
+                     End Function
+        ' The job is written once CUPS lists it no longer.
+        Assert.True(WaitFor(Function() output("lpstat", "-o") = ""))
+        Dim pdf As String = IO.Directory.GetFiles(folder, "*.pdf").Except(before).Single()
+        Dim text As String = output("pdftotext", """" & pdf & """ -")
+        IO.File.Delete(pdf)
+        Assert.StartsWith("p.bb", text)
+        Dim words As String = System.Text.RegularExpressions.Regex.Replace(text, "\s+", " ")
+        Assert.All(lines, Sub(l) Assert.Contains(l, words))
+        Assert.Contains(ControlChars.FormFeed & "p.bb", text)
+    End Sub
+
 End Class

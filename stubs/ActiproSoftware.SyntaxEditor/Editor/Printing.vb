@@ -61,13 +61,21 @@ Namespace ActiproSoftware.SyntaxEditor
           If dialog.ShowDialog(FindForm()) <> DialogResult.OK Then Return
         End Using
       End If
+      ' Mono's print preview leaves its preview controller on the document; a print goes to the printer.
+      PrintDocument.PrintController = New StandardPrintController()
       PrintDocument.Print()
     End Sub
 
     ''' <summary>Prints the title, then the lines (numbered and wrapped as PrintSettings say) down the page.</summary>
     Private Sub PrintDocument_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
       Dim g As Graphics = e.Graphics
-      Dim area As Rectangle = e.MarginBounds
+      Dim area As RectangleF = e.MarginBounds
+      If Not PrintDocument.PrintController.IsPreview Then
+        ' Mono's printer graphics places text in points whatever the page unit but clips it to the layout
+        ' rectangle in the page unit, so a printed page is drawn in points (margins are in hundredths of an inch).
+        g.PageUnit = GraphicsUnit.Point
+        area = New RectangleF(area.X * 0.72F, area.Y * 0.72F, area.Width * 0.72F, area.Height * 0.72F)
+      End If
       Dim font As Font = Me.Font
       Dim lineHeight As Single = font.GetHeight(g)
       Dim y As Single = area.Top
