@@ -337,20 +337,12 @@ Public Class EditorTests
         Dim folder As String = IO.Path.Combine(IO.File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(f) f(0) = System.Environment.UserName)(5), "PDF")
         IO.Directory.CreateDirectory(folder)
         Dim before = IO.Directory.GetFiles(folder)
-        ' File > Print Preview, then File > Print: the preview is closed and the print dialog answered with
-        ' its OK button once they show, as a user does.
-        OnUi(Sub()
-                 Dim answer As New Timer With {.Interval = 200}
-                 AddHandler answer.Tick, Sub()
-                                             For Each dialog In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
-                                                 If TypeOf dialog Is PrintPreviewDialog Then dialog.Close() Else If dialog.AcceptButton IsNot Nothing Then dialog.AcceptButton.PerformClick()
-                                             Next
-                                         End Sub
-                 answer.Start()
-                 Click(Program.Ide(), "mbiPrintPreview_Activate")
-                 Click(Program.Ide(), "mbiPrint_Activate")
-                 answer.Dispose()
-             End Sub)
+        ' File > Print Preview, then File > Print: the preview and the print dialog are answered with OK
+        ' once they show, as a user does.
+        Answering(DialogResult.OK, Sub() OnUi(Sub()
+                                                  Click(Program.Ide(), "mbiPrintPreview_Activate")
+                                                  Click(Program.Ide(), "mbiPrint_Activate")
+                                              End Sub))
         Dim output = Function(command As String, arguments As String)
                          Using run = Process.Start(New ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
                              Return run.StandardOutput.ReadToEnd()

@@ -125,6 +125,25 @@ Public Module Program
              End Sub)
     End Sub
 
+    ''' <summary>Runs the steps, answering each modal box they show (message box, save prompt, print dialog or preview) with the answer as a click on its button would; gives the boxes' captions.</summary>
+    Public Function Answering(ByVal answer As DialogResult, ByVal steps As Action) As List(Of String)
+        Dim captions As New List(Of String)
+        Dim timer As Windows.Forms.Timer = OnUi(Function() New Windows.Forms.Timer With {.Interval = 50})
+        AddHandler timer.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                                       captions.Add(box.Text)
+                                       box.DialogResult = answer
+                                   Next
+                               End Sub
+        OnUi(Sub() timer.Start())
+        Try
+            steps()
+        Finally
+            OnUi(Sub() timer.Dispose())
+        End Try
+        Return captions
+    End Function
+
     ''' <summary>Runs check on the window thread until it holds, for up to 20 seconds; False when it never did.</summary>
     Public Function WaitFor(ByVal check As Func(Of Boolean)) As Boolean
         For i As Integer = 1 To 200

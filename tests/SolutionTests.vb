@@ -61,25 +61,6 @@ Public Class SolutionTests
         Return node.Nodes.Cast(Of SolutionExplorerTreeNode).FirstOrDefault(Function(n) n.Text = text)
     End Function
 
-    ''' <summary>Runs the steps, answering each modal box they show (message box or save prompt) with the answer as a click on its button would; gives the boxes' captions.</summary>
-    Private Shared Function Answering(ByVal answer As DialogResult, ByVal steps As Action) As List(Of String)
-        Dim captions As New List(Of String)
-        Dim timer As Windows.Forms.Timer = OnUi(Function() New Windows.Forms.Timer With {.Interval = 50})
-        AddHandler timer.Tick, Sub()
-                                   For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
-                                       captions.Add(box.Text)
-                                       box.DialogResult = answer
-                                   Next
-                               End Sub
-        OnUi(Sub() timer.Start())
-        Try
-            steps()
-        Finally
-            OnUi(Sub() timer.Dispose())
-        End Try
-        Return captions
-    End Function
-
     ''' <summary>Opens as the command line, the recent list and LoadLastSolution do.</summary>
     Private Shared Sub Open(ByVal solutionPath As String)
         Program.Ide()
