@@ -305,6 +305,39 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub QuickReplaceAfterTheQuickFindPaneIsResizedShowsItsButtonsInsideThePaneApart()
+        OpenNew("replace.bb", "Print alpha" & vbLf)
+        Dim pane = OnUi(Function()
+                            Buttons.ActivateFind()
+                            Return DockableWindows.FindAndReplace()
+                        End Function)
+        Dim container = Find(Of Control)(Program.Ide(), "DockContainer1")
+        Dim width As Integer = OnUi(Function() container.Width)
+        ' The buttons that the mode shows lie within the pane's width, clear of each other.
+        Dim check = Sub()
+                        Dim shown = {"btnFindNext", "btnBookmarkAll", "btnReplace", "btnReplaceAll"}.Select(Function(n) PaneControl(Of Button)(n)).Where(Function(b) b.Visible).ToList()
+                        Assert.All(shown, Sub(b) Assert.InRange(b.Left, 0, pane.ClientSize.Width - b.Width))
+                        Assert.All(shown, Sub(b) Assert.DoesNotContain(shown, Function(o) o IsNot b AndAlso o.Bounds.IntersectsWith(b.Bounds)))
+                    End Sub
+        Try
+            For Each extent In {width + 100, width}
+                OnUi(Sub()
+                         Click(pane, "mbiFind_Activate")
+                         container.Width = extent
+                     End Sub)
+                OnUi(Sub()
+                         Click(pane, "mbiReplace_Activate")
+                         check()
+                         Click(pane, "mbiFind_Activate")
+                         check()
+                     End Sub)
+            Next
+        Finally
+            OnUi(Sub() container.Width = width)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OpenContainingFolderStartsTheFileExplorerStandInWithTheFilesFolder()
         ' The README's start command puts the stand-in's folder on the PATH.
         Dim standIn As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "stubs", "Explorer"))

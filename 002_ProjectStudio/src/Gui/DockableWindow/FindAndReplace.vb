@@ -101,12 +101,13 @@ Public Class FindAndReplace
 
         Me.btnFindNext.Top = 296 - heightReduced
 
-        ' Bookmark All and Replace share the spot (257, 296). This works only because
-        ' SetButtonStatus never shows both at once.
-        Me.btnBookmarkAll.Top = 296 - heightReduced
+        ' Bookmark All and Replace share the spot beside Find Next, (257, 296) in the designer,
+        ' taken anew here as a hidden button is not moved when the pane is resized. This works
+        ' only because SetButtonStatus never shows both at once.
+        Me.btnBookmarkAll.Location = New System.Drawing.Point(Me.btnFindNext.Right + 6, 296 - heightReduced)
 
-        Me.btnReplace.Top = 296 - heightReduced
-        Me.btnReplaceAll.Top = 325 - heightReduced
+        Me.btnReplace.Location = Me.btnBookmarkAll.Location
+        Me.btnReplaceAll.Location = New System.Drawing.Point(Me.btnBookmarkAll.Left, 325 - heightReduced)
 
 
         Me.mbiFind.Checked = Me._formType = FormTypes.Find
