@@ -225,6 +225,19 @@ Public Class EditorTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub SplitEditCommandsActOnTheUpperViewWithTheCaret()
+        Dim editor = OpenNew("upper.lua", "a" & vbLf & "b" & vbLf & "c" & vbLf)
+        OnUi(Sub()
+                 Buttons.Split()
+                 Dim upper = editor.SyntaxEditor.Controls.OfType(Of ActiproSoftware.SyntaxEditor.SyntaxEditor)().Single()
+                 upper.Focus()
+                 upper.Caret.Offset = 4
+                 Buttons.Comment()
+             End Sub)
+        Assert.Equal("a" & vbLf & "b" & vbLf & "--c" & vbLf, editor.SyntaxEditor.Document.Text)
+    End Sub
+
     ''' <summary>Sets a Find and Replace pane control by name, as the user fills it in.</summary>
     Private Shared Function PaneControl(Of T As Control)(ByVal name As String) As T
         Return DirectCast(DockableWindows.FindAndReplace().Controls.Find(name, True)(0), T)

@@ -27,6 +27,10 @@ Namespace ActiproSoftware.SyntaxEditor
     Private _tabsVisible As Boolean
     Private _splitPosition As Integer
     Private _split As SyntaxEditor
+    ''' <summary>True while the split's second view is the one that last had the focus.</summary>
+    Private _splitFocused As Boolean
+    Private ReadOnly _view As EditorView
+    Private ReadOnly _caret As Caret
     ''' <summary>The text the box shows, and its collapsed nodes: document start and end, then box start and end of the label.</summary>
     Private _viewText As String = ""
     Private ReadOnly _folds As New List(Of Integer())
@@ -62,8 +66,8 @@ Namespace ActiproSoftware.SyntaxEditor
       AddHandler _hoverTimer.Tick, AddressOf HoverTimer_Tick
       Controls.Add(_box)
 
-      SelectedView = New EditorView(Me)
-      Caret = New Caret(Me)
+      _view = New EditorView(Me)
+      _caret = New Caret(Me)
       Document = New Document()
     End Sub
 
@@ -115,10 +119,14 @@ Namespace ActiproSoftware.SyntaxEditor
         _splitPosition = value
         If _split Is Nothing AndAlso value > 0 Then
           _split = New SyntaxEditor() With {.Dock = DockStyle.Top, .Document = Document}
+          AddHandler _split.GotFocus, Sub(s, e) _splitFocused = True
+          AddHandler _box.GotFocus, Sub(s, e) _splitFocused = False
+          AddHandler _split.SelectionChanged, Sub(s, e) RaiseEvent SelectionChanged(Me, e)
           Controls.Add(_split)
           RefreshView()
         End If
         If _split IsNot Nothing Then _split.Height = value : _split.Visible = value > 0
+        If value = 0 AndAlso _splitFocused Then _splitFocused = False : _box.Focus()
       End Set
     End Property
 
@@ -173,8 +181,18 @@ Namespace ActiproSoftware.SyntaxEditor
 
 #Region " Document, view and caret "
 
+    ''' <summary>While split, the view that last had the focus, and its caret.</summary>
     Public ReadOnly Property SelectedView As EditorView
+      Get
+        Return If(_splitFocused, _split.SelectedView, _view)
+      End Get
+    End Property
+
     Public ReadOnly Property Caret As Caret
+      Get
+        Return If(_splitFocused, _split.Caret, _caret)
+      End Get
+    End Property
 
     ''' <summary>The document shown; several editors may show one document, each with its own caret.</summary>
     Public Property Document As Document
