@@ -87,9 +87,8 @@ Public Class SolutionTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub NewSolutionWritesTheTemplateAndSaveProjectMovesItToTheChosenFolder()
-        Dim location As String = NewFolder(), chosen As String = NewFolder()
+    ''' <summary>New Project with the first type's first template, named App, into the location: a new (temporary) solution.</summary>
+    Private Shared Sub NewSolution(ByVal location As String)
         Program.Ide()
         OnUi(Sub()
                  Using form As New NewProject
@@ -102,13 +101,10 @@ Public Class SolutionTests
                      Part(Of Button)(form, "btnOk").PerformClick()
                  End Using
              End Sub)
-        Assert.True(Manager.Solution.IsOpen)
-        Assert.False(Manager.Solution.Created)
-        For Each name As String In {"App.pssln", "App.psproj"}
-            Assert.True(IO.File.Exists(Path.Combine(location, "App", name)), name)
-        Next
-        Assert.Equal("App", OnUi(Function() Tree().Nodes(0).Nodes(0).Text))
+    End Sub
 
+    ''' <summary>SaveProject's Save into the chosen location.</summary>
+    Private Shared Sub SaveTo(ByVal chosen As String)
         OnUi(Sub()
                  Using form As New SaveProject
                      form.Show()
@@ -116,6 +112,20 @@ Public Class SolutionTests
                      Part(Of Button)(form, "btnSave").PerformClick()
                  End Using
              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewSolutionWritesTheTemplateAndSaveProjectMovesItToTheChosenFolder()
+        Dim location As String = NewFolder(), chosen As String = NewFolder()
+        NewSolution(location)
+        Assert.True(Manager.Solution.IsOpen)
+        Assert.False(Manager.Solution.Created)
+        For Each name As String In {"App.pssln", "App.psproj"}
+            Assert.True(IO.File.Exists(Path.Combine(location, "App", name)), name)
+        Next
+        Assert.Equal("App", OnUi(Function() Tree().Nodes(0).Nodes(0).Text))
+
+        SaveTo(chosen)
         Dim saved As String = Path.Combine(chosen, "App", "App.pssln")
         Assert.True(Manager.Solution.Created)
         Assert.Equal(saved, Manager.Solution.Properties.SolutionPath)
@@ -377,6 +387,32 @@ Public Class SolutionTests
                      Assert.True(otherNode.NodeFont.Bold)
                      Assert.False(Child(projectNode, "Main.bb").NodeFont.Bold)
                  End Sub)
+    End Sub
+
+    ''' <summary>With a file from outside the solution open (File > Open File): a folder renamed through the tree's label edit, then the new solution saved.</summary>
+    <Fact>
+    Public Sub SolutionExplorerFolderRenameAndSaveProjectPassOverAFileOutsideTheSolution()
+        Dim location As String = NewFolder(), chosen As String = NewFolder(), outside As String = NewFolder()
+        IO.File.WriteAllText(Path.Combine(outside, "Outside.bb"), "Print 3")
+        NewSolution(location)
+        Dim captions = Answering(DialogResult.OK, Sub()
+                     OnUi(Sub()
+                              Functions.OpenFile(Path.Combine(outside, "Outside.bb"))
+                              Dim explorer = DockableWindows.SolutionExplorer
+                              Dim folderNode = AddFolder(explorer, CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode))
+                              Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(folderNode, "Code"))
+                              Assert.Equal("Code", CType(folderNode.Properties, Folder).FolderName)
+                          End Sub)
+                     SaveTo(chosen)
+                 End Sub)
+        Assert.Empty(captions)
+        Dim saved As String = Path.Combine(chosen, "App", "App.pssln")
+        Assert.True(Manager.Solution.Created)
+        Assert.True(Directory.Exists(Path.Combine(chosen, "App", "Code")))
+        Assert.Contains("<Path>Code</Path>", IO.File.ReadAllText(Path.Combine(chosen, "App", "App.psproj")))
+        CloseDocumentsFrom(outside)
+        Close(saved)
+        Environment.RecentProjectsLocationList.Remove(chosen)
     End Sub
 
     <Fact>

@@ -89,7 +89,7 @@ Namespace Collections
                             ' get that one segment replaced. The disk rename has already happened,
                             ' so File.Folder only updates the stored path.
                             For Each file In Manager.Files
-                                If file.Project.Guid.Equals(Me.Project.Guid) Then
+                                If file.Project IsNot Nothing AndAlso file.Project.Guid.Equals(Me.Project.Guid) Then
                                     If file.FilePath.IndexOf(orgPath) <> -1 Then
                                         Dim newPathFullDepth As String = file.Folder
                                         Dim newPathSplit() As String = newPathFullDepth.Split(Path.DirectorySeparatorChar)

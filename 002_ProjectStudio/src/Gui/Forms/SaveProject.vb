@@ -157,7 +157,7 @@ Public Class SaveProject
 
                 'Fix the file paths
                 For Each projectFile In Manager.Files
-                    If projectFile.Project.Equals(currentProject) Then
+                    If projectFile.Project IsNot Nothing AndAlso projectFile.Project.Equals(currentProject) Then
                         ' Only files of this project are rebased, as the new project folder joined
                         ' with each file's RelativePath.
                         projectFile.FilePath = IO.Path.Combine(IO.Path.GetDirectoryName(projectPath), projectFile.RelativePath)
