@@ -249,6 +249,25 @@ Public Class SolutionTests
                  End Sub)
     End Sub
 
+    ''' <summary>Rename of folder Gfx beside Gfx2, whose name starts the same: Gfx2's file keeps its path.</summary>
+    <Fact>
+    Public Sub SolutionExplorerFolderRenameLeavesASiblingFolderWhoseNameStartsTheSame()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Dim gfx = AddFolder(explorer, projectNode)
+                     Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(gfx, "Gfx"))
+                     Dim gfx2 = AddFolder(explorer, projectNode)
+                     Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(gfx2, "Gfx2"))
+                     IO.File.WriteAllText(Path.Combine(folder, "Gfx2", "Enemy.bb"), "Print 4")
+                     Assert.True(explorer.AddExistingItemAsFileNode(Path.Combine(folder, "Gfx2", "Enemy.bb")))
+                     Tree().SelectedNode = gfx
+                     Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(gfx, "Art"))
+                     Assert.True(Directory.Exists(Path.Combine(folder, "Art")))
+                     Assert.Equal(Path.Combine(folder, "Gfx2", "Enemy.bb"), CType(Child(gfx2, "Enemy.bb").Properties, Collections.File).FilePath)
+                 End Sub)
+        CloseDocumentsFrom(folder)
+    End Sub
+
     ''' <summary>Delete past its confirming message box (left to a screen check): the file and the folder go from disk and tree.</summary>
     <Fact>
     Public Sub SolutionExplorerDeleteRemovesTheFileAndTheFolderAndResetsTheStartupObject()

@@ -85,12 +85,13 @@ Namespace Collections
                     Dim newPath As String = orgPathFullDepth + value
                     If Directory.Exists(orgPath) Then
                         If ProjectStudio.Framework.Functions.RenameDirectory(orgPath, newPath) Then
-                            ' Files of this project whose path contains orgPath (case-sensitive)
-                            ' get that one segment replaced. The disk rename has already happened,
-                            ' so File.Folder only updates the stored path.
+                            ' Files of this project whose path contains orgPath with its separator
+                            ' (case-sensitive), so not those of a sibling such as "B2", get that
+                            ' one segment replaced. The disk rename has already happened, so
+                            ' File.Folder only updates the stored path.
                             For Each file In Manager.Files
                                 If file.Project IsNot Nothing AndAlso file.Project.Guid.Equals(Me.Project.Guid) Then
-                                    If file.FilePath.IndexOf(orgPath) <> -1 Then
+                                    If file.FilePath.IndexOf(orgPath & Path.DirectorySeparatorChar) <> -1 Then
                                         Dim newPathFullDepth As String = file.Folder
                                         Dim newPathSplit() As String = newPathFullDepth.Split(Path.DirectorySeparatorChar)
                                         newPathSplit(orgPathSplitLength) = value
