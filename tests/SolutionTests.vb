@@ -310,6 +310,26 @@ Public Class SolutionTests
         Assert.Contains("<Path>NewFolder1</Path>", saved)
     End Sub
 
+    ''' <summary>An empty folder, expanded with an empty folder inside, stays through Unload and Reload and a rebuilt tree, and Save All writes each once.</summary>
+    <Fact>
+    Public Sub SolutionExplorerEmptyFoldersStayThroughReloadAndARebuiltTree()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        Answering(DialogResult.No, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     AddFolder(explorer, AddFolder(explorer, projectNode)).Parent.Expand()
+                     Tree().SelectedNode = projectNode
+                     Click(explorer, "mbiProjectUnloadProject_Activate")
+                     Click(explorer, "mnuUnloadedReloadProject_Activate")
+                     explorer.BuildTree()
+                     Dim outer = Child(Tree().Nodes(0).Nodes(0), "NewFolder1")
+                     Assert.True(outer.IsExpanded)
+                     Assert.NotNull(Child(outer, "NewFolder1"))
+                     Click(Program.Ide(), "mbiSaveAll_Activate")
+                 End Sub))
+        Dim saved As String = IO.File.ReadAllText(Path.Combine(folder, "App.psproj"))
+        Assert.Single(Text.RegularExpressions.Regex.Matches(saved, "<Path>NewFolder1</Path>"))
+        Assert.Single(Text.RegularExpressions.Regex.Matches(saved, "<Path>NewFolder1" & Text.RegularExpressions.Regex.Escape(Path.DirectorySeparatorChar) & "NewFolder1</Path>"))
+    End Sub
+
     ''' <summary>Delete on a folder of four files, its box answered OK: none of them stays in the project.</summary>
     <Fact>
     Public Sub SolutionExplorerDeleteOnAFolderTakesAllItsFilesOutOfTheProject()

@@ -604,6 +604,9 @@ Partial Public Class SolutionExplorer
 
         'Begin updating tree, add solution node if necessary, and add collections
         tvwSolutionExplorer.BeginUpdate()
+        For Each project As Project In Manager.Solution.Projects
+            ListFolders(project)
+        Next project
         tvwSolutionExplorer.Nodes.Clear()
 
         If Manager.Solution.ShowSolution Then
@@ -641,13 +644,24 @@ Partial Public Class SolutionExplorer
     End Sub
 
     ''' <summary>
+    ''' Lists the project's folders, empty ones too, with their status and expansion, for the next
+    ''' build of its node. Called while their nodes are still in the tree.
+    ''' </summary>
+    Private Sub ListFolders(ByVal project As Project)
+        For Each folder As Folder In project.Folders
+            project.CreateFoldersList.Add(New CreateFolder(folder.RelativePath, folder.Node.IsExpanded) With {.Status = folder.Status})
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Adds one project node under the solution node, or at the root when the solution is hidden.
     ''' Loaded projects get a References node, which is added only when the project has references.
     ''' Unloaded projects get a single placeholder child.
     ''' </summary>
     Private Sub BuildProjectNode(ByVal project As Project, ByVal solutionNode As SolutionExplorerTreeNode)
         Dim projectNode As New SolutionExplorerTreeNode()
-        ' The folders of the nodes built before have left the tree; the build adds the current ones.
+        ' The folders of the nodes built before have left the tree; the build adds them again from
+        ' CreateFoldersList (see ListFolders) and the files' paths.
         project.Folders.Clear()
 
         projectNode.Text = project.Properties.Name

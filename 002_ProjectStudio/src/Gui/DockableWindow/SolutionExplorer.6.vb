@@ -181,6 +181,7 @@ Namespace Gui.DockableWindow
 
 				' unload the project
 				selectedProject.Loaded = False
+				ListFolders(selectedProject)
 				existingNode.Remove()
 
 				' rebuild node
