@@ -330,6 +330,21 @@ Public Class SolutionTests
         Assert.Single(Text.RegularExpressions.Regex.Matches(saved, "<Path>NewFolder1" & Text.RegularExpressions.Regex.Escape(Path.DirectorySeparatorChar) & "NewFolder1</Path>"))
     End Sub
 
+    ''' <summary>Refresh with Show All Files on shows a file and a folder made on disk outside the program.</summary>
+    <Fact>
+    Public Sub SolutionExplorerRefreshShowsAFileMadeOnDisk()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Tree().SelectedNode = projectNode
+                     Click(explorer, "btiShowAllFiles_Activate")
+                     IO.File.WriteAllText(Path.Combine(folder, "Made.bb"), "Print 5")
+                     Directory.CreateDirectory(Path.Combine(folder, "Made"))
+                     Click(explorer, "btiRefresh_Activate")
+                     Assert.NotNull(Child(Tree().Nodes(0).Nodes(0), "Made.bb"))
+                     Assert.NotNull(Child(Tree().Nodes(0).Nodes(0), "Made"))
+                 End Sub)
+    End Sub
+
     ''' <summary>Delete on a folder of four files, its box answered OK: none of them stays in the project.</summary>
     <Fact>
     Public Sub SolutionExplorerDeleteOnAFolderTakesAllItsFilesOutOfTheProject()

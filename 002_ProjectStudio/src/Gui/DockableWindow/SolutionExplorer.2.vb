@@ -684,6 +684,7 @@ Partial Public Class SolutionExplorer
 	End Sub
 	
 	Private Sub btiRefresh_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles btiRefresh.Activate
+		BuildTree()
 	End Sub
 	
 	Private Sub btiViewCode_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles btiViewCode.Activate
