@@ -339,6 +339,7 @@ Public Class SolutionTests
                      Click(explorer, "btiShowAllFiles_Activate")
                      IO.File.WriteAllText(Path.Combine(folder, "Made.bb"), "Print 5")
                      Directory.CreateDirectory(Path.Combine(folder, "Made"))
+                     Assert.True(Part(Of TD.SandBar.ButtonItem)(explorer, "btiRefresh").Enabled)
                      Click(explorer, "btiRefresh_Activate")
                      Assert.NotNull(Child(Tree().Nodes(0).Nodes(0), "Made.bb"))
                      Assert.NotNull(Child(Tree().Nodes(0).Nodes(0), "Made"))

@@ -145,7 +145,6 @@ Namespace Gui.DockableWindow
             '
             'btiRefresh
             '
-            Me.btiRefresh.Enabled = False
             Me.btiRefresh.Image = CType(resources.GetObject("btiRefresh.Image"), System.Drawing.Image)
             Me.btiRefresh.ToolTipText = "Refresh"
             '
