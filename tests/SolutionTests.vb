@@ -87,9 +87,8 @@ Public Class SolutionTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub NewSolutionWritesTheTemplateAndSaveProjectMovesItToTheChosenFolder()
-        Dim location As String = NewFolder(), chosen As String = NewFolder()
+    ''' <summary>New Project with the first type's first template, named App, into the location: a new (temporary) solution.</summary>
+    Private Shared Sub NewSolution(ByVal location As String)
         Program.Ide()
         OnUi(Sub()
                  Using form As New NewProject
@@ -102,13 +101,10 @@ Public Class SolutionTests
                      Part(Of Button)(form, "btnOk").PerformClick()
                  End Using
              End Sub)
-        Assert.True(Manager.Solution.IsOpen)
-        Assert.False(Manager.Solution.Created)
-        For Each name As String In {"App.pssln", "App.psproj"}
-            Assert.True(IO.File.Exists(Path.Combine(location, "App", name)), name)
-        Next
-        Assert.Equal("App", OnUi(Function() Tree().Nodes(0).Nodes(0).Text))
+    End Sub
 
+    ''' <summary>SaveProject's Save into the chosen location.</summary>
+    Private Shared Sub SaveTo(ByVal chosen As String)
         OnUi(Sub()
                  Using form As New SaveProject
                      form.Show()
@@ -116,6 +112,20 @@ Public Class SolutionTests
                      Part(Of Button)(form, "btnSave").PerformClick()
                  End Using
              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewSolutionWritesTheTemplateAndSaveProjectMovesItToTheChosenFolder()
+        Dim location As String = NewFolder(), chosen As String = NewFolder()
+        NewSolution(location)
+        Assert.True(Manager.Solution.IsOpen)
+        Assert.False(Manager.Solution.Created)
+        For Each name As String In {"App.pssln", "App.psproj"}
+            Assert.True(IO.File.Exists(Path.Combine(location, "App", name)), name)
+        Next
+        Assert.Equal("App", OnUi(Function() Tree().Nodes(0).Nodes(0).Text))
+
+        SaveTo(chosen)
         Dim saved As String = Path.Combine(chosen, "App", "App.pssln")
         Assert.True(Manager.Solution.Created)
         Assert.Equal(saved, Manager.Solution.Properties.SolutionPath)
@@ -239,6 +249,25 @@ Public Class SolutionTests
                  End Sub)
     End Sub
 
+    ''' <summary>Rename of folder Gfx beside Gfx2, whose name starts the same: Gfx2's file keeps its path.</summary>
+    <Fact>
+    Public Sub SolutionExplorerFolderRenameLeavesASiblingFolderWhoseNameStartsTheSame()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Dim gfx = AddFolder(explorer, projectNode)
+                     Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(gfx, "Gfx"))
+                     Dim gfx2 = AddFolder(explorer, projectNode)
+                     Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(gfx2, "Gfx2"))
+                     IO.File.WriteAllText(Path.Combine(folder, "Gfx2", "Enemy.bb"), "Print 4")
+                     Assert.True(explorer.AddExistingItemAsFileNode(Path.Combine(folder, "Gfx2", "Enemy.bb")))
+                     Tree().SelectedNode = gfx
+                     Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(gfx, "Art"))
+                     Assert.True(Directory.Exists(Path.Combine(folder, "Art")))
+                     Assert.Equal(Path.Combine(folder, "Gfx2", "Enemy.bb"), CType(Child(gfx2, "Enemy.bb").Properties, Collections.File).FilePath)
+                 End Sub)
+        CloseDocumentsFrom(folder)
+    End Sub
+
     ''' <summary>Delete past its confirming message box (left to a screen check): the file and the folder go from disk and tree.</summary>
     <Fact>
     Public Sub SolutionExplorerDeleteRemovesTheFileAndTheFolderAndResetsTheStartupObject()
@@ -279,6 +308,42 @@ Public Class SolutionTests
         Dim saved As String = IO.File.ReadAllText(Path.Combine(folder, "App.psproj"))
         Assert.Contains("<Description>Reloaded</Description>", saved)
         Assert.Contains("<Path>NewFolder1</Path>", saved)
+    End Sub
+
+    ''' <summary>An empty folder, expanded with an empty folder inside, stays through Unload and Reload and a rebuilt tree, and Save All writes each once.</summary>
+    <Fact>
+    Public Sub SolutionExplorerEmptyFoldersStayThroughReloadAndARebuiltTree()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        Answering(DialogResult.No, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     AddFolder(explorer, AddFolder(explorer, projectNode)).Parent.Expand()
+                     Tree().SelectedNode = projectNode
+                     Click(explorer, "mbiProjectUnloadProject_Activate")
+                     Click(explorer, "mnuUnloadedReloadProject_Activate")
+                     explorer.BuildTree()
+                     Dim outer = Child(Tree().Nodes(0).Nodes(0), "NewFolder1")
+                     Assert.True(outer.IsExpanded)
+                     Assert.NotNull(Child(outer, "NewFolder1"))
+                     Click(Program.Ide(), "mbiSaveAll_Activate")
+                 End Sub))
+        Dim saved As String = IO.File.ReadAllText(Path.Combine(folder, "App.psproj"))
+        Assert.Single(Text.RegularExpressions.Regex.Matches(saved, "<Path>NewFolder1</Path>"))
+        Assert.Single(Text.RegularExpressions.Regex.Matches(saved, "<Path>NewFolder1" & Text.RegularExpressions.Regex.Escape(Path.DirectorySeparatorChar) & "NewFolder1</Path>"))
+    End Sub
+
+    ''' <summary>Refresh with Show All Files on shows a file and a folder made on disk outside the program.</summary>
+    <Fact>
+    Public Sub SolutionExplorerRefreshShowsAFileMadeOnDisk()
+        Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
+        InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Tree().SelectedNode = projectNode
+                     Click(explorer, "btiShowAllFiles_Activate")
+                     IO.File.WriteAllText(Path.Combine(folder, "Made.bb"), "Print 5")
+                     Directory.CreateDirectory(Path.Combine(folder, "Made"))
+                     Assert.True(Part(Of TD.SandBar.ButtonItem)(explorer, "btiRefresh").Enabled)
+                     Click(explorer, "btiRefresh_Activate")
+                     Assert.NotNull(Child(Tree().Nodes(0).Nodes(0), "Made.bb"))
+                     Assert.NotNull(Child(Tree().Nodes(0).Nodes(0), "Made"))
+                 End Sub)
     End Sub
 
     ''' <summary>Delete on a folder of four files, its box answered OK: none of them stays in the project.</summary>
@@ -377,6 +442,32 @@ Public Class SolutionTests
                      Assert.True(otherNode.NodeFont.Bold)
                      Assert.False(Child(projectNode, "Main.bb").NodeFont.Bold)
                  End Sub)
+    End Sub
+
+    ''' <summary>With a file from outside the solution open (File > Open File): a folder renamed through the tree's label edit, then the new solution saved.</summary>
+    <Fact>
+    Public Sub SolutionExplorerFolderRenameAndSaveProjectPassOverAFileOutsideTheSolution()
+        Dim location As String = NewFolder(), chosen As String = NewFolder(), outside As String = NewFolder()
+        IO.File.WriteAllText(Path.Combine(outside, "Outside.bb"), "Print 3")
+        NewSolution(location)
+        Dim captions = Answering(DialogResult.OK, Sub()
+                     OnUi(Sub()
+                              Functions.OpenFile(Path.Combine(outside, "Outside.bb"))
+                              Dim explorer = DockableWindows.SolutionExplorer
+                              Dim folderNode = AddFolder(explorer, CType(Tree().Nodes(0).Nodes(0), SolutionExplorerTreeNode))
+                              Raise(explorer, "tvwSolutionExplorer_AfterLabelEdit", New NodeLabelEditEventArgs(folderNode, "Code"))
+                              Assert.Equal("Code", CType(folderNode.Properties, Folder).FolderName)
+                          End Sub)
+                     SaveTo(chosen)
+                 End Sub)
+        Assert.Empty(captions)
+        Dim saved As String = Path.Combine(chosen, "App", "App.pssln")
+        Assert.True(Manager.Solution.Created)
+        Assert.True(Directory.Exists(Path.Combine(chosen, "App", "Code")))
+        Assert.Contains("<Path>Code</Path>", IO.File.ReadAllText(Path.Combine(chosen, "App", "App.psproj")))
+        CloseDocumentsFrom(outside)
+        Close(saved)
+        Environment.RecentProjectsLocationList.Remove(chosen)
     End Sub
 
     <Fact>
