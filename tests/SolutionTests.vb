@@ -470,6 +470,32 @@ Public Class SolutionTests
         Environment.RecentProjectsLocationList.Remove(chosen)
     End Sub
 
+    ''' <summary>With a file from outside the solution open (File > Open File): Add New Project opens the new project's file, and Remove on its node takes it out of the solution; the outside file stays open.</summary>
+    <Fact>
+    Public Sub AddNewProjectAndRemoveProjectPassOverAFileOutsideTheSolution()
+        Dim solutionPath As String = WriteSolution(), outside As String = NewFolder()
+        IO.File.WriteAllText(Path.Combine(outside, "Outside.bb"), "Print 3")
+        Answering(DialogResult.Yes, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Functions.OpenFile(Path.Combine(outside, "Outside.bb"))
+                     Using form As New NewProject
+                         form.Show()
+                         Dim types As TreeView = Part(Of TreeView)(form, "tvwProjectType")
+                         types.SelectedNode = types.Nodes(0)
+                         Part(Of TextBox)(form, "txtName").Text = "Second"
+                         Part(Of Button)(form, "btnOk").PerformClick()
+                     End Using
+                     Dim added As Project = Manager.Solution.Projects(1)
+                     Assert.True(TabbedDocuments.IsActiveEditor() AndAlso TabbedDocuments.ActiveEditor.File.Project Is added)
+                     Tree().SelectedNode = Child(Tree().Nodes(0), "Second")
+                     Click(explorer, "mbiProjectRemove_Activate")
+                     Assert.Equal(1, Manager.Solution.Projects.Count)
+                     Assert.Null(Child(Tree().Nodes(0), "Second"))
+                     Assert.Contains(Manager.Files, Function(f) f.FilePath.StartsWith(outside) AndAlso f.Open)
+                 End Sub))
+        Assert.DoesNotContain("Second", IO.File.ReadAllText(solutionPath))
+        CloseDocumentsFrom(outside)
+    End Sub
+
     <Fact>
     Public Sub ConfigurationManagerListsTheProjectsAndSetsTheActiveConfiguration()
         Dim solutionPath As String = WriteSolution()

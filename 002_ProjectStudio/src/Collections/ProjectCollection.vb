@@ -57,8 +57,8 @@ Namespace Collections
                 ' Walks backwards so that removing an entry does not shift the ones still to
                 ' visit.
                 Dim file As File = Manager.Files(iFiles)
-                ' Matches by reference on the project instance.
-                If file.Project.Equals(project) Then
+                ' Matches by reference on the project instance. Files with no project are kept.
+                If file.Project IsNot Nothing AndAlso file.Project.Equals(project) Then
                     Manager.Files.Remove(file)
                 End If
             Next

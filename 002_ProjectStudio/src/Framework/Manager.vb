@@ -167,11 +167,11 @@ Namespace Framework
 
       For Each file As Collections.File In _files
         ' Only files flagged open that still exist are reopened. When a project is given, only
-        ' that project's files are opened, and only if it is loaded.
+        ' that project's files are opened, and only if it is loaded; files with no project are not.
         If file.Open AndAlso file.Exists Then
           Dim includeFile As Boolean = True
           If project IsNot Nothing Then
-            includeFile = file.Project.Guid.Equals(project.Guid)
+            includeFile = file.Project IsNot Nothing AndAlso file.Project.Guid.Equals(project.Guid)
             If includeFile Then includeFile = file.Project.Loaded
           End If
           If includeFile Then
