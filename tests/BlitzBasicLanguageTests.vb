@@ -179,6 +179,25 @@ Public Class BlitzBasicLanguageTests
     End Sub
 
     <Fact>
+    Public Sub EnterAfterAWordNoListItemBeginsGoesIntoTheDocumentAndAWordAnItemBeginsCompletes()
+        Dim editor = OpenProgram("Type Enemy" & vbLf & " Field health" & vbLf & "End Type" & vbLf)
+        OnUi(Sub()
+                 Dim se = editor.SyntaxEditor, box = se.Controls.OfType(Of RichTextBox)().First()
+                 se.Caret.Offset = se.Document.Text.Length
+                 For Each c As Char In "f# = 3.14"
+                     GetType(SyntaxEditor).GetMethod("Box_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(se, {box, New KeyPressEventArgs(c)})
+                 Next
+                 Press(se, Keys.Enter)
+                 Assert.False(se.IntelliPrompt.MemberList.Visible)
+                 For Each c As Char In "e.En"
+                     GetType(SyntaxEditor).GetMethod("Box_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(se, {box, New KeyPressEventArgs(c)})
+                 Next
+                 Press(se, Keys.Enter)
+                 Assert.Matches("End Type\nf# = 3\.14\n\s*e\.Enemy$", se.Document.Text)
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub EnterTypesClosingKeywordsAndTabExpandsASnippet()
         Dim snippet As String = IO.Path.Combine(FilesAndFolders.UserCodeSnippetsFolder, "BlitzBasic", "BlitzBasicTests.snippet")
         IO.File.WriteAllText(snippet, "<CodeSnippets><CodeSnippet><Header><Title>Repeat loop</Title><Shortcut>rep</Shortcut><SnippetTypes><SnippetType>Expansion</SnippetType></SnippetTypes></Header><Snippet><Code>Repeat" & vbLf & "$end$" & vbLf & "Until KeyHit(1)</Code></Snippet></CodeSnippet></CodeSnippets>")

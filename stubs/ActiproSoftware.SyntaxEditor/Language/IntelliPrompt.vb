@@ -155,13 +155,14 @@ Namespace ActiproSoftware.SyntaxEditor
       End If
     End Sub
 
-    ''' <summary>Puts the selected item in place of the word typed so far and closes the list.</summary>
-    Public Sub Complete()
-      If Not Visible Then Return
+    ''' <summary>Puts the selected item in place of the word typed so far and closes the list; False when no item was selected.</summary>
+    Public Function Complete() As Boolean
+      If Not Visible Then Return False
       Dim item As IntelliPromptMemberListItem = TryCast(_popup.SelectedItem, IntelliPromptMemberListItem)
       Hide()
       If item IsNot Nothing Then Insert(item)
-    End Sub
+      Return item IsNot Nothing
+    End Function
 
     Private Sub Insert(ByVal item As IntelliPromptMemberListItem)
       Dim text As String = _editor.Document.Text
@@ -750,6 +751,7 @@ Namespace ActiproSoftware.SyntaxEditor
           Return
         End If
       Next
+      _list.SelectedIndex = -1
     End Sub
 
     ''' <summary>Up, Down, Page Up and Page Down move the selection; Escape closes.</summary>

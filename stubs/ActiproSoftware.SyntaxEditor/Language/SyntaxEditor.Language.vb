@@ -45,8 +45,7 @@ Namespace ActiproSoftware.SyntaxEditor
       Document.Language.OnSyntaxEditorKeyTyping(Me, e)
       If e.Cancel Then Return True
       If prompt.MemberList.Visible AndAlso (keyData = Keys.Enter OrElse keyData = Keys.Tab) Then
-        prompt.MemberList.Complete()
-        Return True
+        If prompt.MemberList.Complete() Then Return True
       End If
       prompt.FollowCaretLater()
       Return False
