@@ -75,6 +75,13 @@ Public Class BlitzBasicLanguageTests
         GetType(SyntaxEditor).GetMethod("Box_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(editor, {editor, New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>Characters typed in the editor's text box.</summary>
+    Private Shared Sub TypeText(ByVal editor As SyntaxEditor, ByVal text As String)
+        For Each c As Char In text
+            GetType(SyntaxEditor).GetMethod("Box_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(editor, {editor, New KeyPressEventArgs(c)})
+        Next
+    End Sub
+
     ''' <summary>Edit > IntelliSense > Insert Snippet at the end of the editor's text; gives the list of its popup.</summary>
     Private Shared Function InsertSnippet(ByVal se As SyntaxEditor) As ListBox
         se.Caret.Offset = se.Document.Text.Length
@@ -145,7 +152,7 @@ Public Class BlitzBasicLanguageTests
                      Click(form, "btnOk_Click")
                  End Using
                  Assert.Equal(collapsed.IndexOf("Global"), box.SelectionStart)
-                 GetType(SyntaxEditor).GetMethod("Box_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(se, {box, New KeyPressEventArgs("x"c)})
+                 TypeText(se, "x")
                  Buttons.SaveFile()
                  Assert.Equal(collapsed.Replace("Global", "xGlobal"), box.Text)
              End Sub)
@@ -182,16 +189,12 @@ Public Class BlitzBasicLanguageTests
     Public Sub EnterAfterAWordNoListItemBeginsGoesIntoTheDocumentAndAWordAnItemBeginsCompletes()
         Dim editor = OpenProgram("Type Enemy" & vbLf & " Field health" & vbLf & "End Type" & vbLf)
         OnUi(Sub()
-                 Dim se = editor.SyntaxEditor, box = se.Controls.OfType(Of RichTextBox)().First()
+                 Dim se = editor.SyntaxEditor
                  se.Caret.Offset = se.Document.Text.Length
-                 For Each c As Char In "f# = 3.14"
-                     GetType(SyntaxEditor).GetMethod("Box_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(se, {box, New KeyPressEventArgs(c)})
-                 Next
+                 TypeText(se, "f# = 3.14")
                  Press(se, Keys.Enter)
                  Assert.False(se.IntelliPrompt.MemberList.Visible)
-                 For Each c As Char In "e.En"
-                     GetType(SyntaxEditor).GetMethod("Box_KeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(se, {box, New KeyPressEventArgs(c)})
-                 Next
+                 TypeText(se, "e.En")
                  Press(se, Keys.Enter)
                  Assert.Matches("End Type\nf# = 3\.14\n\s*e\.Enemy$", se.Document.Text)
              End Sub)

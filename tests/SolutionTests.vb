@@ -87,20 +87,23 @@ Public Class SolutionTests
         End Try
     End Sub
 
+    ''' <summary>New Project's OK on the window thread with the first type's first template and the name; the location, where given, typed in.</summary>
+    Private Shared Sub NewProjectOk(ByVal name As String, Optional ByVal location As String = Nothing)
+        Using form As New NewProject
+            form.Show()
+            Dim types As TreeView = Part(Of TreeView)(form, "tvwProjectType")
+            types.SelectedNode = types.Nodes(0)
+            Assert.NotEmpty(Part(Of ListView)(form, "lvwTemplates").Items)
+            Part(Of TextBox)(form, "txtName").Text = name
+            If location IsNot Nothing Then Part(Of ComboBox)(form, "cboLocation").Text = location
+            Part(Of Button)(form, "btnOk").PerformClick()
+        End Using
+    End Sub
+
     ''' <summary>New Project with the first type's first template, named App, into the location: a new (temporary) solution.</summary>
     Private Shared Sub NewSolution(ByVal location As String)
         Program.Ide()
-        OnUi(Sub()
-                 Using form As New NewProject
-                     form.Show()
-                     Dim types As TreeView = Part(Of TreeView)(form, "tvwProjectType")
-                     types.SelectedNode = types.Nodes(0)
-                     Assert.NotEmpty(Part(Of ListView)(form, "lvwTemplates").Items)
-                     Part(Of TextBox)(form, "txtName").Text = "App"
-                     Part(Of ComboBox)(form, "cboLocation").Text = location
-                     Part(Of Button)(form, "btnOk").PerformClick()
-                 End Using
-             End Sub)
+        OnUi(Sub() NewProjectOk("App", location))
     End Sub
 
     ''' <summary>SaveProject's Save into the chosen location.</summary>
@@ -477,13 +480,7 @@ Public Class SolutionTests
         IO.File.WriteAllText(Path.Combine(outside, "Outside.bb"), "Print 3")
         Answering(DialogResult.Yes, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
                      Functions.OpenFile(Path.Combine(outside, "Outside.bb"))
-                     Using form As New NewProject
-                         form.Show()
-                         Dim types As TreeView = Part(Of TreeView)(form, "tvwProjectType")
-                         types.SelectedNode = types.Nodes(0)
-                         Part(Of TextBox)(form, "txtName").Text = "Second"
-                         Part(Of Button)(form, "btnOk").PerformClick()
-                     End Using
+                     NewProjectOk("Second")
                      Dim added As Project = Manager.Solution.Projects(1)
                      Assert.True(TabbedDocuments.IsActiveEditor() AndAlso TabbedDocuments.ActiveEditor.File.Project Is added)
                      Tree().SelectedNode = Child(Tree().Nodes(0), "Second")
