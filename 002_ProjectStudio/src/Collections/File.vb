@@ -239,8 +239,9 @@ Namespace Collections
                 ElseIf ProjectStudio.Framework.Functions.ContainsIllegalCharacters(value) Then
                     err = "Filenames cannot contain any of the following illegal characters:" & ProjectStudio.Framework.Functions.CarriageReturn(2) & ProjectStudio.Framework.Functions.IllegalCharsList()
                 End If
-                Dim newPath As String = System.IO.Path.Combine(Me.Folder, value)
+                Dim newPath As String = Nothing
                 If err Is Nothing Then
+                    newPath = System.IO.Path.Combine(Me.Folder, value)
                     ' Declining the extension prompt exits silently, with no error and no change.
                     If Not System.IO.Path.GetExtension(_path).Equals(System.IO.Path.GetExtension(value), StringComparison.CurrentCultureIgnoreCase) Then
                         If MessageBox.Show("If you change a filename extension, the file may become unstable.  Are you sure you want to change it?", "Name", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
