@@ -208,7 +208,7 @@ Namespace Collections
 
                         ' Procedure is compared in lower case, so "Method" and "METHOD" both
                         ' match.
-                        Select Case _procedure.ToLower
+                        Select Case _procedure.ToLowerInvariant
                             ' Here "method" and "field" share the field icons, and "function" and
                             ' "language" share the method icons.
                             Case "method", "field"
@@ -239,7 +239,7 @@ Namespace Collections
                         End If
 
                     Case TokenTypes.Variable, TokenTypes.Parameter
-                        Select Case _procedure.ToLower
+                        Select Case _procedure.ToLowerInvariant
                             Case "const"
                                 If (_ownerType = OwnerTypes.Language) Then
                                     Return ActiproSoftware.Products.SyntaxEditor.IconResource.ConstantLanguage
@@ -251,7 +251,7 @@ Namespace Collections
                                 If (_ownerType = OwnerTypes.Language) Then
                                     Return ActiproSoftware.Products.SyntaxEditor.IconResource.FieldLanguage
                                 Else
-                                    Return ActiproSoftware.Products.SyntaxEditor.IconResource.FieldLanguage
+                                    Return ActiproSoftware.Products.SyntaxEditor.IconResource.FieldPublic
                                 End If
 
                             ' Any Procedure not listed above gets the same icons as these keywords
