@@ -235,7 +235,9 @@ Public Class ProjectProperties
     End Get
     Set(ByVal value As VersionControl)
       _version = value
-      _parent.Saved = False
+      If _parent IsNot Nothing Then
+        _parent.Saved = False
+      End If
     End Set
   End Property
 
@@ -253,11 +255,6 @@ Public Class ProjectProperties
 
       ' Validate value
       Dim message As String = Nothing
-
-      ' Force the project to be recompiled
-      If Not _applicationType.Equals(value) Then
-        _forceApplicationRebuild = True
-      End If
 
       ' Check that the value is one of the convert items
       Dim charNotFound As Boolean = True
@@ -278,6 +275,10 @@ Public Class ProjectProperties
       If message IsNot Nothing Then
         MessageBox.Show(message, "Application Type", MessageBoxButtons.OK, MessageBoxIcon.Warning)
       Else
+        ' Force the project to be recompiled
+        If Not _applicationType.Equals(value) Then
+          _forceApplicationRebuild = True
+        End If
         ' Success
         _applicationType = value
         ' Update saved state
