@@ -54,7 +54,7 @@ Public Class RecentCollection
     End If
 
     ' Add item
-    If Contains(item) Then Remove(item)
+    If Contains(item) Then RemoveIgnoringCase(item)
     ' Paths under the temporary applications folder are never stored. The prefix test ignores
     ' case.
     If Not item.StartsWith(FilesAndFolders.TempApplicationsFolder, StringComparison.CurrentCultureIgnoreCase) Then
@@ -133,7 +133,7 @@ Public Class RecentCollection
   Public Shadows Sub Insert(ByVal index As Integer, ByVal item As String)
     ' Remove the item if it exists so we can insert it into a 
     ' specific place in the collection
-    If Contains(item) Then Remove(item)
+    If Contains(item) Then RemoveIgnoringCase(item)
 
     ' Add or re-add the item back into the collection
     List.Insert(index, item)
@@ -203,6 +203,17 @@ Public Class RecentCollection
         List.RemoveAt(i)
       Next
     End If
+  End Sub
+
+  ''' <summary> Removes every stored item that matches <paramref name="item" /> ignoring case. </summary>
+  ''' <param name="item">The item to be removed.</param>
+  ''' <remarks></remarks>
+  Private Sub RemoveIgnoringCase(ByVal item As String)
+    For i As Integer = List.Count - 1 To 0 Step -1
+      If CStr(List.Item(i)).Equals(item, StringComparison.CurrentCultureIgnoreCase) Then
+        List.RemoveAt(i)
+      End If
+    Next
   End Sub
 
 #End Region
