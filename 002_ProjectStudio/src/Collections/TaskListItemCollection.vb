@@ -31,7 +31,7 @@ Namespace Collections
             Dim index As Integer
 
             For index = 0 To MyBase.Count - 1
-                If MyBase.Item(index).Name.Equals(name, StringComparison.CurrentCultureIgnoreCase) Then Return True
+                If String.Equals(MyBase.Item(index).Name, name, StringComparison.CurrentCultureIgnoreCase) Then Return True
             Next
 
             Return False
@@ -47,7 +47,7 @@ Namespace Collections
                 Dim index As Integer
 
                 For index = 0 To MyBase.Count - 1
-                    If MyBase.Item(index).Name.Equals(name, StringComparison.CurrentCultureIgnoreCase) Then Return MyBase.Item(index)
+                    If String.Equals(MyBase.Item(index).Name, name, StringComparison.CurrentCultureIgnoreCase) Then Return MyBase.Item(index)
                 Next
 
                 Return Nothing
