@@ -10,7 +10,7 @@ Namespace Framework
 
         Private Shared WithEvents _tmrCycle As New System.Windows.Forms.Timer
         Private Shared _index As Integer = 0
-        Private Shared _totalIcons As Integer = 12
+        Private Shared _totalIcons As Integer = 13
         Private Shared _images As New System.Windows.Forms.ImageList
 
 #End Region
@@ -64,7 +64,7 @@ Namespace Framework
         ''' here directly.
         ''' </summary>
         Private Shared Sub _tmrCycle_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles _tmrCycle.Tick
-            ' Wraps at _totalIcons: after index 11 comes index 0.
+            ' Wraps at _totalIcons: after index 12 comes index 0.
             _index = (_index + 1) Mod _totalIcons
             Environment.StatusIcon.Image = _images.Images.Item(_index)
             Environment.StatusIcon.Visible = True
