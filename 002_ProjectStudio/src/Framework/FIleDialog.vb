@@ -155,7 +155,7 @@ Namespace Framework
                                         ' This is a case-insensitive substring test. An empty
                                         ' extension matches every filter, and ".c" also matches a
                                         ' filter listing "*.cs".
-                                        If f.Wildcards.ToLower.Contains(extension.ToLower) Then
+                                        If extension Is Nothing OrElse f.Wildcards.ToLower.Contains(extension.ToLower) Then
                                             If filterList.Length > 0 Then
                                                 filterList &= "|"
                                             End If
