@@ -80,12 +80,12 @@ Namespace Framework
                     Do While Not nodeCurrent Is Nothing
                         ' Names are upper-cased before comparison, so element and attribute names
                         ' are case-insensitive.
-                        Select Case nodeCurrent.Name.ToUpper(System.Globalization.CultureInfo.CurrentCulture)
+                        Select Case nodeCurrent.Name.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
 
                             Case "FONT"
                                 ' get all attributes
                                 For Each attributeCurrent In nodeCurrent.Attributes
-                                    Select Case attributeCurrent.Name.ToUpper(System.Globalization.CultureInfo.CurrentCulture)
+                                    Select Case attributeCurrent.Name.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
                                         Case "NAME"
                                             fontAndColorItem.FontName = attributeCurrent.Value
                                         Case "SIZE"
@@ -104,7 +104,7 @@ Namespace Framework
                                 Dim style As New FontAndColorStyle(FontAndColorStyle.StyleTypes.Renderer)
                                 ' get all attributes
                                 For Each attributeCurrent In nodeCurrent.Attributes
-                                    Select Case attributeCurrent.Name.ToUpper(System.Globalization.CultureInfo.CurrentCulture)
+                                    Select Case attributeCurrent.Name.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
                                         Case "KEY"
                                             style.Key = attributeCurrent.Value
                                         Case "NAME"
@@ -156,7 +156,7 @@ Namespace Framework
                                 Dim style As New FontAndColorStyle(FontAndColorStyle.StyleTypes.Highlighting)
                                 ' get all attributes
                                 For Each attributeCurrent In nodeCurrent.Attributes
-                                    Select Case attributeCurrent.Name.ToUpper(System.Globalization.CultureInfo.CurrentCulture)
+                                    Select Case attributeCurrent.Name.ToUpper(System.Globalization.CultureInfo.InvariantCulture)
                                         Case "KEY"
                                             style.Key = attributeCurrent.Value
                                         Case "NAME"
