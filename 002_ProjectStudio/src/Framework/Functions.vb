@@ -295,7 +295,7 @@ Public NotInheritable Class Functions
 			If i = 1 Then
 				destinationDirectoryName = IO.Path.Combine(path, "Copy of " & baseFileName)
 			Else
-				destinationDirectoryName = String.Format(Globalization.CultureInfo.CurrentCulture, IO.Path.Combine(path, "Copy ({0}) of " & baseFileName), i)
+				destinationDirectoryName = IO.Path.Combine(path, String.Format(Globalization.CultureInfo.CurrentCulture, "Copy ({0}) of ", i) & baseFileName)
 			End If
 			i += 1
 		Loop
@@ -447,7 +447,7 @@ Public NotInheritable Class Functions
 				IO.File.Delete(backupFileName)
 			End If
 		Catch ex As Exception
-			If IO.File.Exists(destinationFileName) Then
+			If IO.File.Exists(backupFileName) Then
 				IO.File.Copy(backupFileName, destinationFileName, True)
 			End If
 			Return False
@@ -677,10 +677,10 @@ Public NotInheritable Class Functions
 			' CInt rounds to nearest, with halves going to even. So 1 to 3 days report as days,
 			' and 4 days already counts as 1 week.
 			AppWeek = CInt(DateDifference.Days / 7)
-			' AppMonth is weeks divided by 52. For example, 200 days gives 29 weeks and AppMonth
-			' 1, which shows "1 month". 26 weeks rounds to 0 and still shows as weeks.
-			AppMonth = CInt(AppWeek / 52)
-			AppYear = CInt(AppMonth / 12)
+			' AppMonth counts whole 30-day periods and AppYear whole 12-month periods. For example,
+			' 200 days gives AppMonth 6, which shows "6 months".
+			AppMonth = DateDifference.Days \ 30
+			AppYear = AppMonth \ 12
 
 			Dim date_str As String = "Today"
 
