@@ -127,9 +127,13 @@ Namespace Framework
                             newPlugIn.AssemblyPath = dllAssembly.Location
                             newPlugIn.ClassName = itemType.FullName
                             newPlugIn.Assembly = CType(CreateInstance(newPlugIn), IPlugIn)
-                            ' The new instance is dropped when its name is already listed, and the
+                            If newPlugIn.Assembly Is Nothing Then Exit For
+                            ' The new instance is disposed and dropped when its name is already listed, and the
                             ' rest of this DLL is not examined.
-                            If _items.Contains(newPlugIn.Assembly.Name) Then Exit For
+                            If _items.Contains(newPlugIn.Assembly.Name) Then
+                                newPlugIn.Assembly.Dispose()
+                                Exit For
+                            End If
                             _items.Add(newPlugIn)
                             ' Initialise runs for every listed plugin, licensed or not, and before
                             ' its licence is read. Activate runs only for enabled ones.
