@@ -552,7 +552,7 @@ Namespace Framework
             ' The backup sits beside the settings file with .bak appended; for example, user.xml
             ' becomes user.xml.bak.
             Dim backupSettingsFile As String = settingsFile & ".bak"
-            Dim settingsXML As XmlTextWriter
+            Dim settingsXML As XmlTextWriter = Nothing
             Dim success As Boolean = True
             Dim message As String = Nothing
 
@@ -644,6 +644,9 @@ Namespace Framework
             ' copy throws, the delete below is skipped and the .bak file stays beside the settings
             ' file.
             Try
+                ' Release the settings file before any restore is copied over it.
+                If Not success AndAlso settingsXML IsNot Nothing Then settingsXML.Close()
+
                 ' Check if our save failed. If so then merge the data back from the backup file.
                 If Not success And System.IO.File.Exists(backupSettingsFile) Then
                     System.IO.File.Copy(backupSettingsFile, settingsFile, True)
@@ -690,7 +693,7 @@ Namespace Framework
                 For index As Integer = 0 To programNodes.Count - 1
                     Dim node As XmlNode = programNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             ' Stored as the integer value of StartupTypes.
                             ' LoadStartupFilesInformation tests this value later in the same Load.
                             Case "STARTUP" : Startup.SelectedItem = CType(CInt(node.InnerText), Startup.StartupTypes)
@@ -723,7 +726,7 @@ Namespace Framework
                 For index As Integer = 0 To autoSaveNodes.Count - 1
                     Dim node As XmlNode = autoSaveNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "ENABLED" : AutoSave.Enabled = CType(node.InnerText, Boolean)
                             Case "INTERVAL" : AutoSave.Interval = CType(node.InnerText, Integer)
                         End Select
@@ -743,7 +746,7 @@ Namespace Framework
                 For index As Integer = 0 To documentNodeList.Count - 1
                     Dim node As XmlNode = documentNodeList.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "DETECTFILECHANGEOUTSIDE" : _detectFileChangeOutside = CType(node.InnerText, Boolean)
                             Case "STRIPSPACESONSAVE" : _stripSpacesOnSave = CType(node.InnerText, Boolean)
                         End Select
@@ -763,7 +766,7 @@ Namespace Framework
                 For index As Integer = 0 To compilerNodes.Count - 1
                     Dim node As XmlNode = compilerNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "FORCEAPPLICATIONREBUILD" : _forceApplicationRebuild = CType(node.InnerText, Boolean)
                             Case "SHOWOUTPUTWINDOW" : _showOutputWindowWhenBuilding = CType(node.InnerText, Boolean)
                         End Select
@@ -802,7 +805,7 @@ Namespace Framework
                 For index As Integer = 0 To messageNodes.Count - 1
                     Dim node As XmlNode = messageNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "TOTALWINDOWMENUITEMS" : Environment.WindowMenuItemsCount = CType(node.InnerText, Integer)
                             Case "TOTALRECENTITEMS" : Environment.RecentItemsCount = CType(node.InnerText, Integer)
                         End Select
@@ -822,7 +825,7 @@ Namespace Framework
                 For index As Integer = 0 To actionNodes.Count - 1
                     Dim node As XmlNode = actionNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "FILE" : Environment.RecentFilesList.Add(node.InnerText.ToString)
                         End Select
                         node = node.NextSibling
@@ -856,7 +859,7 @@ Namespace Framework
                 For index As Integer = 0 To actionNodes.Count - 1
                     Dim node As XmlNode = actionNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "LOCATION" : Environment.RecentProjectsLocationList.Add(node.InnerText)
                         End Select
                         node = node.NextSibling
@@ -875,7 +878,7 @@ Namespace Framework
                 For index As Integer = 0 To lineNumberNodes.Count - 1
                     Dim node As XmlNode = lineNumberNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "LINENUMBERS" : _lineNumbers = CType(node.InnerText, Boolean)
                             Case "VIRTUALSPACE" : _virtualSpace = CType(node.InnerText, Boolean)
                             Case "WORDWRAP" : _wordWrap = CType(node.InnerText, Boolean)
@@ -915,7 +918,7 @@ Namespace Framework
                 For index As Integer = 0 To taskNodes.Count - 1
                     Dim node As XmlNode = taskNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "HIDEFULLFILEPATH" : Tasks.HideFullFilePath = CType(node.InnerText, Boolean)
                             Case "CONFIRMDELETION" : Tasks.ConfirmDeletion = CType(node.InnerText, Boolean)
                         End Select
@@ -940,7 +943,7 @@ Namespace Framework
 
                     Dim node As XmlNode = tokenNode.FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "NAME" : taskItem.Name = node.InnerText
                             ' Priority is stored as the integer value of TaskPriorityTypes.
                             Case "PRIORITY" : taskItem.Priority = CType(node.InnerText, TaskPriorityTypes)
@@ -987,7 +990,7 @@ Namespace Framework
                 For index As Integer = 0 To extensionNodes.Count - 1
                     Dim node As XmlNode = extensionNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "LETWINDOWSDETERMINE" : _letWindowsDetermine = CType(node.InnerText, Boolean)
                         End Select
                         node = node.NextSibling
@@ -1010,7 +1013,7 @@ Namespace Framework
 
                     Dim node As XmlNode = extensionNode.FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "EXTENSION" : fileExt.Extension = node.InnerText
                             Case "LANGUAGE" : fileExt.Language = node.InnerText
                         End Select
@@ -1034,7 +1037,7 @@ Namespace Framework
                 For index As Integer = 0 To renderNodes.Count - 1
                     Dim node As XmlNode = renderNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "RENDER" : Environment.Renderer = CType(node.InnerText, Environment.RendererTypes)
                             Case "COLORSCHEME" : Environment.ColorScheme = CType(node.InnerText, Environment.WindowsColorSchemeTypes)
                             Case "COLORTABBEDDOCUMENTS" : Environment.ColorTabbedDocuments = CType(node.InnerText, Boolean)
@@ -1077,7 +1080,7 @@ Namespace Framework
                 For index As Integer = 0 To fontNodes.Count - 1
                     Dim node As XmlNode = fontNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "ACTIVEFONTANDCOLOR" : FontAndColors.ActiveFontAndColor = node.InnerText
                         End Select
                         node = node.NextSibling
@@ -1100,7 +1103,7 @@ Namespace Framework
                     fontAndColorItem = Nothing
                     Dim node As XmlNode = fontAndColorNode.FirstChild
                     Do While node IsNot Nothing
-                        Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case node.Name.ToUpperInvariant()
                             Case "NAME" : fontAndColorItem = FontAndColors.Collection.Item(node.InnerText)
                             Case "FONTNAME" : fontAndColorItem.FontName = node.InnerText
                             Case "FONTSIZE" : fontAndColorItem.FontSize = CType(node.InnerText, Integer)
@@ -1142,7 +1145,7 @@ Namespace Framework
                     For index As Integer = 0 To startupNodes.Count - 1
                         Dim node As XmlNode = startupNodes.Item(index).FirstChild
                         Do While node IsNot Nothing
-                            Select Case node.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                            Select Case node.Name.ToUpperInvariant()
                                 Case "FILE"
                                     Dim startupFile As New ProjectStudio.Collections.File
                                     ' Each listed path is added to Manager.Files as an open file.
