@@ -579,6 +579,9 @@ Namespace Framework
 
                     End If
 
+                    ' Set Open status
+                    documentEditor.File.Open = False
+
                     ' Remove file from the Files collection if it has no project
                     If documentEditor.File.Project Is Nothing Then
 
@@ -714,7 +717,7 @@ Namespace Framework
                         ' Dispose tabbed document
                         ActiveTabbedDocument.Dispose()
 
-                    Else
+                    ElseIf ActiveTabbedDocument() IsNot Nothing Then
 
                         ' Dispose tabbed document
                         ActiveTabbedDocument.Dispose()
@@ -1508,10 +1511,10 @@ Namespace Framework
                     ' Update Editor
                     If isLanguage Then
 
-                        ' IsUpdating is set on the language the document has now. After the
-                        ' assignment, the False on the next line is applied to the newly assigned
+                        ' IsUpdating is set on the language about to be assigned. After the
+                        ' assignment, the False on the next line is applied to that same
                         ' language object.
-                        document.SyntaxEditor.Document.Language.IsUpdating = True
+                        fileLanguage.SyntaxLanguage.Language.IsUpdating = True
                         document.SyntaxEditor.Document.Language = fileLanguage.SyntaxLanguage.Language
                         document.SyntaxEditor.Document.Language.IsUpdating = False
 
