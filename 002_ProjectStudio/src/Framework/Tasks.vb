@@ -106,16 +106,15 @@ Namespace Framework
          For Each F As Collections.File In Manager.Files
             Languages.ParseCommentTokens(F)
          Next
+      End Sub
 
+      Private Shared Sub bkgComments_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bkgComments.RunWorkerCompleted
          ' The task window is reloaded only when a solution is open and it is showing the comment
          ' tasks.
          If Manager.Solution.IsOpen AndAlso _
             DockableWindows.TaskList().SelectedTaskListType() = Gui.Controls.TaskList.TaskListTypes.Comments Then
             DockableWindows.TaskList().LoadTasks()
          End If
-      End Sub
-
-      Private Shared Sub bkgComments_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bkgComments.RunWorkerCompleted
       End Sub
 
 #End Region
