@@ -43,11 +43,15 @@ Namespace Gui.Controls
          ' ends at Left + 13, which leaves a 3 px gap before the text.
          Dim indenting As Integer = 16
 
-         e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
+         Using backBrush As New SolidBrush(e.BackColor)
+            e.Graphics.FillRectangle(backBrush, e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
+         End Using
          e.DrawFocusRectangle()
 
          If e.Index < 0 Then
-            e.Graphics.DrawString(Text, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left, e.Bounds.Top + 1)
+            Using textBrush As New SolidBrush(e.ForeColor)
+               e.Graphics.DrawString(Text, e.Font, textBrush, e.Bounds.Left, e.Bounds.Top + 1)
+            End Using
          ElseIf TypeOf (Items(e.Index)) Is ColorComboBoxItem Then
             ' The swatch is centred vertically. VB "/" divides as floating point and CInt rounds
             ' halves to even, so a height of 15 gives 2, 16 gives CInt(2.5) = 2, and 18 gives
@@ -56,10 +60,14 @@ Namespace Gui.Controls
             Dim itm As ColorComboBoxItem = CType(Items(e.Index), ColorComboBoxItem)
 
             ' A swatch left at the default Transparent shows only the black outline drawn next.
-            e.Graphics.FillRectangle(New SolidBrush(itm.Color), e.Bounds.Left + 2, e.Bounds.Top + verticalCenter, 11, 11)
+            Using swatchBrush As New SolidBrush(itm.Color)
+               e.Graphics.FillRectangle(swatchBrush, e.Bounds.Left + 2, e.Bounds.Top + verticalCenter, 11, 11)
+            End Using
             ' DrawRectangle with width and height 11 covers 12 pixels each way. This is why the
             ' text offset leaves room past Left + 13.
-            e.Graphics.DrawRectangle(New Pen(Color.Black), e.Bounds.Left + 2, e.Bounds.Top + verticalCenter, 11, 11)
+            Using outlinePen As New Pen(Color.Black)
+               e.Graphics.DrawRectangle(outlinePen, e.Bounds.Left + 2, e.Bounds.Top + verticalCenter, 11, 11)
+            End Using
 
             Dim fntUsed As Font = e.Font
 
@@ -68,9 +76,17 @@ Namespace Gui.Controls
             End If
 
             ' Indentation moves only the text. The swatch always stays at Left + 2.
-            e.Graphics.DrawString(itm.Text, fntUsed, New SolidBrush(e.ForeColor), e.Bounds.Left + indenting + itm.Indentation, e.Bounds.Top + 1)
+            Using textBrush As New SolidBrush(e.ForeColor)
+               e.Graphics.DrawString(itm.Text, fntUsed, textBrush, e.Bounds.Left + indenting + itm.Indentation, e.Bounds.Top + 1)
+            End Using
+
+            If Not fntUsed Is e.Font Then
+               fntUsed.Dispose()
+            End If
          Else
-            e.Graphics.DrawString(Items(e.Index).ToString, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left, e.Bounds.Top + 1)
+            Using textBrush As New SolidBrush(e.ForeColor)
+               e.Graphics.DrawString(Items(e.Index).ToString, e.Font, textBrush, e.Bounds.Left, e.Bounds.Top + 1)
+            End Using
          End If
 
          MyBase.OnDrawItem(e)
@@ -87,14 +103,18 @@ Namespace Gui.Controls
             vertScrollBarWidth = SystemInformation.VerticalScrollBarWidth
          End If
 
-         ' Every item must be a ColorComboBoxItem, or the cast in this loop throws when the list
-         ' opens. Only the text and the scroll bar are measured.
-         For Each item As ColorComboBoxItem In Items
-            newWidth = CInt(g.MeasureString(item.Text, font).Width + vertScrollBarWidth)
-            If maxWidth < newWidth Then
-               maxWidth = Math.Min(400, newWidth)
-            End If
-         Next
+         ' Every item is measured through ToString, the same text that OnDrawItem draws. Only the
+         ' text and the scroll bar are measured.
+         Try
+            For Each item As Object In Items
+               newWidth = CInt(g.MeasureString(item.ToString, font).Width + vertScrollBarWidth)
+               If maxWidth < newWidth Then
+                  maxWidth = Math.Min(400, newWidth)
+               End If
+            Next
+         Finally
+            g.Dispose()
+         End Try
          DropDownWidth = maxWidth
          MyBase.OnDropDown(e)
       End Sub
