@@ -48,9 +48,11 @@ Namespace Gui.Controls
          End If
 
          If e.Index < 0 Then
-            e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.Left + imgSize, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
-            e.DrawFocusRectangle()
-            e.Graphics.DrawString(Me.Text, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left + imgSize, e.Bounds.Top + 1)
+            Using backBrush As New SolidBrush(e.BackColor), foreBrush As New SolidBrush(e.ForeColor)
+               e.Graphics.FillRectangle(backBrush, e.Bounds.Left + imgSize, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
+               e.DrawFocusRectangle()
+               e.Graphics.DrawString(Me.Text, e.Font, foreBrush, e.Bounds.Left + imgSize, e.Bounds.Top + 1)
+            End Using
          ElseIf TypeOf (Items(e.Index)) Is ImageComboBoxItem Then
             Dim itm As ImageComboBoxItem = CType(Items(e.Index), ImageComboBoxItem)
             Dim fntUsed As Font
@@ -60,10 +62,15 @@ Namespace Gui.Controls
             ' the image. It is restored before the image and the text are drawn.
             region = e.Graphics.Clip
 
-            e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.Left + imgSize + itm.Indentation, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height)
-            e.Graphics.Clip = New Region(New Rectangle(e.Bounds.Left + imgSize + itm.Indentation, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+            Using backBrush As New SolidBrush(e.BackColor)
+               e.Graphics.FillRectangle(backBrush, e.Bounds.Left + imgSize + itm.Indentation, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height)
+            End Using
+            Using textRegion As New Region(New Rectangle(e.Bounds.Left + imgSize + itm.Indentation, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+               e.Graphics.Clip = textRegion
+            End Using
             e.DrawFocusRectangle()
             e.Graphics.Clip = region
+            region.Dispose()
             fntUsed = e.Font
 
             If itm.Bold Then
@@ -78,11 +85,19 @@ Namespace Gui.Controls
                Me._imageList.Draw(e.Graphics, e.Bounds.Left + itm.Indentation, e.Bounds.Top, itm.ImageIndex)
             End If
 
-            e.Graphics.DrawString(itm.Text, fntUsed, New SolidBrush(e.ForeColor), e.Bounds.Left + imgSize + itm.Indentation, e.Bounds.Top + 1)
+            Using foreBrush As New SolidBrush(e.ForeColor)
+               e.Graphics.DrawString(itm.Text, fntUsed, foreBrush, e.Bounds.Left + imgSize + itm.Indentation, e.Bounds.Top + 1)
+            End Using
+
+            If fntUsed IsNot e.Font Then
+               fntUsed.Dispose()
+            End If
          Else
-            e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.Left + imgSize, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
-            e.DrawFocusRectangle()
-            e.Graphics.DrawString(Items(e.Index).ToString, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left, e.Bounds.Top + 1)
+            Using backBrush As New SolidBrush(e.BackColor), foreBrush As New SolidBrush(e.ForeColor)
+               e.Graphics.FillRectangle(backBrush, e.Bounds.Left + imgSize, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
+               e.DrawFocusRectangle()
+               e.Graphics.DrawString(Items(e.Index).ToString, e.Font, foreBrush, e.Bounds.Left + imgSize, e.Bounds.Top + 1)
+            End Using
          End If
 
          MyBase.OnDrawItem(e)
@@ -107,6 +122,7 @@ Namespace Gui.Controls
                maxWidth = Math.Min(400, newWidth)
             End If
          Next
+         g.Dispose()
          DropDownWidth = maxWidth
 
          MyBase.OnDropDown(e)
