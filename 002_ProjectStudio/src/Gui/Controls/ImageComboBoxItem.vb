@@ -31,29 +31,37 @@ Namespace Gui.Controls
       End Property
 
       Protected Overrides Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs)
-         ' The fill runs one pixel below the bounds so no unpainted line is left between rows.
-         e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
-         e.DrawFocusRectangle()
+         Using backBrush As New SolidBrush(e.BackColor), foreBrush As New SolidBrush(e.ForeColor)
+            ' The fill runs one pixel below the bounds so no unpainted line is left between rows.
+            e.Graphics.FillRectangle(backBrush, e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
+            e.DrawFocusRectangle()
 
-         ' Index -1 is the edit portion with no item selected, so the control's Text is drawn
-         ' instead.
-         If e.Index < 0 Then
-            e.Graphics.DrawString(Text, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left, e.Bounds.Top + 1)
-         ElseIf TypeOf (Items(e.Index)) Is AdvancedComboBoxItem Then
-            Dim itm As AdvancedComboBoxItem = CType(Items(e.Index), AdvancedComboBoxItem)
-            Dim fntUsed As Font = e.Font
+            ' Index -1 is the edit portion with no item selected, so the control's Text is drawn
+            ' instead.
+            If e.Index < 0 Then
+               e.Graphics.DrawString(Text, e.Font, foreBrush, e.Bounds.Left, e.Bounds.Top + 1)
+            ElseIf TypeOf (Items(e.Index)) Is AdvancedComboBoxItem Then
+               Dim itm As AdvancedComboBoxItem = CType(Items(e.Index), AdvancedComboBoxItem)
+               Dim fntUsed As Font = e.Font
 
-            If itm.Bold Then
-               fntUsed = New Font(e.Font, FontStyle.Bold)
+               If itm.Bold Then
+                  fntUsed = New Font(e.Font, FontStyle.Bold)
+               End If
+
+               Try
+                  ' Indentation is a pixel offset from the left edge and moves only the text.
+                  e.Graphics.DrawString(itm.Text, fntUsed, foreBrush, e.Bounds.Left + itm.Indentation, e.Bounds.Top + 1)
+               Finally
+                  If itm.Bold Then
+                     fntUsed.Dispose()
+                  End If
+               End Try
+            Else
+               ' Items that are not AdvancedComboBoxItem are drawn through ToString, without bold or
+               ' indentation.
+               e.Graphics.DrawString(Items(e.Index).ToString, e.Font, foreBrush, e.Bounds.Left, e.Bounds.Top + 1)
             End If
-
-            ' Indentation is a pixel offset from the left edge and moves only the text.
-            e.Graphics.DrawString(itm.Text, fntUsed, New SolidBrush(e.ForeColor), e.Bounds.Left + itm.Indentation, e.Bounds.Top + 1)
-         Else
-            ' Items that are not AdvancedComboBoxItem are drawn through ToString, without bold or
-            ' indentation.
-            e.Graphics.DrawString(Items(e.Index).ToString, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left, e.Bounds.Top + 1)
-         End If
+         End Using
 
          MyBase.OnDrawItem(e)
       End Sub
@@ -67,20 +75,20 @@ Namespace Gui.Controls
          Dim newWidth As Integer
          Dim vertScrollBarWidth As Integer = 0
          Dim font As Font = MyBase.Font
-         Dim g As Graphics = CreateGraphics()
+         Using g As Graphics = CreateGraphics()
 
-         If Items.Count > MaxDropDownItems Then
-            vertScrollBarWidth = SystemInformation.VerticalScrollBarWidth
-         End If
-
-         ' The typed loop variable casts every item, so an item that is not an
-         ' AdvancedComboBoxItem throws InvalidCastException when the list opens.
-         For Each item As AdvancedComboBoxItem In Items
-            newWidth = CInt(g.MeasureString(item.Text, font).Width + vertScrollBarWidth)
-            If maxWidth < newWidth Then
-               maxWidth = Math.Min(400, newWidth)
+            If Items.Count > MaxDropDownItems Then
+               vertScrollBarWidth = SystemInformation.VerticalScrollBarWidth
             End If
-         Next
+
+            ' Every item is measured through ToString, the same text that OnDrawItem draws.
+            For Each item As Object In Items
+               newWidth = CInt(g.MeasureString(item.ToString, font).Width + vertScrollBarWidth)
+               If maxWidth < newWidth Then
+                  maxWidth = Math.Min(400, newWidth)
+               End If
+            Next
+         End Using
          DropDownWidth = maxWidth
          MyBase.OnDropDown(e)
       End Sub
