@@ -99,9 +99,11 @@ Namespace Gui.Controls
       If _manageBothSizes Then
         ' Assume that the images are properly sized
         _imageLists(0).Images.Add(image)
-        ' The index matches the large list only while every call supplies a secondary image.
+        ' Without a secondary image the primary one is added to the large list, so the index matches both lists.
         If (imageSecondary IsNot Nothing) Then
           _imageLists(1).Images.Add(imageSecondary)
+        Else
+          _imageLists(1).Images.Add(image)
         End If
       Else
         Select Case _iconSize
@@ -135,12 +137,14 @@ Namespace Gui.Controls
       Dim fileCreated As Boolean = False
       If Not File.Exists(filePath) Then
         ' Icon lookup is given a real path: an empty file with the same name is written to the
-        ' temp folder, truncating any file already there, and deleted afterwards.
+        ' temp folder unless one is already there, and only a file written here is deleted afterwards.
         filePath = Path.Combine(Path.GetTempPath(), Path.GetFileName(filePath))
-        Dim writer As New StreamWriter(filePath)
-        writer.Flush()
-        writer.Close()
-        fileCreated = True
+        If Not File.Exists(filePath) Then
+          Dim writer As New StreamWriter(filePath)
+          writer.Flush()
+          writer.Close()
+          fileCreated = True
+        End If
       End If
 
       ' Add the icon to the image list(s)
