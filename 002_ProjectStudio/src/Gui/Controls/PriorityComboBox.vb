@@ -112,6 +112,7 @@ Namespace Gui.Controls
     ''' Set selected item by project issue type.
     ''' </summary>
     Private Sub SetSelectedPriority()
+      If Me.Items.Count = 0 Then Exit Sub
       Select Case _selectedPriority
         Case TaskPriorityTypes.Low
           Me.SelectedIndex = 0
@@ -134,6 +135,8 @@ Namespace Gui.Controls
       ' with High and Low.
       Dim offset As Integer = _imageList.ImageSize.Width
       If _imageList.Images.Count = 0 Then offset = 0
+      Dim backBrush As New SolidBrush(e.BackColor)
+      Dim foreBrush As New SolidBrush(e.ForeColor)
 
       e.DrawBackground()
 
@@ -143,10 +146,10 @@ Namespace Gui.Controls
 
         ' Fill the block to the left of the texbox if itmes have been removed
         ' While the combo is in edit mode
-        e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.Left + offset, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
+        e.Graphics.FillRectangle(backBrush, e.Bounds.Left + offset, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
         e.DrawFocusRectangle()
 
-        e.Graphics.DrawString(Text, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left + offset, e.Bounds.Top + 1)
+        e.Graphics.DrawString(Text, e.Font, foreBrush, e.Bounds.Left + offset, e.Bounds.Top + 1)
 
       Else
 
@@ -156,28 +159,32 @@ Namespace Gui.Controls
 
           ' Only draw in areas not covered by the image of the image list is used
           Dim r As Region = e.Graphics.Clip
-          e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height)
+          e.Graphics.FillRectangle(backBrush, e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height)
           ' The caller's clip is saved, narrowed to the item bounds for the focus rectangle, and
           ' then restored so the image and text are not clipped.
-          e.Graphics.Clip = New Region(New Rectangle(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+          Dim itemClip As New Region(New Rectangle(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+          e.Graphics.Clip = itemClip
           e.DrawFocusRectangle()
           e.Graphics.Clip = r
+          itemClip.Dispose()
+          r.Dispose()
 
           If _item.ImageIndex <> -1 Then
             _imageList.Draw(e.Graphics, e.Bounds.Left, e.Bounds.Top, _item.ImageIndex)
           End If
           ' Uses the control's Font rather than e.Font.
-          e.Graphics.DrawString(_item.Text, Font, New SolidBrush(e.ForeColor), e.Bounds.Left + offset, e.Bounds.Top + 1)
+          e.Graphics.DrawString(_item.Text, Font, foreBrush, e.Bounds.Left + offset, e.Bounds.Top + 1)
         Else
-          e.Graphics.FillRectangle(New SolidBrush(e.BackColor), e.Bounds.Left + offset, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
+          e.Graphics.FillRectangle(backBrush, e.Bounds.Left + offset, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height + 1)
           e.DrawFocusRectangle()
-          ' Text of foreign items starts at the left edge even though the background starts after
-          ' the offset.
-          e.Graphics.DrawString(Items(e.Index).ToString(), e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left, e.Bounds.Top + 1)
+          ' Text of foreign items starts after the offset, in line with the other items.
+          e.Graphics.DrawString(Items(e.Index).ToString(), e.Font, foreBrush, e.Bounds.Left + offset, e.Bounds.Top + 1)
         End If
 
       End If
 
+      backBrush.Dispose()
+      foreBrush.Dispose()
       MyBase.OnDrawItem(e)
 
     End Sub
@@ -207,6 +214,7 @@ Namespace Gui.Controls
           w = Math.Min(400, itemWidth)
         End If
       Next
+      g.Dispose()
 
       DropDownWidth = w
       MyBase.OnDropDown(e)
