@@ -23,9 +23,14 @@ Namespace Gui.Controls.TaskList
 
 		Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
 			MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
-			' Me.Value must convert to DateTime. A value that is not a date makes this cast throw.
+			' An empty Me.Value uses DefaultNewRowValue. Any other value must convert to DateTime,
+			' and a value that is not a date makes this cast throw.
 			Dim control As DataGridViewCalendarEditingControl = CType(DataGridView.EditingControl, DataGridViewCalendarEditingControl)
-			control.Value = CType(Me.Value, DateTime)
+			If Me.Value Is Nothing OrElse IsDBNull(Me.Value) Then
+				control.Value = CType(Me.DefaultNewRowValue, DateTime)
+			Else
+				control.Value = CType(Me.Value, DateTime)
+			End If
 		End Sub
 
 #End Region
@@ -216,7 +221,7 @@ Namespace Gui.Controls.TaskList
 			Set(ByVal value As DataGridViewCell)
 				' Nothing is passed through. Other cell types are rejected with
 				' InvalidCastException.
-				If Not (value Is Nothing) AndAlso Not value.GetType().IsAssignableFrom(GetType(DataGridViewCalendarCell)) Then
+				If Not (value Is Nothing) AndAlso Not GetType(DataGridViewCalendarCell).IsAssignableFrom(value.GetType()) Then
 					Throw New InvalidCastException("Must be a CalendarCell")
 				End If
 				MyBase.CellTemplate = value
