@@ -22,6 +22,8 @@ Namespace Gui.Controls.TaskList
 		Private _taskListType As TaskListTypes
 		Private _copiedRow As DataGridViewRow
 		Private _colColumnVisible As Boolean = False
+		Private _strikeoutFont As Font
+		Private _regularFont As Font
 
 #End Region
 
@@ -76,6 +78,16 @@ Namespace Gui.Controls.TaskList
 			MyBase.InitLayout()
 		End Sub
 
+		Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+			MyBase.Dispose(disposing)
+			If disposing Then
+				If Not (_strikeoutFont Is Nothing) Then _strikeoutFont.Dispose()
+				If Not (_regularFont Is Nothing) Then _regularFont.Dispose()
+				_strikeoutFont = Nothing
+				_regularFont = Nothing
+			End If
+		End Sub
+
 #End Region
 
 #Region " Events "
@@ -118,7 +130,7 @@ Namespace Gui.Controls.TaskList
 								' A checked Completed cell strikes out the description. Unchecking
 								' it returns the text to regular.
 								Dim textStyle As FontStyle = CType(IIf(CBool(row.Cells(e.ColumnIndex).Value), FontStyle.Strikeout, FontStyle.Regular), FontStyle)
-								style.Font = New System.Drawing.Font(Me.Font.Name, Me.Font.Size, textStyle)
+								style.Font = Me.GetDescriptionFont(textStyle)
 								row.Cells("Description").Style = style
 								Me.InvalidateRow(e.RowIndex)
 							Case Else
@@ -237,7 +249,7 @@ Namespace Gui.Controls.TaskList
 			If item.Completed Then
 				Dim style As DataGridViewCellStyle = New DataGridViewCellStyle()
 				Dim textStyle As FontStyle = System.Drawing.FontStyle.Strikeout
-				style.Font = New System.Drawing.Font(Me.Font.Name, Me.Font.Size, textStyle)
+				style.Font = Me.GetDescriptionFont(textStyle)
 				row.Cells("Description").Style = style
 				Me.InvalidateRow(row.Index)
 			End If
@@ -249,13 +261,21 @@ Namespace Gui.Controls.TaskList
 		End Sub
 
 		Public Sub CopyRow()
-			Dim cells() As DataGridViewCell = Nothing
+			Dim cells(Me.CurrentRow.Cells.Count - 1) As DataGridViewCell
 			Me.CurrentRow.Cells.CopyTo(cells, 0)
+			_copiedRow = CType(Me.CurrentRow.Clone(), DataGridViewRow)
+			For i As Integer = 0 To cells.Length - 1
+				_copiedRow.Cells(i).Value = cells(i).Value
+			Next
 		End Sub
 
 		Public Sub PasteRow()
 			If Not (_copiedRow Is Nothing) Then
-				Me.Rows.Add(_copiedRow)
+				Dim row As DataGridViewRow = CType(_copiedRow.Clone(), DataGridViewRow)
+				For i As Integer = 0 To row.Cells.Count - 1
+					row.Cells(i).Value = _copiedRow.Cells(i).Value
+				Next
+				Me.Rows.Add(row)
 			End If
 		End Sub
 
@@ -324,6 +344,15 @@ Namespace Gui.Controls.TaskList
 			Me.Columns("Description").ReadOnly = (_taskListType = TaskListTypes.Comments)
 			Me.Columns("Priority").ReadOnly = (_taskListType = TaskListTypes.Comments)
 		End Sub
+
+		Private Function GetDescriptionFont(ByVal textStyle As FontStyle) As Font
+			Dim cached As Font = CType(IIf(textStyle = FontStyle.Strikeout, _strikeoutFont, _regularFont), Font)
+			If cached Is Nothing OrElse cached.Name <> Me.Font.Name OrElse cached.Size <> Me.Font.Size Then
+				cached = New System.Drawing.Font(Me.Font.Name, Me.Font.Size, textStyle)
+				If textStyle = FontStyle.Strikeout Then _strikeoutFont = cached Else _regularFont = cached
+			End If
+			Return cached
+		End Function
 
 #End Region
 
