@@ -73,7 +73,7 @@ Namespace Gui.Controls.TaskList
             Set(ByVal value As DataGridViewCell)
                 ' Nothing is passed through. Other cell types are rejected with
                 ' InvalidCastException.
-                If Not (value Is Nothing) AndAlso Not value.GetType().IsAssignableFrom(GetType(DataGridViewTaskCompletedCell)) Then
+                If Not (value Is Nothing) AndAlso Not GetType(DataGridViewTaskCompletedCell).IsAssignableFrom(value.GetType()) Then
                     Throw New InvalidCastException("Must be a DataGridViewTaskCompletedCell")
                 End If
                 MyBase.CellTemplate = value
