@@ -164,7 +164,7 @@ Namespace Gui.Controls.TaskList
             Set(ByVal value As DataGridViewCell)
                 ' Nothing is stored as is. Any other template goes through this type check first
                 ' and raises InvalidCastException if the check fails.
-                If (value IsNot Nothing) AndAlso (value.[GetType]().IsAssignableFrom(GetType(DataGridViewTaskPriorityCell)) = False) Then
+                If (value IsNot Nothing) AndAlso (GetType(DataGridViewTaskPriorityCell).IsAssignableFrom(value.[GetType]()) = False) Then
                     Throw New InvalidCastException("Must be a DataGridViewTaskPriorityCell")
                 End If
                 MyBase.CellTemplate = value
