@@ -40,6 +40,7 @@ Namespace Gui.Controls
 
 			e.DrawBackground()
 			e.DrawFocusRectangle()
+			Using brush As New SolidBrush(e.ForeColor)
 			Try
 				Dim taskItem As TaskListBoxItem = CType(Me.Items(e.Index), TaskListBoxItem)
 				Dim font As Font = e.Font
@@ -49,14 +50,21 @@ Namespace Gui.Controls
 				If taskItem.ImageIndex <> -1 Then
 					_imageList.Draw(e.Graphics, e.Bounds.Left, e.Bounds.Top - 1, taskItem.ImageIndex)
 				End If
-				e.Graphics.DrawString(taskItem.Text, font, New SolidBrush(e.ForeColor), e.Bounds.Left + imageSize, e.Bounds.Top)
+				Try
+					e.Graphics.DrawString(taskItem.Text, font, brush, e.Bounds.Left + imageSize, e.Bounds.Top)
+				Finally
+					If font IsNot e.Font Then
+						font.Dispose()
+					End If
+				End Try
 			Catch
 				If e.Index >= 0 Then
-					e.Graphics.DrawString(Me.Items(e.Index).ToString(), e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left + imageSize, e.Bounds.Top)
+					e.Graphics.DrawString(Me.Items(e.Index).ToString(), e.Font, brush, e.Bounds.Left + imageSize, e.Bounds.Top)
 				Else
-					e.Graphics.DrawString(Me.Text, e.Font, New SolidBrush(e.ForeColor), e.Bounds.Left + imageSize, e.Bounds.Top)
+					e.Graphics.DrawString(Me.Text, e.Font, brush, e.Bounds.Left + imageSize, e.Bounds.Top)
 				End If
 			End Try
+			End Using
 			MyBase.OnDrawItem(e)
 		End Sub
 
