@@ -2,7 +2,7 @@ Namespace Gui.Controls
 <System.CLSCompliant(True)> Partial Public Class UserOptions
 
     Public Sub New()
-
+        InitializeComponent()
     End Sub
 
     ''' <summary>
