@@ -197,6 +197,8 @@ Public Class FindAndReplace
         Dim result As ActiproSoftware.SyntaxEditor.FindReplaceResultSet
         Dim initialDocument As TabbedDocument.Editor
         Dim document As TabbedDocument.Editor
+        Dim nextDocument As TabbedDocument.Editor
+        Dim initialResult As ActiproSoftware.SyntaxEditor.FindReplaceResultSet = Nothing
         Dim flag As Boolean
 
         options.FindText = Me.cboFindWhat.Text
@@ -222,16 +224,21 @@ Public Class FindAndReplace
                     MessageBox.Show(Me, "An error occurred:" & vbCrLf & ex.Message, "Find Error", System.Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Do
                 End Try
+                If initialResult Is Nothing Then initialResult = result
 
                 ' Only index 1, "All Open Documents", moves to other documents. Every other choice
                 ' searches just the active editor.
                 If result.PastDocumentEnd AndAlso Me.cboLookIn.SelectedIndex = 1 Then
                     ' Once the search leaves the starting document, the documents searched after
-                    ' it have this option turned off.
-                    options.ChangeSelection = False
-                    document = Framework.TabbedDocuments.NextEditorDocument(document.ParentDockControl)
-                    If Not document.Equals(initialDocument) Then
+                    ' it keep this option turned on so that a match is selected.
+                    options.ChangeSelection = True
+                    nextDocument = Framework.TabbedDocuments.NextEditorDocument(document.ParentDockControl)
+                    If Not nextDocument.Equals(initialDocument) Then
+                        document = nextDocument
                         flag = True
+                    ElseIf result.Count = 0 Then
+                        document = initialDocument
+                        result = initialResult
                     End If
                 End If
 
