@@ -219,7 +219,7 @@ Public Class Locals
             tvwLocals.EndUpdate()
 
             ' Done after EndUpdate so the selection and scroll take effect on the repainted tree.
-            If Not _exceptionNode Is Nothing Then
+            If Not _exceptionNode Is Nothing AndAlso _exceptionNode.TreeView Is tvwLocals Then
                 tvwLocals.SelectedNode = _exceptionNode
                 If _exceptionNode.IsVisible = False Then _exceptionNode.EnsureVisible()
                 Application.DoEvents()
@@ -355,7 +355,7 @@ Public Class Locals
         Dim key As String
         node.ImageIndex = TypeImage.Field
         If node.Text.Contains(" ") Then
-            key = node.Name.Substring(0, node.Text.IndexOf(" ")).ToUpper
+            key = node.Name.Substring(0, node.Text.IndexOf(" ")).ToUpperInvariant
             Select Case key
 
                 Case "FUNCTION"
