@@ -46,7 +46,7 @@ Public Class Output
 
         InitialiseComboSelector()
 
-        _outputDocument.Document.ReadOnly = False
+        _outputDocument.Document.ReadOnly = True
         _debugDocument.Document.ReadOnly = True
 
     End Sub
@@ -107,9 +107,9 @@ Public Class Output
     End Sub
 
     Private Sub btiWordWrap_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles btiWordWrap.Activate
-        ' Bitwise Not turns 0 into -1 and -1 back into 0, so two clicks restore the original
+        ' Switches between no wrapping and word wrapping, so two clicks restore the original
         ' value. Checked treats any non-zero value as on.
-        steOutput.WordWrap = CType(Not CType(steOutput.WordWrap, Integer), ActiproSoftware.SyntaxEditor.WordWrapType)
+        steOutput.WordWrap = CType(IIf(steOutput.WordWrap = ActiproSoftware.SyntaxEditor.WordWrapType.None, ActiproSoftware.SyntaxEditor.WordWrapType.Word, ActiproSoftware.SyntaxEditor.WordWrapType.None), ActiproSoftware.SyntaxEditor.WordWrapType)
         btiWordWrap.Checked = (CType(steOutput.WordWrap, Integer) <> 0)
     End Sub
 
@@ -119,10 +119,14 @@ Public Class Output
         Select Case document
             Case DocumentType.Output
                 _outputDocument.Document.Text = ""
-                steOutput.Caret.Offset = _outputDocument.Caret.Offset
+                If cboOutput.ComboBox.SelectedIndex = 0 Then
+                    steOutput.Caret.Offset = _outputDocument.Caret.Offset
+                End If
             Case DocumentType.Debug
                 _debugDocument.Document.Text = ""
-                steOutput.Caret.Offset = _debugDocument.Caret.Offset
+                If cboOutput.ComboBox.SelectedIndex = 1 Then
+                    steOutput.Caret.Offset = _debugDocument.Caret.Offset
+                End If
         End Select
         Application.DoEvents()
     End Sub
