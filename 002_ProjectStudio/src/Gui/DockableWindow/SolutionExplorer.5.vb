@@ -357,7 +357,7 @@ Partial Public Class SolutionExplorer
 
         'loop through the sub folders of the folder being moved
         Dim node As SolutionExplorerTreeNode
-        For Each node In sourceNode.Nodes
+        For Each node In New System.Collections.ArrayList(sourceNode.Nodes)
             'IF A FOLDER THEN JUST RECURSE
             If node.NodeType = SolutionExplorerTreeNode.NodeTypes.Folder Then
                 MoveFolderNode(node, destNode, Path.Combine(folderOffset, sourceNode.Text))
@@ -366,7 +366,7 @@ Partial Public Class SolutionExplorer
 
         'loop through the files of the folder being moved
         Dim fileNode As SolutionExplorerTreeNode
-        For Each fileNode In sourceNode.Nodes
+        For Each fileNode In New System.Collections.ArrayList(sourceNode.Nodes)
             'IF A FILE THEN TRY TO ADD A FILE NODE
             If fileNode.NodeType = SolutionExplorerTreeNode.NodeTypes.File Then
                 Dim sourceFile As File = fileNode.Properties
@@ -587,7 +587,7 @@ Partial Public Class SolutionExplorer
                 Dim existingFileNode As SolutionExplorerTreeNode = FindExistingFileNode(FILE_PATH)
                 Dim addFile As Boolean = False
 
-                sourceFile.Project.Saved = False
+                project.Saved = False
                 If System.IO.File.Exists(FILE_PATH) Then
                     'If not existing node and in this project Standard File existing we are going to add it
                     If existingFileNode Is Nothing AndAlso sourceFile.Status = File.StatusType.Standard Then addFile = True
