@@ -65,7 +65,7 @@ Namespace Gui.DockableWindow
 
 				tvwSolutionExplorer.BeginUpdate()
 
-				sourceFile.Project.Saved = False
+				copyToProject.Saved = False
 
 				' determine if the file is to be displayed now
 				If existingNode Is Nothing AndAlso _
