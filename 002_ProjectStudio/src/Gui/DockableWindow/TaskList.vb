@@ -92,7 +92,7 @@ Partial Public Class TaskList
 
     Private Sub dgvTaskList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvTaskList.DoubleClick
 
-        If dgvTaskList.TaskListType = TaskListTypes.Comments Then
+        If dgvTaskList.TaskListType = TaskListTypes.Comments AndAlso dgvTaskList.CurrentRow IsNot Nothing Then
             Dim item As TaskCategoryItem = CType(dgvTaskList.CurrentRow.Tag, TaskCategoryItem)
             Dim dockWindow As TD.SandDock.DockControl = TabbedDocuments.Open(item.File, False)
             Dim documentTabbed As Gui.TabbedDocument.Editor
@@ -128,13 +128,22 @@ Partial Public Class TaskList
             statusText &= String.Format(" - {0} item{1}", dgvTaskList.RowCount, IIf(dgvTaskList.RowCount <> 1, "s", ""))
         End If
 
+        If TypeOf Parent Is TD.SandDock.DockControl Then
+            ParentDockControl.Text = statusText
+        End If
+
 
     End Sub
 
     Public Sub LoadTasks(ByVal taskListType As TaskListTypes)
 
         ' Cause list to be reloaded with new type
-        cboTaskList.ComboBox.SelectedIndex = taskListType
+        If cboTaskList.ComboBox.SelectedIndex = taskListType Then
+            dgvTaskList.SetTaskListType(taskListType)
+            LoadTasks()
+        Else
+            cboTaskList.ComboBox.SelectedIndex = taskListType
+        End If
 
     End Sub
 
