@@ -279,7 +279,7 @@ Namespace Gui.Forms
                         ' The entry is created on the first child node, so an Item with no
                         ' children adds nothing.
                         If listItem Is Nothing Then listItem = New ItemListViewItem()
-                        Select Case subNode.Name.ToUpper(CultureInfo.CurrentCulture)
+                        Select Case subNode.Name.ToUpperInvariant()
                             Case "TITLE"
                                 listItem.Text = subNode.InnerText
                                 ' Only items with a TITLE are placed in the group.
@@ -352,7 +352,7 @@ Namespace Gui.Forms
                     Dim subNode As XmlNode = node.FirstChild
 
                     Do While subNode IsNot Nothing
-                        Select Case subNode.Name.ToUpper(CultureInfo.CurrentCulture)
+                        Select Case subNode.Name.ToUpperInvariant()
                             Case "BUILDACTION"
                                 newFile.SetBuildAction = subNode.InnerText
 
@@ -369,7 +369,7 @@ Namespace Gui.Forms
                     Directory.CreateDirectory(newFile.Folder)
                 End If
 
-                Dim writer As New StreamWriter(newFile.FilePath)
+                Using writer As New StreamWriter(newFile.FilePath)
 
                 If sourceCode IsNot Nothing Then
                     writer.Write(sourceCode)
@@ -377,11 +377,13 @@ Namespace Gui.Forms
 
                 writer.Flush()
                 writer.Close()
+                End Using
 
                 Manager.Files.Add(newFile)
             Catch ex As Exception
                 errorMessage = String.Format(CultureInfo.CurrentUICulture, "A system error has occurred creating a new item.  Click the Ok button to continue.", New Object(-1) {}) & Functions.CarriageReturn(2) & "Error: " & ex.Message
                 showMessage = False
+                newFile = Nothing
             End Try
 
             ' showMessage is False on every failure path. The partial file is removed, and the
