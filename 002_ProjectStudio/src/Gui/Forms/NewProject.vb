@@ -555,7 +555,7 @@ Public Class NewProject
                 Me._storedSolutionName = Me.txtName.Text
                 ' A Type other than PROJECT or SOLUTION leaves _formSize from the previous
                 ' selection.
-                Select Case l_Project.Type.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                Select Case l_Project.Type.ToUpper(Globalization.CultureInfo.InvariantCulture)
                     Case "PROJECT"
                         Me._formSize = FormSizes.Project
                         If Me._formType = FormTypes.AddProject Then
@@ -663,7 +663,7 @@ Public Class NewProject
             ' adds nothing to the list.
             If l_Project Is Nothing Then l_Project = New ProjectListViewItem
 
-            Select Case l_xcn.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+            Select Case l_xcn.Name.ToUpper(Globalization.CultureInfo.InvariantCulture)
                 Case "TITLE"
                     l_Project.Text = l_xcn.InnerText
                     ' TITLE resets the icon to EmptyProject. An ICON element placed before TITLE
@@ -680,7 +680,7 @@ Public Class NewProject
                     l_Project.Type = l_xcn.InnerText
                 Case "ICON"
                     l_Project.IconName = l_xcn.InnerText
-                    Select Case l_Project.IconName.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                    Select Case l_Project.IconName.ToUpper(Globalization.CultureInfo.InvariantCulture)
                         Case "SOLUTION"
                             l_Project.ImageIndex = 0
                         Case "PROJECT"
@@ -824,7 +824,7 @@ Public Class NewProject
             If l_IsValid Then
                 Dim l_PathName As String = Me.GetSolutionPath(stripNames)
                 If IO.Path.IsPathRooted(l_PathName) Then
-                    If l_PathName.Substring(2, 1) = IO.Path.VolumeSeparatorChar Then
+                    If l_PathName.Substring(1, 1) = IO.Path.VolumeSeparatorChar Then
                         l_IsValid = (Not l_PathName.Substring(3, 1) = IO.Path.DirectorySeparatorChar)
                     End If
                 Else
@@ -838,7 +838,7 @@ Public Class NewProject
             If l_IsValid Then
                 Dim l_PathName As String = Me.GetProjectPath(stripNames)
                 If IO.Path.IsPathRooted(l_PathName) Then
-                    If l_PathName.Substring(2, 1) = IO.Path.VolumeSeparatorChar Then
+                    If l_PathName.Substring(1, 1) = IO.Path.VolumeSeparatorChar Then
                         l_IsValid = (Not l_PathName.Substring(3, 1) = IO.Path.DirectorySeparatorChar)
                     End If
                 Else
@@ -931,6 +931,7 @@ Public Class NewProject
         Dim l_XMLDoc As New Xml.XmlDocument
         Dim l_Templates As Xml.XmlNodeList
         Dim l_status As Boolean = False
+        Dim l_folderExisted As Boolean = IO.Directory.Exists(solution.Properties.Folder)
         Try
             ' The solution folder is created before anything else, so the cleanup below has a
             ' folder to remove even when parsing fails.
@@ -973,10 +974,10 @@ Public Class NewProject
             l_status = False
         End Try
 
-        ' Failure removes the solution folder recursively, including files that were in it before.
+        ' Failure removes the solution folder recursively, but only when it was created here.
         ' The caller only re-enables its buttons because the message is shown here.
         If Not l_status Then
-            If IO.Directory.Exists(solution.Properties.Folder) Then
+            If Not l_folderExisted AndAlso IO.Directory.Exists(solution.Properties.Folder) Then
                 IO.Directory.Delete(solution.Properties.Folder, True)
             End If
             MessageBox.Show("An error has occurred attempting to create your new solution.", _
@@ -1048,6 +1049,8 @@ Public Class NewProject
 
         If files Is Nothing Then Throw New ArgumentNullException("files")
 
+        Dim l_projectFolderExisted As Boolean = IO.Directory.Exists(project.Properties.Folder)
+
         Try
             IO.Directory.CreateDirectory(project.Properties.Folder)
 
@@ -1069,7 +1072,7 @@ Public Class NewProject
                     l_xn = l_xnl.Item(l_xni).FirstChild
                     Do Until l_xn Is Nothing
 
-                        Select Case l_xn.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case l_xn.Name.ToUpper(Globalization.CultureInfo.InvariantCulture)
                             Case "LANGUAGE"
                                 project.Properties.SetLanguage = l_xn.InnerText
                             Case "APPLICATIONTYPE"
@@ -1101,7 +1104,7 @@ Public Class NewProject
                     l_xn = l_xnl.Item(l_xni).FirstChild
                     Do Until l_xn Is Nothing
 
-                        Select Case l_xn.Name.ToUpper(Globalization.CultureInfo.CurrentCulture)
+                        Select Case l_xn.Name.ToUpper(Globalization.CultureInfo.InvariantCulture)
                             Case "RELPATH"
                                 ' A RELPATH starting with "Main." (any case) is renamed after the
                                 ' project and keeps its extension, so "Main.vb" in project "App1"
@@ -1157,10 +1160,10 @@ Public Class NewProject
                 Next
             End If
         Catch ex As Exception
-            ' The project folder is removed recursively, but files already added to the collection
-            ' before the failure stay there.
+            ' A project folder created here is removed recursively, but files already added to the
+            ' collection before the failure stay there.
             l_status = False
-            If IO.Directory.Exists(project.Properties.Folder) Then
+            If Not l_projectFolderExisted AndAlso IO.Directory.Exists(project.Properties.Folder) Then
                 IO.Directory.Delete(project.Properties.Folder, True)
             End If
         End Try
