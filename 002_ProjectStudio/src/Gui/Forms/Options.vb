@@ -339,11 +339,11 @@ Public Class Options
           attribute = attribute.NextSibling
         Loop
         If _startupOptionComponent <> OptionComponentTypes.None Then
-          If _startupOptionComponent.ToString.Equals(itemNode.Component.Id, StringComparison.CurrentCultureIgnoreCase) Then
+          If itemNode.Component IsNot Nothing AndAlso _startupOptionComponent.ToString.Equals(itemNode.Component.Id, StringComparison.CurrentCultureIgnoreCase) Then
             Me._defaultNode = itemNode
           End If
         Else
-          If Framework.Environment.DefaultComponent IsNot Nothing AndAlso Framework.Environment.DefaultComponent.Equals(itemNode.Component.Id, StringComparison.CurrentCultureIgnoreCase) Then
+          If itemNode.Component IsNot Nothing AndAlso Framework.Environment.DefaultComponent IsNot Nothing AndAlso Framework.Environment.DefaultComponent.Equals(itemNode.Component.Id, StringComparison.CurrentCultureIgnoreCase) Then
             Me._defaultNode = itemNode
           End If
         End If
