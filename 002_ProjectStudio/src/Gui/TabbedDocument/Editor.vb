@@ -96,12 +96,14 @@ Namespace Gui.TabbedDocument
 
     Private Sub InitialiseSyntaxEditor()
       ' Set the type member drop down list properties...
-      TypeMemberDropDownList.Visible = ProjectStudio.Framework.Languages.ShowTypeMemberDropDown(_file.Language)
-      ' Uses _file, so the file must be known by the time the editor is initialised.
-      TypeMemberDropDownList.Tokens = _file.Tokens
+      If Not _file Is Nothing Then
+        TypeMemberDropDownList.Visible = ProjectStudio.Framework.Languages.ShowTypeMemberDropDown(_file.Language)
+        ' Uses _file, so these are set only when the file is known at initialisation.
+        TypeMemberDropDownList.Tokens = _file.Tokens
 
-      ' Create a token parser service for the document...
-      TokenParserService = New TokenParserService(steEditor, _file.Tokens)
+        ' Create a token parser service for the document...
+        TokenParserService = New TokenParserService(steEditor, _file.Tokens)
+      End If
 
       ' Mark document as not being modified - otherwise the project will always be deemed edited :)
       steEditor.Document.Modified = False
@@ -133,6 +135,7 @@ Namespace Gui.TabbedDocument
 
         ' Set the outlining mode.
         steEditor.Document.Outlining.Mode = OutliningMode.Automatic
+        _outlining = True
 
         SetFontAndColor()
 
@@ -271,6 +274,7 @@ Namespace Gui.TabbedDocument
 
             saved = True
           Else
+            SetFileWatcherStatus()
             Return saved
           End If
         Catch exp As System.Exception
@@ -651,7 +655,7 @@ Namespace Gui.TabbedDocument
       Dim readOnlyDocument As Boolean = Me.ReadOnly
 
       mbiCut.Enabled = Not readOnlyDocument
-      mbiCopy.Enabled = Not readOnlyDocument
+      mbiCopy.Enabled = True
       ' Paste needs both an editable document and something on the clipboard that the view can
       ' paste.
       mbiPaste.Enabled = Not readOnlyDocument And Me.CanPaste
