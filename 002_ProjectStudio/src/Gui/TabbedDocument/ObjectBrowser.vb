@@ -251,7 +251,7 @@ Public Class ObjectBrowser
                         AddBlitzBasicProjectKeywordItem(f.Tokens.Keywords, folder)
 
                         ' Add the node
-                        If Not folder.Keyword Is Nothing Or folder.KeywordCollection.Count > 0 Then
+                        If Not folder.Keyword Is Nothing Or folder.KeywordCollection.Count > 0 Or folder.Nodes.Count > 0 Then
                             node.Nodes.Add(folder)
                         End If
 
