@@ -36,8 +36,6 @@ Public Class StartPage
 
         bkgLoader.WorkerSupportsCancellation = True
         bkgRSSLoader.WorkerSupportsCancellation = True
-
-        bkgLoader.RunWorkerAsync()
     End Sub
 
     Private Sub StartPage_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
@@ -46,6 +44,9 @@ Public Class StartPage
     End Sub
 
     Private Sub StartPage_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        If bkgLoader.IsBusy = False Then
+            bkgLoader.RunWorkerAsync()
+        End If
     End Sub
 
 #End Region
@@ -53,7 +54,7 @@ Public Class StartPage
 #Region " Methods "
 
     Public Sub RefreshStartPage()
-        If Me.bkgLoader.IsBusy = False Then
+        If Me.bkgLoader.IsBusy = False AndAlso Me.bkgRSSLoader.IsBusy = False Then
             Me.bkgLoader.RunWorkerAsync()
         End If
     End Sub
@@ -144,11 +145,11 @@ Public Class StartPage
                             For Each post As GenericRssElement In _rssFeed.Items
                                 Dim postHTML As String = My.Resources.Web.FeedItemTemplate
 
-                                postHTML = postHTML.Replace("%TITLE%", post.Item("Title"))
-                                postHTML = postHTML.Replace("%AUTHOR%", post.Item("Author"))
-                                postHTML = postHTML.Replace("%CATEGORY%", post.Item("Category"))
-                                postHTML = postHTML.Replace("%PUBDATE%", post.Item("PubDate"))
-                                postHTML = postHTML.Replace("%DESCRIPTION%", post.Item("Description"))
+                                postHTML = postHTML.Replace("%TITLE%", System.Net.WebUtility.HtmlEncode(post.Item("Title")))
+                                postHTML = postHTML.Replace("%AUTHOR%", System.Net.WebUtility.HtmlEncode(post.Item("Author")))
+                                postHTML = postHTML.Replace("%CATEGORY%", System.Net.WebUtility.HtmlEncode(post.Item("Category")))
+                                postHTML = postHTML.Replace("%PUBDATE%", System.Net.WebUtility.HtmlEncode(post.Item("PubDate")))
+                                postHTML = postHTML.Replace("%DESCRIPTION%", System.Net.WebUtility.HtmlEncode(post.Item("Description")))
 
                                 newsHTML &= postHTML
                             Next
@@ -184,7 +185,7 @@ Public Class StartPage
         ElseIf e.Url.Scheme.Equals("system", StringComparison.CurrentCultureIgnoreCase) Then
             e.Cancel = True
 
-            Select Case e.Url.LocalPath.Replace("/", "").ToUpper
+            Select Case e.Url.LocalPath.Replace("/", "").ToUpperInvariant
                 Case "NEWSOLUTION"
                     Buttons.NewSolution()
                 Case "OPENSOLUTION"
