@@ -270,7 +270,9 @@ Public Class WebBrowser
         If ParentDockControl IsNot Nothing Then
             If ParentDockControl Is TabbedDocuments.ActiveTabbedDocument() Then
                 ' Percentage of the maximum, for example 50 of 200 gives 25.
-                StatusProgress.Value = CInt((e.CurrentProgress * 100) / e.MaximumProgress)
+                If e.MaximumProgress > 0 AndAlso e.CurrentProgress >= 0 Then
+                    StatusProgress.Value = CInt((e.CurrentProgress * 100) / e.MaximumProgress)
+                End If
                 _loading = (e.CurrentProgress >= 0) And (e.CurrentProgress < e.MaximumProgress)
             End If
         End If
@@ -354,16 +356,16 @@ Public Class WebBrowser
 
     Private Sub bkgLoader_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bkgLoader.DoWork
 
+    End Sub
+
+    Private Sub bkgLoader_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles bkgLoader.RunWorkerCompleted
+
         If _url IsNot Nothing Then
             Navigate(_url)
         End If
         If _htmlDocument IsNot Nothing Then
             wbrWebBrowser.DocumentText = _htmlDocument
         End If
-
-    End Sub
-
-    Private Sub bkgLoader_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles bkgLoader.RunWorkerCompleted
 
     End Sub
 
