@@ -344,6 +344,7 @@ Public Class Standard
                 width = CType(System.Math.Min(400, newWidth), Integer)
             End If
         Next
+        g.Dispose()
 
         ' set the width of the dropdown list.
         cbo.DropDownWidth = width
@@ -361,11 +362,11 @@ Public Class Standard
 
             Buttons.ConfigurationManager()
         Else
-            If Not DockableWindows.Properties Is Nothing Then
-                ' Any other index is a real configuration name, so the selected item can be cast
-                ' to String.
-                Manager.Solution.Properties.SetActiveConfig = CType(cbo.SelectedItem, String)
+            ' Any other index is a real configuration name, so the selected item can be cast
+            ' to String.
+            Manager.Solution.Properties.SetActiveConfig = CType(cbo.SelectedItem, String)
 
+            If Not DockableWindows.Properties Is Nothing Then
                 DockableWindows.Properties.PropertyGrid.Refresh()
             End If
         End If
