@@ -87,10 +87,10 @@ Namespace Services
             Me.OutputDataThread.Start()
 
             Me.ErrorDataThread = New Threading.Thread(AddressOf ReceivedErrorData)
-            Me.ErrorDataThread.IsBackground = False
+            Me.ErrorDataThread.IsBackground = True
             Me.ErrorDataThread.Start()
 
-            Do While Me._isProcessing
+            Do While Me._isProcessing OrElse Me.ErrorDataThread.IsAlive
                 Application.DoEvents()
             Loop
 
@@ -174,8 +174,8 @@ Namespace Services
 
             End Try
 
-            ' Reached after a normal exit or a swallowed exception. This is what ends the wait in
-            ' Start.
+            ' Reached after a normal exit or a swallowed exception. This, once the error reader has
+            ' also finished, ends the wait in Start.
             Me._isProcessing = False
 
         End Sub
