@@ -57,10 +57,15 @@ Namespace Services
         End Sub
 
         ''' <summary>
-        ''' Runs on the worker thread. Only ProjectStudioDynamicOutliningSyntaxLanguage instances
-        ''' are parsed; any other language does nothing.
+        ''' Starts on the worker thread and is marshalled to the editor's UI thread, so the view and
+        ''' document are not read while the user edits. Only ProjectStudioDynamicOutliningSyntaxLanguage
+        ''' instances are parsed; any other language does nothing.
         ''' </summary>
         Private Sub _bkwTokenParser_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _bkwTokenParser.DoWork
+            If Me._syntaxEditor.InvokeRequired Then
+                Me._syntaxEditor.Invoke(New System.ComponentModel.DoWorkEventHandler(AddressOf _bkwTokenParser_DoWork), sender, e)
+                Return
+            End If
             If TypeOf (Me._syntaxEditor.SelectedView.GetCurrentLanguageForContext) Is Gui.Controls.ProjectStudioDynamicOutliningSyntaxLanguage Then
                 Dim lang As Gui.Controls.ProjectStudioDynamicOutliningSyntaxLanguage = CType(Me._syntaxEditor.SelectedView.GetCurrentLanguageForContext, Gui.Controls.ProjectStudioDynamicOutliningSyntaxLanguage)
                 If Not lang Is Nothing Then
