@@ -327,6 +327,10 @@ Public Class FontsAndColors
         Dim itmCBI As ProjectStudio.Gui.Controls.ColorComboBoxItem = comboBox.Items(comboBox.Items.Count - 1)
         If itmCBI.Text = "Custom" Then
             itmCBI.Color = customColor
+            ' Already selected, so no change event follows; write and propagate the colour here.
+            If comboBox.SelectedIndex = comboBox.Items.Count - 1 AndAlso Not _updating AndAlso _currentFontAndColor IsNot Nothing Then
+                Me.GetColor()
+            End If
         Else
             comboBox.Items.Add(New ProjectStudio.Gui.Controls.ColorComboBoxItem("Custom", False, customColor))
         End If
@@ -338,6 +342,7 @@ Public Class FontsAndColors
     Private Sub SetFontPreview()
         If lstDisplayItems.SelectedItem IsNot Nothing Then
             Dim currentItem As FontAndColorStyle = _currentFontAndColor.Style(lstDisplayItems.SelectedItem.ToString)
+            If currentItem Is Nothing Then Exit Sub
             ' A throwaway style built from the selected item with the template's font and size;
             ' the border uses the fore-colour combo.
             Dim styleCurrent As HighlightingStyle = New HighlightingStyle("Preview", "Preview", currentItem.ForeColor, currentItem.BackColor)
