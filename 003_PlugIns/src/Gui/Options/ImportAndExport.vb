@@ -108,7 +108,7 @@ Public Class ImportAndExport
     End Sub
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
-        Dim browseSettings As New SaveFileDialog
+        Using browseSettings As New SaveFileDialog
 
         ' Both values come from the path shown in the text box, so the dialog opens on the current
         ' settings file.
@@ -131,6 +131,7 @@ Public Class ImportAndExport
                     txtUserImportExportPath.Text = browseSettings.FileName
                 End If
         End Select
+        End Using
     End Sub
 #End Region
 
