@@ -91,8 +91,7 @@ Public Class Languages
 
                 For Each lang As Language In item.Assembly.Languages.Collection
 
-                    ' A key is added once for each filter that can compile, so a language with two
-                    ' such filters is listed twice.
+                    ' A key is added once, at the first filter that can compile.
                     For Each filter As Filter In lang.Filters.Collection
                         If filter.CanCompile Then
                             Me.cboDefaultLanguage.Items.Add(lang.Key)
@@ -102,6 +101,7 @@ Public Class Languages
                                 ' the last match wins.
                                 defaultIndex = Me.cboDefaultLanguage.Items.Count - 1
                             End If
+                            Exit For
                         End If
                     Next
                 Next
