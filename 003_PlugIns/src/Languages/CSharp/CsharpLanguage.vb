@@ -55,7 +55,7 @@ Namespace Languages.CSharp
                 Return _updateRequired
             End Get
             Set(ByVal value As Boolean)
-                _updateRequired = True
+                _updateRequired = value
             End Set
         End Property
 
@@ -134,9 +134,11 @@ Namespace Languages.CSharp
             Dim CSharpAssembly As Assembly = Assembly.GetExecutingAssembly()
             ' The manifest name is case-sensitive and must match the embedded resource exactly; a
             ' mismatch gives Nothing, not an exception.
-            Dim CSharpStream As Stream = CSharpAssembly.GetManifestResourceStream("ActiproSoftware.CSharp.xml")
+            Using CSharpStream As Stream = CSharpAssembly.GetManifestResourceStream("ActiproSoftware.CSharp.xml")
 
-            _syntaxLanguage = DynamicSyntaxLanguage.LoadFromXml(CSharpStream, 0)
+                _syntaxLanguage = DynamicSyntaxLanguage.LoadFromXml(CSharpStream, 0)
+
+            End Using
 
         End Sub
 
