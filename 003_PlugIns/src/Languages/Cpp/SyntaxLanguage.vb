@@ -34,7 +34,7 @@ Namespace Languages.Cpp
                 Return _updateRequired
             End Get
             Set(ByVal value As Boolean)
-                _updateRequired = True
+                _updateRequired = value
             End Set
         End Property
 
@@ -84,7 +84,9 @@ Namespace Languages.Cpp
             ' returns Nothing when no resource has that name.
             stm = asm.GetManifestResourceStream("ActiproSoftware.C.xml")
 
-            Me._language = Global.ActiproSoftware.SyntaxEditor.Addons.Dynamic.DynamicSyntaxLanguage.LoadFromXml(stm, 0)
+            Using stm
+                Me._language = Global.ActiproSoftware.SyntaxEditor.Addons.Dynamic.DynamicSyntaxLanguage.LoadFromXml(stm, 0)
+            End Using
         End Sub
 
         Private Sub ParseLanguageKeywords()
