@@ -55,7 +55,7 @@ Namespace Languages.Ini
                 Return _updateRequired
             End Get
             Set(ByVal value As Boolean)
-                _updateRequired = True
+                _updateRequired = value
             End Set
         End Property
 
@@ -122,9 +122,11 @@ Namespace Languages.Ini
             Dim IniAssembly As Assembly = Assembly.GetExecutingAssembly()
             ' The manifest name is case-sensitive and must match the embedded resource exactly; a
             ' mismatch gives Nothing, not an exception.
-            Dim IniStream As Stream = IniAssembly.GetManifestResourceStream("ActiproSoftware.INIFile.xml")
+            Using IniStream As Stream = IniAssembly.GetManifestResourceStream("ActiproSoftware.INIFile.xml")
 
-            _language = DynamicSyntaxLanguage.LoadFromXml(IniStream, 0)
+                _language = DynamicSyntaxLanguage.LoadFromXml(IniStream, 0)
+
+            End Using
 
         End Sub
 
