@@ -56,7 +56,7 @@ Namespace Languages.Lua
             End Get
             Set(ByVal value As Boolean)
 
-                _updateRequired = True
+                _updateRequired = value
 
             End Set
         End Property
@@ -124,9 +124,11 @@ Namespace Languages.Lua
             Dim IniAssembly As Assembly = Assembly.GetExecutingAssembly()
             ' The manifest name is case-sensitive and must match the embedded resource exactly; a
             ' mismatch gives Nothing, not an exception.
-            Dim IniStream As Stream = IniAssembly.GetManifestResourceStream("ActiproSoftware.Lua.xml")
+            Using IniStream As Stream = IniAssembly.GetManifestResourceStream("ActiproSoftware.Lua.xml")
 
-            _language = DynamicSyntaxLanguage.LoadFromXml(IniStream, 0)
+                _language = DynamicSyntaxLanguage.LoadFromXml(IniStream, 0)
+
+            End Using
 
         End Sub
 
