@@ -55,7 +55,7 @@ Namespace Languages.Txt
             End Get
             Set(ByVal value As Boolean)
 
-                _updateRequired = True
+                _updateRequired = value
 
             End Set
         End Property
