@@ -56,7 +56,7 @@ Namespace Languages.VBNet
             End Get
             Set(ByVal value As Boolean)
 
-                _updateRequired = True
+                _updateRequired = value
 
             End Set
         End Property
@@ -123,9 +123,11 @@ Namespace Languages.VBNet
             Dim ILanguageAssembly As Assembly = Assembly.GetExecutingAssembly()
             ' The manifest name is case-sensitive and must match the embedded resource exactly; a
             ' mismatch gives Nothing, not an exception.
-            Dim ILanguageStream As Stream = ILanguageAssembly.GetManifestResourceStream("ActiproSoftware.VBDotNet.xml")
+            Using ILanguageStream As Stream = ILanguageAssembly.GetManifestResourceStream("ActiproSoftware.VBDotNet.xml")
 
-            _language = DynamicSyntaxLanguage.LoadFromXml(ILanguageStream, 0)
+                _language = DynamicSyntaxLanguage.LoadFromXml(ILanguageStream, 0)
+
+            End Using
 
         End Sub
 
