@@ -64,8 +64,9 @@ Public Class SyntaxLanguage
 
         Dim executingAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         ' The name must match the embedded resource's manifest name exactly, including its prefix.
-        Dim stream As System.IO.Stream = executingAssembly.GetManifestResourceStream("ActiproSoftware.XML.xml")
-        _language = ActiproSoftware.SyntaxEditor.Addons.Dynamic.DynamicSyntaxLanguage.LoadFromXml(stream, 0)
+        Using stream As System.IO.Stream = executingAssembly.GetManifestResourceStream("ActiproSoftware.XML.xml")
+            _language = ActiproSoftware.SyntaxEditor.Addons.Dynamic.DynamicSyntaxLanguage.LoadFromXml(stream, 0)
+        End Using
     End Sub
 
     Private Sub ParseLanguageKeywords()
