@@ -291,9 +291,9 @@ Public Class BlitzBasicKeywordToken
         Else
             If Value.Length > 0 Then
                 syntax.Append(" = ")
-                ' Values that match "truefalse" are never quoted, even for a "$" variable. Every
+                ' Values "true" and "false" are never quoted, even for a "$" variable. Every
                 ' other value is quoted only when ReturnType is "$", as in "local s$ = "abc"".
-                If "truefalse".Contains(Value.ToLower) Then
+                If Value.Equals("true", StringComparison.OrdinalIgnoreCase) OrElse Value.Equals("false", StringComparison.OrdinalIgnoreCase) Then
                     syntax.AppendFormat("{0}", Value)
                 Else
                     If Not ReturnType.Equals("$", StringComparison.CurrentCultureIgnoreCase) Then
@@ -438,7 +438,7 @@ Public Class BlitzBasicKeywordToken
         Else
             If Value.Length > 0 Then
                 syntax.Append(" = ")
-                If "truefalse".Contains(Value.ToLower) Then
+                If Value.Equals("true", StringComparison.OrdinalIgnoreCase) OrElse Value.Equals("false", StringComparison.OrdinalIgnoreCase) Then
                     syntax.AppendFormat("{0}", Value)
                 Else
                     If Not ReturnType.Equals("$", StringComparison.CurrentCultureIgnoreCase) Then
