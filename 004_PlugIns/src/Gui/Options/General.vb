@@ -125,7 +125,7 @@ Public Class General
     End Sub
 
     Private Sub SetLocationInformation()
-        Internal.BlitzBasicPath = txtBlitzBasicPath.Text
+        Internal.BlitzBasicPath = txtBlitzBasicPath.Text.Trim
         Internal.SelectedFontAndColor = FontAndColors.Collection.Item(cboFontAndColorTemplate.Text)
     End Sub
 
@@ -141,6 +141,7 @@ Public Class General
                 ' differs, so no TextChanged fires.
                 If Not (folderDialog.SelectedPath.Equals(txtBlitzBasicPath.Text, StringComparison.CurrentCultureIgnoreCase)) Then txtBlitzBasicPath.Text = folderDialog.SelectedPath
         End Select
+        folderDialog.Dispose()
     End Sub
 
     Private Sub txtBlitzBasicPath_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtBlitzBasicPath.TextChanged
