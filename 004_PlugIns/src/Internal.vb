@@ -87,8 +87,8 @@ Public NotInheritable Class Internal
 
     Public Shared Property BlitzBasicPath() As String
         Get
-            ' Only this getter swaps Nothing for the default; the path properties below read
-            ' the field directly.
+            ' Only this getter swaps Nothing for the default; the path properties below read the
+            ' path through it.
             If _blitzBasicPath Is Nothing Then Return _defaultBlitzBasicPath
             Return _blitzBasicPath
         End Get
@@ -111,7 +111,7 @@ Public NotInheritable Class Internal
     Public Shared ReadOnly Property BinPath() As String
         Get
             ' With the default path this gives "C:\Program Files\Blitz3D\bin".
-            Return Path.Combine(_blitzBasicPath, _binPath)
+            Return Path.Combine(BlitzBasicPath, _binPath)
         End Get
     End Property
 
@@ -123,7 +123,7 @@ Public NotInheritable Class Internal
 
     Public Shared ReadOnly Property UserLibsPath() As String
         Get
-            Return Path.Combine(_blitzBasicPath, _userLibsPath)
+            Return Path.Combine(BlitzBasicPath, _userLibsPath)
         End Get
     End Property
 
@@ -138,19 +138,19 @@ Public NotInheritable Class Internal
 
     Public Shared ReadOnly Property HelpContents() As String
         Get
-            Return Path.Combine(_blitzBasicPath, _helpContents)
+            Return Path.Combine(BlitzBasicPath, _helpContents)
         End Get
     End Property
 
     Public Shared ReadOnly Property HelpIndex() As String
         Get
-            Return Path.Combine(_blitzBasicPath, _helpIndex)
+            Return Path.Combine(BlitzBasicPath, _helpIndex)
         End Get
     End Property
 
     Public Shared ReadOnly Property HelpCommandsPath() As String
         Get
-            Return Path.Combine(_blitzBasicPath, _helpCommandsPath)
+            Return Path.Combine(BlitzBasicPath, _helpCommandsPath)
         End Get
     End Property
 
