@@ -375,7 +375,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                 End If
 
             Case 4, 6, 17
-                Select Case stream.TokenText.ToLower()
+                Select Case stream.TokenText.ToLowerInvariant()
                     Case "if"
                         Return Me.AddKeywordClosingToken(syntaxEditor, stream, "If", "End If", New String() {"ElseIf", "EndIf"})
                     Case "select"
@@ -766,7 +766,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
             ' Type List
             IntelliPromptTypeListTrigger(syntaxEditor, intelliPromptListItemHashtable)
         ElseIf textStream.IsCharacterWhitespace AndAlso Not textStream.IsAtDocumentStart AndAlso textStream.PeekTokenReverse.ID = 6 Then
-            Select Case syntaxEditor.Document.GetTextStream(textStream.PeekTokenReverse.StartOffset).TokenText.ToLower
+            Select Case syntaxEditor.Document.GetTextStream(textStream.PeekTokenReverse.StartOffset).TokenText.ToLowerInvariant
                 Case "new", "each", "first", "last"
                     IntelliPromptTypeListTrigger(syntaxEditor, intelliPromptListItemHashtable)
             End Select
@@ -1232,6 +1232,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
 
         If syntaxEditor.IntelliPrompt.ParameterInfo.Info.Count > 0 Then
             syntaxEditor.IntelliPrompt.ParameterInfo.Show(offset)
+            Return True
         End If
     End Function
 
@@ -1302,7 +1303,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
     End Property
 
     Public Overrides Function ShowIntelliPromptInsertSnippetPopup(ByVal syntaxEditor As ActiproSoftware.SyntaxEditor.SyntaxEditor, ByVal labelText As String, ByVal type As ActiproSoftware.SyntaxEditor.CodeSnippetTypes) As Boolean
-        Return syntaxEditor.IntelliPrompt.CodeSnippets.ShowInsertSnippetPopup(syntaxEditor.Caret.Offset, "Insert Snippet:", CodeSnippetsFolders, CodeSnippetTypes.Expansion)
+        Return syntaxEditor.IntelliPrompt.CodeSnippets.ShowInsertSnippetPopup(syntaxEditor.Caret.Offset, labelText, CodeSnippetsFolders, type)
     End Function
 
     ''' <summary>
