@@ -12,6 +12,7 @@ Namespace Languages.BlitzBasic
         Implements IDebugger
 
         Protected WithEvents debuggerService As ConsoleFileSystem
+        Private debugging As Boolean
 
 
         Sub Initialise(ByVal debuggerExe As String) Implements IDebugger.Initialise
@@ -32,11 +33,11 @@ Namespace Languages.BlitzBasic
         End Property
 
         ''' <summary>
-        ''' Always True, even before Debug has been called or after Stop.
+        ''' True while Debug runs the program; False before Debug, after Stop or once it ends.
         ''' </summary>
         Public ReadOnly Property IsDebugging() As Boolean Implements IDebugger.IsDebugging
             Get
-                Return True
+                Return debugging
             End Get
         End Property
 
@@ -64,7 +65,9 @@ Namespace Languages.BlitzBasic
         ''' Initialise must be called first, because debuggerService is created only there.
         ''' </summary>
         Public Sub Debug() Implements IDebugger.Debug
+            debugging = True
             debuggerService.Start()
+            debugging = False
         End Sub
 
         ''' <summary>
@@ -74,6 +77,7 @@ Namespace Languages.BlitzBasic
             If debuggerService IsNot Nothing Then
                 debuggerService.Kill()
             End If
+            debugging = False
         End Sub
 
         Public Sub Break() Implements IDebugger.Break
