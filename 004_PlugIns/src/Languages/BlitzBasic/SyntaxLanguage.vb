@@ -70,6 +70,9 @@ Namespace Languages.BlitzBasic
         Public Function NativeTypeTokenList() As ArrayList Implements ISyntaxLanguage.NativeTypeTokenList
 
             Dim _defaultState As AddonsDynamic.DynamicLexicalState = _syntaxLanguage.LexicalStates("DefaultState")
+            If _defaultState Is Nothing OrElse _syntaxLanguage Is ActiproSoftware.SyntaxEditor.SyntaxLanguage.PlainText Then
+                Return New ArrayList
+            End If
             Dim _nativeTypeToken As AddonsDynamic.LexicalPatternGroup = _defaultState.LexicalPatternGroups("NativeTypeToken")
             Dim _list As New ArrayList
             For Each _token As AddonsDynamic.LexicalPattern In _nativeTypeToken
@@ -91,9 +94,11 @@ Namespace Languages.BlitzBasic
             Try
 
                 Dim _assembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
-                Dim _stream As IO.Stream = _assembly.GetManifestResourceStream("ActiproSoftware.BlitzBasic.xml")
+                Using _stream As IO.Stream = _assembly.GetManifestResourceStream("ActiproSoftware.BlitzBasic.xml")
 
-                _syntaxLanguage = AddonsDynamic.DynamicSyntaxLanguage.LoadFromXml(_stream, 0)
+                    _syntaxLanguage = AddonsDynamic.DynamicSyntaxLanguage.LoadFromXml(_stream, 0)
+
+                End Using
 
                 ' Keywords are re-read when asked, when UpdateRequired is set, or on first load;
                 ' otherwise the previous collection is reused with the freshly loaded XML.
