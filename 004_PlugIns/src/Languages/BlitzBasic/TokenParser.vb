@@ -125,7 +125,11 @@ Namespace Languages.BlitzBasic
                             ' This runs before "=" is recognised below, so the "=" itself is never
                             ' appended to the value.
                             If isValueFound Then
-                                newKeyword.Value &= tokenText
+                                If isProcedureFound Then
+                                    currentParameter.Value &= tokenText
+                                Else
+                                    newKeyword.Value &= tokenText
+                                End If
                             End If
                             If tokenText.Equals("=") Then
                                 isValueFound = True
@@ -986,6 +990,9 @@ Namespace Languages.BlitzBasic
                     Dim previousTokenText As String = syntaxEditor.Document.GetTokenText(previousToken)
                     Select Case previousToken.ID
                         Case TokenID.WhitespaceToken
+                            If tokenStream.Position = 0 Then
+                                Return previousToken
+                            End If
 
                         Case Else
                             Return previousToken
