@@ -257,6 +257,10 @@ Namespace Framework
                 'Get the document
                 Dim editor As Gui.TabbedDocument.Editor = TabbedDocuments.GetExistingEditor([file])
                 If Not editor Is Nothing Then
+                    If editor.InvokeRequired Then
+                        editor.Invoke(New Action(Of Collections.File)(AddressOf ParseCommentTokens), [file])
+                        Exit Sub
+                    End If
                     document = editor.SyntaxEditor.Document
                 Else
                     document = New ActiproSoftware.SyntaxEditor.Document()
