@@ -281,7 +281,7 @@ Namespace Framework
           For Each node As XmlNode In nodeList
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "GUID"
                   solution.Guid = New Guid(childNode.InnerText)
                 Case "ACTIVECONFIG"
@@ -325,7 +325,7 @@ Namespace Framework
             projectItem = New Project(solution)
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "GUID"
                   projectItem.Guid = New Guid(childNode.InnerText)
                 Case "RELPATH"
@@ -390,7 +390,7 @@ Namespace Framework
             file = New Collections.File
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "GUID"
                   file.Guid = New Guid(childNode.InnerText)
                 Case "RELPATH"
@@ -418,7 +418,7 @@ Namespace Framework
             userTask = New TaskCategoryItem
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "PRIORITY"
                   ' Priority is stored as the enum's integer value, matching the CInt on save.
                   userTask.Priority = CType(childNode.InnerText, Gui.Controls.TaskPriorityTypes)
@@ -520,7 +520,7 @@ Namespace Framework
           For Each node As XmlNode In nodeList
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "SHOWALLFILES"
                   project.ShowAllFiles = CType(childNode.InnerText, Boolean)
                 Case "EXPANDED"
@@ -537,7 +537,7 @@ Namespace Framework
           For Each node As XmlNode In nodeList
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "GUID"
                   ' Exit Try from inside the loop leaves the project partly filled. Callers do not
                   ' add a project when False is returned.
@@ -580,7 +580,7 @@ Namespace Framework
             config = New BuildConfiguration
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "NAME"
                   config.Name = childNode.InnerText
                 Case "COMMANDLINEARGS"
@@ -625,7 +625,7 @@ Namespace Framework
             folder = New CreateFolder
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "PATH"
                   folder.FolderPath = childNode.InnerText
                 Case "EXPANDED"
@@ -647,7 +647,7 @@ Namespace Framework
             file.Project = project
             Dim childNode As XmlNode = node.FirstChild
             Do While childNode IsNot Nothing
-              Select Case childNode.Name.ToUpper(CultureInfo.CurrentCulture)
+              Select Case childNode.Name.ToUpper(CultureInfo.InvariantCulture)
                 Case "GUID"
                   file.Guid = New Guid(childNode.InnerText)
                 Case "RELPATH"
