@@ -134,6 +134,7 @@ Public Class ProjectSolutions
 			Case Else
 				'don't really care
 		End Select
+		dlg.Dispose()
 
 	End Sub
 
@@ -155,6 +156,7 @@ Public Class ProjectSolutions
 			Case Else
 				'don't really care
 		End Select
+		dlg.Dispose()
 	End Sub
 
 	Private Sub btnBrowseItemTemplates_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseItemTemplates.Click
@@ -175,6 +177,7 @@ Public Class ProjectSolutions
 			Case Else
 				'don't really care
 		End Select
+		dlg.Dispose()
 	End Sub
 
 	Private Sub txtProjectsLocationFolder_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtProjectsLocationFolder.TextChanged
