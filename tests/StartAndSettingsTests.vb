@@ -102,6 +102,21 @@ Public Class StartAndSettingsTests
     End Sub
 
     <Fact>
+    Public Sub ATaskTokenWithoutANameLoadsWithTheTokensAfterIt()
+        Dim saved = Tasks.TaskList.ToList()
+        Try
+            Assert.True(OnUi(Function() Settings.Save()))
+            IO.File.WriteAllText(FilesAndFolders.UserSettings, IO.File.ReadAllText(FilesAndFolders.UserSettings).Replace("<Tasks>", "<Tasks><Token><Priority>2</Priority></Token>"))
+            Assert.Empty(Answering(DialogResult.OK, Sub() OnUi(Sub() Settings.Load())))
+            Assert.Equal(saved.Count + 1, Tasks.TaskList.Count)
+            Assert.NotNull(Tasks.TaskList("TODO"))
+        Finally
+            Tasks.TaskList.Clear()
+            Tasks.TaskList.AddRange(saved)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LoadRegistersTheSolutionFileTypeWhileResetFileAssociationsIsOn()
         Environment.ResetFileAssociations = True
         OnUi(Sub() Settings.Save())
