@@ -117,6 +117,30 @@ Public Class StartAndSettingsTests
     End Sub
 
     <Fact>
+    Public Sub TheSettingsFileIsReadBackUnderATurkishCulture()
+        Dim tabSize As Integer = Settings.TabSize
+        Dim openStartupFiles As Boolean = Settings.OpenStartupFiles
+        Dim culture = OnUi(Function() Threading.Thread.CurrentThread.CurrentCulture)
+        Try
+            Settings.TabSize = tabSize + 3
+            Settings.OpenStartupFiles = Not openStartupFiles
+            Assert.True(OnUi(Function() Settings.Save()))
+            Settings.TabSize = tabSize
+            Settings.OpenStartupFiles = openStartupFiles
+            OnUi(Sub()
+                     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("tr-TR")
+                     Settings.Load()
+                 End Sub)
+            Assert.Equal(tabSize + 3, Settings.TabSize)
+            Assert.Equal(Not openStartupFiles, Settings.OpenStartupFiles)
+        Finally
+            OnUi(Sub() Threading.Thread.CurrentThread.CurrentCulture = culture)
+            Settings.TabSize = tabSize
+            Settings.OpenStartupFiles = openStartupFiles
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LoadRegistersTheSolutionFileTypeWhileResetFileAssociationsIsOn()
         Environment.ResetFileAssociations = True
         OnUi(Sub() Settings.Save())
