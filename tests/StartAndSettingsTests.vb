@@ -218,6 +218,31 @@ Public Class StartAndSettingsTests
     End Sub
 
     <Fact>
+    Public Sub TaskListCopiesAndPastesAUserTask()
+        OpenSolution("End" & vbLf)
+        Dim taskList = DockableWindows.TaskList()
+        Dim grid = taskList.DataGridView
+        Try
+            OnUi(Sub()
+                     taskList.LoadTasks(TaskListTypes.UserTasks)
+                     grid.CreateTask()
+                     grid.EditingControl.Text = "a task"
+                     grid.EndEdit()
+                     grid.CurrentCell = grid.Rows(0).Cells("Description")
+                     Click(taskList, "mbiCopy_Activate")
+                     Assert.True(grid.CanPasteRow)
+                     Click(taskList, "mbiPaste_Activate")
+                     Click(taskList, "mbiPaste_Activate")
+                     grid.Rows(2).Cells("Description").Value = "b task"
+                     taskList.SaveTasks()
+                     Assert.Equal({"a task", "a task", "b task"}, Tasks.UserCategoryList.Cast(Of Collections.TaskCategoryItem).Select(Function(t) t.Description))
+                 End Sub)
+        Finally
+            CloseSolution()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TaskPriorityEditorSetsHighAndLowAndTheSolutionSavesThem()
         OpenSolution("End" & vbLf)
         Dim taskList = DockableWindows.TaskList()
