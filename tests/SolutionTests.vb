@@ -349,6 +349,21 @@ Public Class SolutionTests
                  End Sub)
     End Sub
 
+    ''' <summary>The icon of a file missing on disk leaves a temp folder file of the same name as it was.</summary>
+    <Fact>
+    Public Sub FileIconOfAMissingFileKeepsATempFileOfTheSameName()
+        Dim name As String = "solutiontests-" & Guid.NewGuid().ToString("N") & ".txt"
+        Dim kept As String = Path.Combine(Path.GetTempPath(), name)
+        IO.File.WriteAllText(kept, "keep")
+        Try
+            Program.Ide()
+            OnUi(Sub() Call New ImageListManager(New ImageList(), IconReader.IconSize.Small).Add(Path.Combine(NewFolder(), name)))
+            Assert.Equal("keep", IO.File.ReadAllText(kept))
+        Finally
+            IO.File.Delete(kept)
+        End Try
+    End Sub
+
     ''' <summary>Delete on a folder of four files, its box answered OK: none of them stays in the project.</summary>
     <Fact>
     Public Sub SolutionExplorerDeleteOnAFolderTakesAllItsFilesOutOfTheProject()
