@@ -309,6 +309,7 @@ Public Class EditorTests
                      Click(pane, "btnFindNext_Click")
                  End Sub)
             Assert.Same(other, OnUi(Function() TabbedDocuments.ActiveEditor()))
+            Assert.Equal("10:4", OnUi(Function() other.SyntaxEditor.Caret.Offset & ":" & other.SyntaxEditor.SelectedView.Selection.StartOffset))
         Finally
             OnUi(Sub()
                      PaneControl(Of ComboBox)("cboLookIn").SelectedIndex = 0

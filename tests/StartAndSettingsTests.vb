@@ -179,6 +179,11 @@ Public Class StartAndSettingsTests
         Dim saved = BlitzBasicSettings()
         LoadBlitzBasicSettings("<Path>" & BlitzBasicStandIn & "</Path>")
         Try
+            ' With no solution the comment list has no rows, so a double-click has no current row.
+            OnUi(Sub()
+                     DockableWindows.TaskList().LoadTasks(TaskListTypes.Comments)
+                     Click(DockableWindows.TaskList(), "dgvTaskList_DoubleClick")
+                 End Sub)
             OpenSolution("Graphics 640, 480" & vbLf & vbLf & "; TODO fix this" & vbLf & "End" & vbLf)
             Dim taskList = DockableWindows.TaskList()
             Dim grid = taskList.DataGridView
