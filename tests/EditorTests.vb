@@ -78,6 +78,17 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub SaveAsCancelledStillOffersToReloadAFileChangedOutside()
+        Dim editor = OpenNew("outside.txt", "1")
+        Assert.Contains("Save File As", Answering(DialogResult.Cancel, Sub() OnUi(Sub() Buttons.SaveFileAs())))
+        Threading.Thread.Sleep(1100)
+        Answering(DialogResult.Yes, Sub()
+                                        IO.File.WriteAllText(editor.File.FilePath, "2")
+                                        Assert.True(WaitFor(Function() editor.SyntaxEditor.Document.Text = "2"))
+                                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub EditMenuCutCopyPasteAndDeleteActOnTheActiveEditor()
         Dim editor = OpenNew("cut.txt", "one two three")
         Dim ide = Program.Ide()
