@@ -185,6 +185,18 @@ Public Class BlitzBasicLanguageTests
              End Sub)
     End Sub
 
+    ''' <summary>Only spaces before the word at the start of the document: the lookup ends.</summary>
+    <Fact>
+    Public Sub GoToDefinitionOfAWordWithOnlySpacesBeforeItAtTheStartGoesToIt()
+        Dim editor = OpenProgram(" Bar()" & vbLf & "Function Bar()" & vbLf & "End Function" & vbLf)
+        Dim lookup = Program.Ide().BeginInvoke(CType(Sub()
+                                                        editor.SyntaxEditor.Caret.Offset = 2
+                                                        Buttons.GotoDefinition()
+                                                    End Sub, MethodInvoker))
+        Assert.True(lookup.AsyncWaitHandle.WaitOne(10000))
+        Assert.Equal(1, OnUi(Function() editor.SyntaxEditor.SelectedView.CurrentDocumentLine.Index))
+    End Sub
+
     <Fact>
     Public Sub EnterAfterAWordNoListItemBeginsGoesIntoTheDocumentAndAWordAnItemBeginsCompletes()
         Dim editor = OpenProgram("Type Enemy" & vbLf & " Field health" & vbLf & "End Type" & vbLf)
