@@ -102,6 +102,45 @@ Public Class StartAndSettingsTests
     End Sub
 
     <Fact>
+    Public Sub ATaskTokenWithoutANameLoadsWithTheTokensAfterIt()
+        Dim saved = Tasks.TaskList.ToList()
+        Try
+            Assert.True(OnUi(Function() Settings.Save()))
+            IO.File.WriteAllText(FilesAndFolders.UserSettings, IO.File.ReadAllText(FilesAndFolders.UserSettings).Replace("<Tasks>", "<Tasks><Token><Priority>2</Priority></Token>"))
+            Assert.Empty(Answering(DialogResult.OK, Sub() OnUi(Sub() Settings.Load())))
+            Assert.Equal(saved.Count + 1, Tasks.TaskList.Count)
+            Assert.NotNull(Tasks.TaskList("TODO"))
+        Finally
+            Tasks.TaskList.Clear()
+            Tasks.TaskList.AddRange(saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheSettingsFileIsReadBackUnderATurkishCulture()
+        Dim tabSize As Integer = Settings.TabSize
+        Dim openStartupFiles As Boolean = Settings.OpenStartupFiles
+        Dim culture = OnUi(Function() Threading.Thread.CurrentThread.CurrentCulture)
+        Try
+            Settings.TabSize = tabSize + 3
+            Settings.OpenStartupFiles = Not openStartupFiles
+            Assert.True(OnUi(Function() Settings.Save()))
+            Settings.TabSize = tabSize
+            Settings.OpenStartupFiles = openStartupFiles
+            OnUi(Sub()
+                     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("tr-TR")
+                     Settings.Load()
+                 End Sub)
+            Assert.Equal(tabSize + 3, Settings.TabSize)
+            Assert.Equal(Not openStartupFiles, Settings.OpenStartupFiles)
+        Finally
+            OnUi(Sub() Threading.Thread.CurrentThread.CurrentCulture = culture)
+            Settings.TabSize = tabSize
+            Settings.OpenStartupFiles = openStartupFiles
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LoadRegistersTheSolutionFileTypeWhileResetFileAssociationsIsOn()
         Environment.ResetFileAssociations = True
         OnUi(Sub() Settings.Save())
@@ -140,6 +179,11 @@ Public Class StartAndSettingsTests
         Dim saved = BlitzBasicSettings()
         LoadBlitzBasicSettings("<Path>" & BlitzBasicStandIn & "</Path>")
         Try
+            ' With no solution the comment list has no rows, so a double-click has no current row.
+            OnUi(Sub()
+                     DockableWindows.TaskList().LoadTasks(TaskListTypes.Comments)
+                     Click(DockableWindows.TaskList(), "dgvTaskList_DoubleClick")
+                 End Sub)
             OpenSolution("Graphics 640, 480" & vbLf & vbLf & "; TODO fix this" & vbLf & "End" & vbLf)
             Dim taskList = DockableWindows.TaskList()
             Dim grid = taskList.DataGridView
@@ -175,6 +219,31 @@ Public Class StartAndSettingsTests
         Finally
             CloseSolution()
             OnUi(Sub() BlitzBasicPlugIn().Settings.Load(saved))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TaskListCopiesAndPastesAUserTask()
+        OpenSolution("End" & vbLf)
+        Dim taskList = DockableWindows.TaskList()
+        Dim grid = taskList.DataGridView
+        Try
+            OnUi(Sub()
+                     taskList.LoadTasks(TaskListTypes.UserTasks)
+                     grid.CreateTask()
+                     grid.EditingControl.Text = "a task"
+                     grid.EndEdit()
+                     grid.CurrentCell = grid.Rows(0).Cells("Description")
+                     Click(taskList, "mbiCopy_Activate")
+                     Assert.True(grid.CanPasteRow)
+                     Click(taskList, "mbiPaste_Activate")
+                     Click(taskList, "mbiPaste_Activate")
+                     grid.Rows(2).Cells("Description").Value = "b task"
+                     taskList.SaveTasks()
+                     Assert.Equal({"a task", "a task", "b task"}, Tasks.UserCategoryList.Cast(Of Collections.TaskCategoryItem).Select(Function(t) t.Description))
+                 End Sub)
+        Finally
+            CloseSolution()
         End Try
     End Sub
 
