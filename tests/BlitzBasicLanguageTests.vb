@@ -297,7 +297,7 @@ Public Class BlitzBasicLanguageTests
         Assert.Equal(4, found("Bar").StartLine)
         Assert.Equal("b", found("Bar").Parameters.Cast(Of KeywordToken).Last().Name)
         Assert.Equal(KeywordToken.TokenTypes.Variable, found("x").TokenType)
-        Assert.Same(found("Foo"), found("x").ParentB)
+        Assert.Same(found("Foo"), found("x").Parent)
         Assert.Equal(KeywordToken.TokenTypes.Variable, found("g").TokenType)
         Assert.Equal("global", found("g").Procedure.ToLower())
     End Sub

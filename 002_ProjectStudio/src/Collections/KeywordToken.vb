@@ -3,7 +3,7 @@ Imports ProjectStudio.Collections
 Namespace Collections
 
     ''' <summary>
-    ''' A code-completion token. Parameters holds child tokens and ParentB points back up, so tokens
+    ''' A code-completion token. Parameters holds child tokens and Parent points back up, so tokens
     ''' can form a tree.
     ''' </summary>
     Public Class KeywordToken
@@ -127,7 +127,7 @@ Namespace Collections
         End Property
 
         Private _parent As KeywordToken
-        Public Property ParentB() As KeywordToken
+        Public Property Parent() As KeywordToken
             Get
                 Return _parent
             End Get
@@ -300,7 +300,7 @@ Namespace Collections
 #Region " Methods "
 
         ''' <summary>
-        ''' The copy is shallow. It shares the same Parameters collection and ParentB token as the
+        ''' The copy is shallow. It shares the same Parameters collection and Parent token as the
         ''' source, so adding a parameter to one shows in the other.
         ''' </summary>
         Public Overridable Function Clone() As KeywordToken

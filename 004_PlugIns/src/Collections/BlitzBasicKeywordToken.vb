@@ -35,10 +35,10 @@ Public Class BlitzBasicKeywordToken
     ''' </summary>
     Public Shadows Property Parent() As BlitzBasicKeywordToken
         Get
-            Return ParentB
+            Return MyBase.Parent
         End Get
         Set(ByVal value As BlitzBasicKeywordToken)
-            ParentB = Value
+            MyBase.Parent = Value
         End Set
     End Property
 

@@ -230,8 +230,8 @@ Public Class TypeMemberDropDownList
                 If token.TokenType = KeywordToken.TokenTypes.Member Then
 
                     ' Reference comparison. When "(General)" is selected, selectedType is Nothing
-                    ' and only members with no ParentB are listed.
-                    If token.ParentB Is selectedType Then
+                    ' and only members with no Parent are listed.
+                    If token.Parent Is selectedType Then
                         Dim item As New ImageComboBoxItem(token.Syntax, CInt(token.Image))
                         item.Tag = token
                         cboMemberList.Items.Add(item)

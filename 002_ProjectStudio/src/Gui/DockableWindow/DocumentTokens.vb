@@ -185,7 +185,7 @@ Public Class DocumentTokens
                 Dim node As New DocumentTokenTreeNode(keyword.Name, CInt(keyword.Image), CInt(keyword.Image))
                 node.Keyword = keyword
                 Dim parentNode As TreeNode = Nothing
-                Me.FindParentNode(keyword.ParentB, Nothing, parentNode)
+                Me.FindParentNode(keyword.Parent, Nothing, parentNode)
                 If parentNode Is Nothing Then Me.tvwDocumentTokens.Nodes.Add(node) Else parentNode.Nodes.Add(node)
             End If
         Next

@@ -303,7 +303,7 @@ Public Class ObjectBrowser
         For Each k In keywords
             If k.TokenType = Collections.KeywordToken.TokenTypes.Variable Then
                 If k.Procedure.Equals("field", StringComparison.CurrentCultureIgnoreCase) Then
-                    If Not k.ParentB Is Nothing AndAlso k.ParentB.Equals(node.Keyword) Then
+                    If Not k.Parent Is Nothing AndAlso k.Parent.Equals(node.Keyword) Then
                         node.KeywordCollection.Add(k)
                     End If
                 End If
