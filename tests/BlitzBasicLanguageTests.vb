@@ -5,7 +5,7 @@ Imports ProjectStudio.Gui.Controls
 Imports Xunit
 
 ''' <summary>
-''' J08 outlining, J09 IntelliSense, J20 Object Browser, J21 type and member boxes, J28 help: the
+''' Outlining, IntelliSense, Object Browser, type and member boxes, help: the
 ''' BlitzBasic plug-in's language with the compiler stand-in stubs/Blitz3D as its path, its
 ''' TokenParser and its settings.
 ''' </summary>

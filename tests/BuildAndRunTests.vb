@@ -3,7 +3,7 @@ Imports ProjectStudio.Gui.DockableWindow
 Imports Xunit
 
 ''' <summary>
-''' J16 Build, Clean and Cancel Build of the active BlitzBasic file, J17 Start, and J18 the Output
+''' Build, Clean and Cancel Build of the active BlitzBasic file, Start, and the Output
 ''' pane's build and debug views, clear and word wrap: through Buttons, CompileAndDebug and the
 ''' BlitzBasic plug-in's Compiler, with the BlitzBasic path set to the compiler stand-in
 ''' (stubs/Blitz3D). CompileAndDebug.Start runs on the window thread and pumps it until the

@@ -5,7 +5,7 @@ Imports Xunit.Abstractions
 <Assembly: TestCollectionOrderer("ProjectStudio.Tests.ClosingLast", "ProjectStudio.Tests")>
 
 ''' <summary>
-''' J01: closing the main window writes the settings file and the next start reads it back. The
+''' Closing the main window writes the settings file and the next start reads it back. The
 ''' run's other tests share the window, so this class runs last.
 ''' </summary>
 Public Class ClosingTests

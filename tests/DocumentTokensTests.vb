@@ -3,7 +3,7 @@ Imports ProjectStudio.Gui.Controls
 Imports Xunit
 
 ''' <summary>
-''' J21 Document Tokens pane: the active BlitzBasic document's types, functions and variables as a
+''' Document Tokens pane: the active BlitzBasic document's types, functions and variables as a
 ''' tree that follows edits, and a double-click on a node moving the caret to its line.
 ''' </summary>
 Public Class DocumentTokensTests

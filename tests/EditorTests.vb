@@ -3,7 +3,7 @@ Imports ProjectStudio.Gui.TabbedDocument
 Imports Xunit
 
 ''' <summary>
-''' J02-J07, J10 and the main window's edit commands: open, edit, undo, save and close a file
+''' The main window's file and edit commands: open, edit, undo, save and close a file
 ''' through Buttons and TabbedDocuments; the Edit menu's handlers; the Find and Replace pane; Go To
 ''' Line and bookmarks.
 ''' </summary>

@@ -3,7 +3,7 @@ Imports ProjectStudio.Gui.Controls
 Imports Xunit
 
 ''' <summary>
-''' J23 Tools > Options: each plug-in page, OK saving and applying, the settings file keeping it
+''' Tools > Options: each plug-in page, OK saving and applying, the settings file keeping it
 ''' across a restart; and the general plug-in (003): its loading, its languages by extension, its
 ''' item templates (Add New Item) and its option pages.
 ''' </summary>

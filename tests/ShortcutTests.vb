@@ -2,7 +2,7 @@ Imports ProjectStudio.Framework
 Imports Xunit
 
 ''' <summary>
-''' J02's menu shortcuts pressed in the editor: the key goes through the main window's
+''' Menu shortcuts pressed in the editor: the key goes through the main window's
 ''' KeyboardShortcutListener (TD.SandBar's ShortcutListener) to the menu item's handler; Ctrl+C
 ''' alone and a hidden item's key are left to the editor, and a two-key chord (Ctrl+K, Ctrl+C) runs
 ''' its item.

@@ -7,9 +7,9 @@ Imports ProjectStudio.Gui.Forms
 Imports Xunit
 
 ''' <summary>
-''' J11 New Solution from a project template and SaveProject, J12 open and close a solution,
-''' J13 Solution Explorer, J14 Configuration Manager, J15 the Professional-only items in Express
-''' and the Import Existing Project wizard's pages, J22 Properties pane; and the .pssln/.psproj
+''' New Solution from a project template and SaveProject, open and close a solution,
+''' Solution Explorer, Configuration Manager, the Professional-only items in Express
+''' and the Import Existing Project wizard's pages, Properties pane; and the .pssln/.psproj
 ''' formats that Manager saves and loads.
 ''' </summary>
 Public Class SolutionTests

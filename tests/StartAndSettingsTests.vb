@@ -4,8 +4,8 @@ Imports ProjectStudio.Gui.Controls.TaskList
 Imports Xunit
 
 ''' <summary>
-''' J01, J31, J32: the start sequence, the licence check and the settings file; J19 Task List,
-''' J24 Plug-in Manager, J30 auto save, and Window > Windows... (WindowList).
+''' The start sequence, the licence check and the settings file; Task List,
+''' Plug-in Manager, auto save, and Window > Windows... (WindowList).
 ''' </summary>
 Public Class StartAndSettingsTests
     Implements IDisposable

@@ -7,7 +7,7 @@ Imports TD.SandDock
 Imports Xunit
 
 ''' <summary>
-''' J26 Start Page, J27 Web browser tab, J29 Window menu, tab menu, panes and View > Toolbars.
+''' Start Page, Web browser tab, Window menu, tab menu, panes and View > Toolbars.
 ''' </summary>
 Public Class WindowsAndWebTests
 
@@ -63,7 +63,7 @@ Public Class WindowsAndWebTests
              End Sub)
     End Sub
 
-#Region " J26 Start Page "
+#Region " Start Page "
 
     <Fact>
     Public Sub StartPageShowsTheItemsOfTheNewsFeedFile()
@@ -110,7 +110,7 @@ Public Class WindowsAndWebTests
 
 #End Region
 
-#Region " J27 Web browser "
+#Region " Web browser "
 
     <Fact>
     Public Sub WebBrowserNavigatesBackForwardRefreshAndSearch()
@@ -147,7 +147,7 @@ Public Class WindowsAndWebTests
 
 #End Region
 
-#Region " J29 Windows "
+#Region " Windows "
 
     <Fact>
     Public Sub WindowMenuListsTheDocumentsAndActivatesTheChosenOne()
