@@ -37,36 +37,36 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         tokenID = token.ID
 
         ' Check for Function
-        If tokenID = 7 Then
+        If tokenID = BlitzBasic.TokenID.FunctionReservedWordToken Then
             outliningKey = "FunctionBlock"
             tokenAction = OutliningNodeAction.Start
             Return
 
-        ElseIf tokenID = 9 Then
+        ElseIf tokenID = BlitzBasic.TokenID.EndFunctionReservedWordToken Then
             outliningKey = "FunctionBlock"
             tokenAction = OutliningNodeAction.[End]
             Return
         End If
 
         ' Check for Type
-        If tokenID = 10 Then
+        If tokenID = BlitzBasic.TokenID.TypeReservedWordToken Then
             outliningKey = "TypeBlock"
             tokenAction = OutliningNodeAction.Start
             Return
 
-        ElseIf tokenID = 11 Then
+        ElseIf tokenID = BlitzBasic.TokenID.EndTypeReservedWordToken Then
             outliningKey = "TypeBlock"
             tokenAction = OutliningNodeAction.[End]
             Return
         End If
 
         ' Check for Region Preprocessor
-        If tokenID = 36 Then
+        If tokenID = BlitzBasic.TokenID.RegionPreProcessorDirectiveStartToken Then
             outliningKey = "RegionPreProcessorDirective"
             tokenAction = OutliningNodeAction.Start
             Return
 
-        ElseIf tokenID = 38 Then
+        ElseIf tokenID = BlitzBasic.TokenID.EndRegionPreProcessorDirectiveStartToken Then
             outliningKey = "RegionPreProcessorDirective"
             tokenAction = OutliningNodeAction.[End]
             Return
@@ -224,10 +224,10 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                 ' Perform basic tests that determine whether or not to display member list
                 If behindStream.Offset > 0 AndAlso behindStream.PeekTokenReverse() IsNot Nothing Then
                     Select Case behindStream.PeekTokenReverse.ID
-                        Case 6, 15
+                        Case TokenID.VariableWordToken, TokenID.BooleanToken
                             displayMemberList = True
 
-                        Case 4, 17
+                        Case TokenID.ReservedWordToken, TokenID.IdentifierToken
                             ' Ensure to go to current token start
                             If Not behindStream.IsAtTokenStart Then
                                 behindStream.GoToCurrentTokenStart()
@@ -239,42 +239,43 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                             End If
 
                             Select Case behindStream.PeekTokenReverse.ID
-                                Case 2
+                                Case TokenID.WhitespaceToken
                                     ' Move to prior brace and read it
                                     behindStream.ReadTokenReverse()
 
                                     ' If next token is a function or type closing tag, don't show list
                                     Select Case behindStream.PeekTokenReverse().ID
-                                        ' IDs 7, 10 and 12 here leave the member list hidden.
-                                        Case 7, 10, 12
+                                        ' FunctionReservedWordToken, TypeReservedWordToken and PunctuationToken here
+                                        ' leave the member list hidden.
+                                        Case TokenID.FunctionReservedWordToken, TokenID.TypeReservedWordToken, TokenID.PunctuationToken
 
-                                        Case 18
+                                        Case TokenID.OperatorToken
                                             ' Display member list
                                             displayMemberList = True
                                         Case Else
                                             displayMemberList = True
                                     End Select
 
-                                Case 22
+                                Case TokenID.OpenParenthesisToken
                                     ' Move to beginning of line and skip the leading tokens
                                     behindStream.GoToCurrentDocumentLineStart()
 
-                                    ' Tokens with ID 2 at the line start are skipped before the
+                                    ' WhitespaceToken tokens at the line start are skipped before the
                                     ' first real token is tested.
-                                    While behindStream.Token.ID = 2
+                                    While behindStream.Token.ID = TokenID.WhitespaceToken
                                         behindStream.ReadToken()
                                     End While
 
                                     ' Check the next token to decide whether to show the list
                                     Select Case behindStream.PeekToken().ID
-                                        ' IDs 7 and 10 as the first token of the line keep the
-                                        ' list hidden.
-                                        Case 7, 10
+                                        ' FunctionReservedWordToken and TypeReservedWordToken as the first
+                                        ' token of the line keep the list hidden.
+                                        Case TokenID.FunctionReservedWordToken, TokenID.TypeReservedWordToken
                                         Case Else
                                             displayMemberList = True
                                     End Select
 
-                                Case 12
+                                Case TokenID.PunctuationToken
                                     ' If next token is a : delimiter of a member/type, show list
                                     displayMemberList = True
 
@@ -359,22 +360,22 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         node = syntaxEditor.Document.Outlining.RootNode.FindNodeRecursive(stream.Token.StartOffset)
 
         Select Case stream.Token.ID
-            Case 7
+            Case TokenID.FunctionReservedWordToken
                 If node IsNot Nothing AndAlso node.IsOpen Then
-                    Return AddOutlineClosingToken(syntaxEditor, 9)
+                    Return AddOutlineClosingToken(syntaxEditor, TokenID.EndFunctionReservedWordToken)
                 End If
 
-            Case 10
+            Case TokenID.TypeReservedWordToken
                 If node IsNot Nothing AndAlso node.IsOpen Then
-                    Return AddOutlineClosingToken(syntaxEditor, 11)
+                    Return AddOutlineClosingToken(syntaxEditor, TokenID.EndTypeReservedWordToken)
                 End If
 
-            Case 36
+            Case TokenID.RegionPreProcessorDirectiveStartToken
                 If node IsNot Nothing AndAlso node.IsOpen Then
-                    Return AddOutlineClosingToken(syntaxEditor, 38)
+                    Return AddOutlineClosingToken(syntaxEditor, TokenID.EndRegionPreProcessorDirectiveStartToken)
                 End If
 
-            Case 4, 6, 17
+            Case TokenID.ReservedWordToken, TokenID.VariableWordToken, TokenID.IdentifierToken
                 Select Case stream.TokenText.ToLowerInvariant()
                     Case "if"
                         Return Me.AddKeywordClosingToken(syntaxEditor, stream, "If", "End If", New String() {"ElseIf", "EndIf"})
@@ -401,11 +402,11 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         Dim lineIndent As String
 
         Select Case endTokenID
-            Case 11
+            Case TokenID.EndTypeReservedWordToken
                 closingText = "End Type"
-            Case 9
+            Case TokenID.EndFunctionReservedWordToken
                 closingText = "End Function"
-            Case 38
+            Case TokenID.EndRegionPreProcessorDirectiveStartToken
                 closingText = ";#End Region"
         End Select
 
@@ -437,7 +438,8 @@ Public Class BlitzBasicDynamicSyntaxLanguage
 
     ''' <summary>
     ''' Scans forward from the opening keyword for a closing. It adds one at document end, at any
-    ''' token with ID 7, 9, 10 or 11, or at another startToken (the same keyword opening a new
+    ''' FunctionReservedWordToken, EndFunctionReservedWordToken, TypeReservedWordToken or
+    ''' EndTypeReservedWordToken, or at another startToken (the same keyword opening a new
     ''' block). It adds nothing when the scan reaches "End" plus the matching word, the endToken
     ''' itself, or one of exitTokens. For example, after "While x", reaching "Wend" adds nothing,
     ''' while reaching "Function" first adds "Wend".
@@ -465,11 +467,11 @@ Public Class BlitzBasicDynamicSyntaxLanguage
             End If
 
             Select Case stream.Token.ID
-                Case 7, 9, 10, 11
+                Case TokenID.FunctionReservedWordToken, TokenID.EndFunctionReservedWordToken, TokenID.TypeReservedWordToken, TokenID.EndTypeReservedWordToken
                     addClosing = True
                     Exit Do
 
-                Case 4, 6, 17
+                Case TokenID.ReservedWordToken, TokenID.VariableWordToken, TokenID.IdentifierToken
                     If stream.TokenText.Equals("End", StringComparison.CurrentCultureIgnoreCase) Then
                         ' A clone is used so that looking at the word after "End" does not advance
                         ' the main scan.
@@ -537,16 +539,17 @@ Public Class BlitzBasicDynamicSyntaxLanguage
     End Function
 
     ''' <summary>
-    ''' Rebuilds the keyword list from scratch. Types come from the 10/11 pair, methods from the 7/9
-    ''' pair and variables from ID 6, and the result replaces tokens.Keywords whole. Comment tasks
-    ''' are then refreshed.
+    ''' Rebuilds the keyword list from scratch. Types come from the TypeReservedWordToken/
+    ''' EndTypeReservedWordToken pair, methods from the FunctionReservedWordToken/
+    ''' EndFunctionReservedWordToken pair and variables from VariableWordToken, and the result
+    ''' replaces tokens.Keywords whole. Comment tasks are then refreshed.
     ''' </summary>
     Public Overrides Sub PerformUserTokenParsing(ByVal document As ActiproSoftware.SyntaxEditor.Document, ByRef tokens As ProjectStudio.Collections.TokensCollection)
         Dim keywordTokens As New KeywordTokenCollection
 
-        TokenParser.GetProcedureKeywords(document, keywordTokens, 10, 11, KeywordToken.TokenTypes.Type)
-        TokenParser.GetProcedureKeywords(document, keywordTokens, 7, 9, KeywordToken.TokenTypes.Member)
-        TokenParser.GetVariableKeywords(document, keywordTokens, 6, KeywordToken.TokenTypes.Variable)
+        TokenParser.GetProcedureKeywords(document, keywordTokens, TokenID.TypeReservedWordToken, TokenID.EndTypeReservedWordToken, KeywordToken.TokenTypes.Type)
+        TokenParser.GetProcedureKeywords(document, keywordTokens, TokenID.FunctionReservedWordToken, TokenID.EndFunctionReservedWordToken, KeywordToken.TokenTypes.Member)
+        TokenParser.GetVariableKeywords(document, keywordTokens, TokenID.VariableWordToken, KeywordToken.TokenTypes.Variable)
 
         tokens.Keywords = keywordTokens
 
@@ -703,8 +706,10 @@ Public Class BlitzBasicDynamicSyntaxLanguage
     End Function
 
     ''' <summary>
-    ''' Returns False at once when the caret token has ID 31, 33, 34, 39, 26, 27, 28 or 30, so no
-    ''' list opens there. Returns True only when at least one item was shown.
+    ''' Returns False at once when the caret token is a CommentDefaultToken, CommentStartToken,
+    ''' CommentEndToken, UserCommentWordToken, StringDefaultToken, StringStartToken,
+    ''' StringEndToken or StringDefault2Token, so no list opens there. Returns True only when at
+    ''' least one item was shown.
     ''' </summary>
     Private Overloads Function ShowIntelliPromptMemberList(ByVal syntaxEditor As ActiproSoftware.SyntaxEditor.SyntaxEditor, ByVal completeWord As Boolean) As Boolean
         ' Declare variables
@@ -725,10 +730,10 @@ Public Class BlitzBasicDynamicSyntaxLanguage
 
         ' Determine context based on token information
         Select Case userTextStream.Token.ID
-            Case 31, 33, 34, 39
+            Case TokenID.CommentDefaultToken, TokenID.CommentStartToken, TokenID.CommentEndToken, TokenID.UserCommentWordToken
                 Return False
 
-            Case 26, 27, 28, 30
+            Case TokenID.StringDefaultToken, TokenID.StringStartToken, TokenID.StringEndToken, TokenID.StringDefault2Token
 
                 Return False
         End Select
@@ -736,15 +741,16 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         ' Determine range to replace if inserting a member
         Dim replaceTextRange As TextRange = TextRange.Deleted
 
-        ' At a token start, the previous token is replaced only when it has ID 4, 15 or 17.
-        ' Otherwise the range stays Deleted and the list opens at the caret without replacing
-        ' text. Inside a token, the whole current token is replaced.
+        ' At a token start, the previous token is replaced only when it is a ReservedWordToken,
+        ' BooleanToken or IdentifierToken. Otherwise the range stays Deleted and the list opens
+        ' at the caret without replacing text. Inside a token, the whole current token is
+        ' replaced.
         If userTextStream.IsAtTokenStart AndAlso userTextStream.Offset > 0 Then
 
             userTextStream.GoToPreviousToken()
 
             Select Case userTextStream.Token.ID
-                Case 4, 15, 17
+                Case TokenID.ReservedWordToken, TokenID.BooleanToken, TokenID.IdentifierToken
                     replaceTextRange = userTextStream.Token.TextRange
             End Select
         Else
@@ -755,8 +761,8 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         ' Check for specific trigger strings
         textStream = userTextStream.Clone()
         ' The token before the caret picks the list. "\" gives fields, "." gives types, and
-        ' whitespace after an ID 6 word gives types only for new, each, first or last. Other ID 6
-        ' words after whitespace produce no list at all.
+        ' whitespace after a VariableWordToken gives types only for new, each, first or last.
+        ' Other VariableWordToken words after whitespace produce no list at all.
         If Not textStream.IsAtDocumentLineStart Then textStream.ReadTokenReverse()
 
         If textStream.TokenText = "\" Then
@@ -765,7 +771,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         ElseIf textStream.TokenText.Equals(".") Then
             ' Type List
             IntelliPromptTypeListTrigger(syntaxEditor, intelliPromptListItemHashtable)
-        ElseIf textStream.IsCharacterWhitespace AndAlso Not textStream.IsAtDocumentStart AndAlso textStream.PeekTokenReverse.ID = 6 Then
+        ElseIf textStream.IsCharacterWhitespace AndAlso Not textStream.IsAtDocumentStart AndAlso textStream.PeekTokenReverse.ID = TokenID.VariableWordToken Then
             Select Case syntaxEditor.Document.GetTextStream(textStream.PeekTokenReverse.StartOffset).TokenText.ToLowerInvariant
                 Case "new", "each", "first", "last"
                     IntelliPromptTypeListTrigger(syntaxEditor, intelliPromptListItemHashtable)
@@ -917,9 +923,9 @@ Public Class BlitzBasicDynamicSyntaxLanguage
     End Sub
 
     ''' <summary>
-    ''' Finds the word before the nearest "\" at or behind the selection end. Only an ID 17 word is
-    ''' looked up, and fields whose parent name equals its ReturnType are listed, ignoring case. For
-    ''' example, "p\" with p of a type Player lists Player's fields.
+    ''' Finds the word before the nearest "\" at or behind the selection end. Only an
+    ''' IdentifierToken word is looked up, and fields whose parent name equals its ReturnType are
+    ''' listed, ignoring case. For example, "p\" with p of a type Player lists Player's fields.
     ''' </summary>
     Private Sub IntelliPromptFieldListTrigger(ByVal syntaxEditor As ActiproSoftware.SyntaxEditor.SyntaxEditor, ByVal intelliPromptListItemHashtable As Hashtable)
         Dim file As File = TabbedDocuments.ActiveEditor.File
@@ -941,7 +947,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         keyword = Nothing
 
         Select Case token.ID
-            Case 17
+            Case TokenID.IdentifierToken
                 ' Try to find keyword in this file
                 keyword = TokenParser.FindKeywordToken(syntaxEditor, token, file.Tokens.Keywords)
 
@@ -1011,11 +1017,11 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         Dim file As File = TabbedDocuments.ActiveEditor.File
 
         ' Two characters back from the caret is the word before the typed trigger and one
-        ' separator. Types are listed only when that word has ID 6 and reads new, each, first or
-        ' last.
+        ' separator. Types are listed only when that word is a VariableWordToken and reads new,
+        ' each, first or last.
         Dim token As IToken = syntaxEditor.Document.Tokens.GetTokenAtOffset(syntaxEditor.Caret.Offset - 2)
 
-        If token.ID = 6 Then
+        If token.ID = TokenID.VariableWordToken Then
             Select Case token.AutoCaseCorrectText.ToLower
                 Case "new", "each", "first", "last"
                     ' Add class names
@@ -1050,9 +1056,10 @@ Public Class BlitzBasicDynamicSyntaxLanguage
 
     ''' <summary>
     ''' Looks back at most 500 characters from the caret for the call being typed. For example,
-    ''' caret 1200 gives minOffset 700, and caret 300 gives 0. An inner 23 jumps back to its
-    ''' matching 22, so a finished nested call is passed over. The first unmatched 22 found supplies
-    ''' its end offset; when none is found in range, nothing is shown.
+    ''' caret 1200 gives minOffset 700, and caret 300 gives 0. An inner CloseParenthesisToken jumps
+    ''' back to its matching OpenParenthesisToken, so a finished nested call is passed over. The
+    ''' first unmatched OpenParenthesisToken found supplies its end offset; when none is found in
+    ''' range, nothing is shown.
     ''' </summary>
     Public Overrides Function ShowIntelliPromptParameterInfo(ByVal syntaxEditor As ActiproSoftware.SyntaxEditor.SyntaxEditor) As Boolean
         Dim foundOpeningPair As Boolean
@@ -1068,11 +1075,11 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         While stream.Offset > minOffset
             Dim token As IToken = stream.ReadTokenReverse()
             Select Case token.ID
-                Case 23
+                Case TokenID.CloseParenthesisToken
                     ' Go to the matching opening token
-                    stream.GoToPreviousMatchingToken(token, 22)
+                    stream.GoToPreviousMatchingToken(token, TokenID.OpenParenthesisToken)
 
-                Case 22
+                Case TokenID.OpenParenthesisToken
                     endOffset = token.EndOffset
                     foundOpeningPair = True
             End Select
@@ -1086,8 +1093,9 @@ Public Class BlitzBasicDynamicSyntaxLanguage
     End Function
 
     ''' <summary>
-    ''' The offset must sit just after the opening token. The token before it must be 22 or 24, and
-    ''' the name before that must be 4 or 17. Returns False otherwise, and also when nothing is
+    ''' The offset must sit just after the opening token. The token before it must be an
+    ''' OpenParenthesisToken or OpenBracketToken, and the name before that must be a
+    ''' ReservedWordToken or IdentifierToken. Returns False otherwise, and also when nothing is
     ''' found to show.
     ''' </summary>
     Private Function ShowIntelliPromptParameterInfoCore(ByVal syntaxEditor As ActiproSoftware.SyntaxEditor.SyntaxEditor, ByVal offset As Integer) As Boolean
@@ -1113,25 +1121,25 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         docStream.GoToPreviousToken()
 
         ' Determine context based on token information
-        If Not (docStream.Token.ID = 22) And Not (docStream.Token.ID = 24) Then Return False
+        If Not (docStream.Token.ID = TokenID.OpenParenthesisToken) And Not (docStream.Token.ID = TokenID.OpenBracketToken) Then Return False
 
         ' Move stream tokens to find the function name or alias name
         docStream.GoToPreviousToken()
 
-        ' One token with ID 14 between the name and the opener is skipped. When the token before
-        ' is 12, the stream steps back twice, past it and the word before it.
-        If docStream.Token.ID = 14 Then
+        ' One NativeTypeToken between the name and the opener is skipped. When the token before
+        ' is a PunctuationToken, the stream steps back twice, past it and the word before it.
+        If docStream.Token.ID = TokenID.NativeTypeToken Then
             docStream.GoToPreviousToken()
-        ElseIf docStream.PeekTokenReverse.ID = 12 Then
+        ElseIf docStream.PeekTokenReverse.ID = TokenID.PunctuationToken Then
             ' Must be a UDT method call
             docStream.GoToPreviousToken()
             docStream.GoToPreviousToken()
         End If
 
-        If Not (docStream.Token.ID = 4) And Not (docStream.Token.ID = 17) Then Return False
+        If Not (docStream.Token.ID = TokenID.ReservedWordToken) And Not (docStream.Token.ID = TokenID.IdentifierToken) Then Return False
 
         ' The name token is the one at the stream position after stepping back; its ID picks user
-        ' keywords (17) or built-in language keywords (4).
+        ' keywords (IdentifierToken) or built-in language keywords (ReservedWordToken).
         currentToken = docStream.PeekToken()
 
         ' Get the text of the current token
@@ -1142,7 +1150,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
         Dim element As BlitzBasicKeywordToken = Nothing
 
         Select Case currentToken.ID
-            Case 17
+            Case TokenID.IdentifierToken
                 ' Try to find keyword in this file
                 element = TokenParser.FindKeywordToken(syntaxEditor, currentToken, file.Tokens.Keywords)
 
@@ -1163,7 +1171,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
                         End If
                     Next
                 End If
-            Case 4
+            Case TokenID.ReservedWordToken
                 ' Check language elements
                 For Each keyword As KeywordToken In Internal.Languages.Item("Blitz3d/Basic").SyntaxLanguage.LanguageKeywords
                     If keyword.Name.Equals(tokenText, StringComparison.CurrentCultureIgnoreCase) Then
@@ -1179,7 +1187,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
             docStream.Offset = offset - 1
 
             ' Look for end parenthesis which may not exist
-            If docStream.GoToNextMatchingToken(docStream.Token, 23) Then
+            If docStream.GoToNextMatchingToken(docStream.Token, TokenID.CloseParenthesisToken) Then
                 temp_tr = New TextRange(offset, docStream.Offset + 1)
             Else
                 ' if the user did not enter an end parenthese use the current offset
