@@ -1183,19 +1183,19 @@ Public Class BlitzBasicDynamicSyntaxLanguage
 
         If element IsNot Nothing AndAlso element.Parameters.Count > 0 Then
             ' Get text range
-            Dim temp_tr As TextRange = New TextRange(offset)
+            Dim validRange As TextRange = New TextRange(offset)
             docStream.Offset = offset - 1
 
             ' Look for end parenthesis which may not exist
             If docStream.GoToNextMatchingToken(docStream.Token, TokenID.CloseParenthesisToken) Then
-                temp_tr = New TextRange(offset, docStream.Offset + 1)
+                validRange = New TextRange(offset, docStream.Offset + 1)
             Else
                 ' if the user did not enter an end parenthese use the current offset
-                temp_tr = New TextRange(offset, offset + 1)
+                validRange = New TextRange(offset, offset + 1)
             End If
 
             ' Show parameter info list
-            syntaxEditor.IntelliPrompt.ParameterInfo.ValidTextRange = temp_tr
+            syntaxEditor.IntelliPrompt.ParameterInfo.ValidTextRange = validRange
 
             syntaxEditor.IntelliPrompt.ParameterInfo.CloseDelimiterCharacter = ")"c
 
