@@ -1207,7 +1207,7 @@ Public Class BlitzBasicDynamicSyntaxLanguage
             ' nothing is shown below.
             Select Case element.TokenType
                 Case KeywordToken.TokenTypes.Member
-                    info = DirectCast(element, BlitzBasicKeywordToken).ParameterInfoItems(syntaxEditor.IntelliPrompt.ParameterInfo.ParameterIndex)
+                    info = element.ParameterInfoItems(syntaxEditor.IntelliPrompt.ParameterInfo.ParameterIndex)
             End Select
 
             If info IsNot Nothing Then
