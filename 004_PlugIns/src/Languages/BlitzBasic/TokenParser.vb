@@ -80,7 +80,7 @@ Namespace Languages.BlitzBasic
                             ' parameter while one is being read, otherwise to the procedure.
                             If isReturnTypeFound Then
                                 If isProcedureFound Then
-                                    CType(currentParameter, PlugIns.Collections.BlitzBasicKeywordToken).ReturnType = tokenText
+                                    currentParameter.ReturnType = tokenText
                                 Else
                                     newKeyword.ReturnType = tokenText
                                 End If
@@ -149,7 +149,7 @@ Namespace Languages.BlitzBasic
                             End If
                             If isReturnTypeFound Then
                                 If isProcedureFound Then
-                                    CType(currentParameter, PlugIns.Collections.BlitzBasicKeywordToken).ReturnType = tokenText
+                                    currentParameter.ReturnType = tokenText
                                 Else
                                     newKeyword.ReturnType = tokenText
                                 End If
@@ -362,7 +362,7 @@ Namespace Languages.BlitzBasic
                             If isNameVisible Then
                                 If isReturnTypeFound Then
                                     If isParameterFound Then
-                                        CType(currentParameter, PlugIns.Collections.BlitzBasicKeywordToken).ReturnType = tokenText
+                                        currentParameter.ReturnType = tokenText
                                     Else
                                         newKeyword.ReturnType = tokenText
                                     End If
@@ -616,7 +616,7 @@ Namespace Languages.BlitzBasic
                             End If
                             If isReturnTypeFound Then
                                 If isProcedureFound Then
-                                    CType(currentParameter, PlugIns.Collections.BlitzBasicKeywordToken).ReturnType = tokenText
+                                    currentParameter.ReturnType = tokenText
                                 Else
                                     newKeyword.ReturnType = tokenText
                                 End If
