@@ -126,9 +126,9 @@ Partial Public Class SolutionExplorer
             selectedFile = CType(selectedNode.Properties, Collections.File)
         End If
         ' Shown only for a selected file that has Standard status (not Available), whose node type
-        ' is not 0, and whose path exists on disk now. Enabled is set separately below, so the
+        ' is not Solution, and whose path exists on disk now. Enabled is set separately below, so the
         ' item can be visible yet disabled during a build.
-        mbiFileSetAsStartupObject.Visible = selectedFile IsNot Nothing AndAlso selectedFile.Status = Collections.File.StatusType.Standard AndAlso selectedNode.NodeType <> 0 AndAlso System.IO.File.Exists(selectedFile.FilePath)
+        mbiFileSetAsStartupObject.Visible = selectedFile IsNot Nothing AndAlso selectedFile.Status = Collections.File.StatusType.Standard AndAlso selectedNode.NodeType <> SolutionExplorerTreeNode.NodeTypes.Solution AndAlso System.IO.File.Exists(selectedFile.FilePath)
         mbiFileSetAsStartupObject.Enabled = Not isBuilding
         mbiFileExcludeFromProject.Enabled = Not isBuilding
         mbiFileCut.Enabled = Not isBuilding
