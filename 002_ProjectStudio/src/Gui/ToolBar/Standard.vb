@@ -381,8 +381,8 @@ Public Class Standard
         ' The list may be rebuilt from a non-UI thread. Invoke runs this same method on the combo
         ' box's thread and waits for it to finish.
         If Me.cboConfiguration.ComboBox.InvokeRequired Then
-            Dim cici As New SetConfigurationItemsHandler(AddressOf SetConfigurationItems)
-            Me.cboConfiguration.ComboBox.Invoke(cici)
+            Dim method As New SetConfigurationItemsHandler(AddressOf SetConfigurationItems)
+            Me.cboConfiguration.ComboBox.Invoke(method)
         Else
             ' This avoids touching the combo box after it has been disposed.
             If Me.cboConfiguration.ComboBox.IsDisposed Then Exit Sub
