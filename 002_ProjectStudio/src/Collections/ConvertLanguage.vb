@@ -17,9 +17,9 @@ Namespace Collections
 
         Public Overloads Overrides Function GetStandardValues(ByVal context As System.ComponentModel.ITypeDescriptorContext) As System.ComponentModel.TypeConverter.StandardValuesCollection
             Dim value As New ArrayList
-            For Each extension As PlugIn In PlugIns.Collection
-                If extension.Enabled Then
-                    For Each language As Language In extension.Assembly.Languages.Collection
+            For Each plugInItem As PlugIn In PlugIns.Collection
+                If plugInItem.Enabled Then
+                    For Each language As Language In plugInItem.Assembly.Languages.Collection
                         If language.ShownLanguage Then
                             ' Adds the key, not a display name, so the stored property value is
                             ' the key that the language lookup expects.
