@@ -1662,18 +1662,18 @@ Namespace Framework
 
         ''' <summary>
         ''' Tabs get colours from a fixed palette in turn, and only tabs still at
-        ''' SystemColors.Control are coloured, so a tab keeps its colour across later calls. staticX
+        ''' SystemColors.Control are coloured, so a tab keeps its colour across later calls. nextColorIndex
         ''' is Static, so the position in the palette carries over from one call to the next and is
         ''' shared by all tabs.
         ''' </summary>
         Public Shared Sub Colorise()
 
             ' Static Variables
-            Static staticX As Integer
+            Static nextColorIndex As Integer
 
             ' Local Variables
             Dim clr As Color = Nothing
-            ' Eight colours. With staticX at 0 and three uncoloured tabs, they get colours 0, 1
+            ' Eight colours. With nextColorIndex at 0 and three uncoloured tabs, they get colours 0, 1
             ' and 2, and the next uncoloured tab opened later gets colour 3.
             Dim colors() As Color = New Color() _
             {Color.FromArgb(138, 168, 228), _
@@ -1695,16 +1695,16 @@ Namespace Framework
                     If tabbedDoc.BackColor.Equals(SystemColors.Control) Then
 
                         ' Tabs that already have a colour other than SystemColors.Control are
-                        ' skipped here and do not move staticX.
-                        tabbedDoc.BackColor = colors(staticX)
+                        ' skipped here and do not move nextColorIndex.
+                        tabbedDoc.BackColor = colors(nextColorIndex)
 
-                        staticX += 1
+                        nextColorIndex += 1
 
-                        ' Wraps after the last palette entry: staticX goes 6, 7, 0, so the ninth
+                        ' Wraps after the last palette entry: nextColorIndex goes 6, 7, 0, so the ninth
                         ' tab coloured reuses the first colour.
-                        If staticX > colors.Length - 1 Then
+                        If nextColorIndex > colors.Length - 1 Then
 
-                            staticX = 0
+                            nextColorIndex = 0
 
                         End If
 
@@ -1713,7 +1713,7 @@ Namespace Framework
                 Else
 
                     ' With colouring turned off, every tab goes back to SystemColors.Control. If
-                    ' colouring is turned on again, they are coloured afresh from wherever staticX
+                    ' colouring is turned on again, they are coloured afresh from wherever nextColorIndex
                     ' stopped, not from the first colour.
                     tabbedDoc.BackColor = SystemColors.Control
 
