@@ -14,7 +14,7 @@ Namespace Gui.DockableWindow
 	Partial Public Class SolutionExplorer
 		Inherits UserControl
 
-#Region " Implements IDockableWindow "
+#Region " Copy, Unload and Reload "
 
 #Region " Methods "
 
