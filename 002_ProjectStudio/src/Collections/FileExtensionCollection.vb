@@ -8,8 +8,8 @@ Namespace Collections
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal extention As String, ByVal language As String)
-            _extension = extention
+        Public Sub New(ByVal extension As String, ByVal language As String)
+            _extension = extension
             _language = language
         End Sub
 

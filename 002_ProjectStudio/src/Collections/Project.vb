@@ -13,7 +13,7 @@ Namespace Collections
         Private _guid As Guid
         Private _properties As New ProjectProperties()
         Private _references As New ReferenceCollection()
-        Private _configrations As New ProjectConfigurationCollection()
+        Private _configurations As New ProjectConfigurationCollection()
         Private _folders As New FolderCollection()
         Private _createFoldersList As New ArrayList()
         ''' <summary>
@@ -130,7 +130,7 @@ Namespace Collections
 
         Public ReadOnly Property Configurations() As ProjectConfigurationCollection
             Get
-                Return _configrations
+                Return _configurations
             End Get
         End Property
 

@@ -9,15 +9,15 @@ Namespace Collections
     ''' </summary>
     Public Class TokensCollection
 
-        Private _keyworkTokenCollection As New KeywordTokenCollection()
+        Private _keywordTokenCollection As New KeywordTokenCollection()
         Private _commentTaskCollection As New TaskCategoryItemCollection()
 
         Public Property Keywords() As KeywordTokenCollection
             Get
-                Return _keyworkTokenCollection
+                Return _keywordTokenCollection
             End Get
             Set(ByVal value As KeywordTokenCollection)
-                _keyworkTokenCollection = value
+                _keywordTokenCollection = value
             End Set
         End Property
 
