@@ -401,7 +401,7 @@ Namespace Gui.TabbedDocument
 
       With steEditor
         ' We suspend painting so that the screen doesnt refresh and cause flickering...
-        DirectCast(steEditor, ActiproSoftware.WinUICore.UIControl).SuspendPainting()
+        steEditor.SuspendPainting()
         language.IsUpdating = True
 
         ' Set the document language.
@@ -457,7 +457,7 @@ Namespace Gui.TabbedDocument
         Next
 
         language.IsUpdating = False
-        DirectCast(steEditor, ActiproSoftware.WinUICore.UIControl).ResumePainting()
+        steEditor.ResumePainting()
         steEditor.Refresh()
 
       End With
@@ -573,7 +573,7 @@ Namespace Gui.TabbedDocument
       Dim lineEndByOffset As New ArrayList
 
       ' Suspend painting...
-      DirectCast(steEditor, ActiproSoftware.WinUICore.UIControl).SuspendPainting()
+      steEditor.SuspendPainting()
 
       ' NOTE: ORDER OF OPERATION IS VERY IMPORTANT!
       ' Get the first visible document display line...
@@ -610,7 +610,7 @@ Namespace Gui.TabbedDocument
       steEditor.SelectedView.Selection.EndEditPosition = endPosition
 
       ' Resume painting...
-      DirectCast(steEditor, ActiproSoftware.WinUICore.UIControl).ResumePainting()
+      steEditor.ResumePainting()
     End Sub
 
     ''' <summary>
