@@ -697,7 +697,7 @@ Namespace Framework
             Dim docked As DockControl = TabbedDocuments.Open(fileLine(0), False)
             If docked IsNot Nothing Then
                 Dim editor As Editor = CType(docked.Controls(0), Editor)
-                editor.SetLine(CInt(Convert.ToInt32(fileLine(1), CultureInfo.CurrentCulture) - 1), Convert.ToInt32(fileLine(2), CultureInfo.CurrentCulture))
+                editor.SetLine(Convert.ToInt32(fileLine(1), CultureInfo.CurrentCulture) - 1, Convert.ToInt32(fileLine(2), CultureInfo.CurrentCulture))
             Else
                 DockableWindows.Output.WriteOutputLine(String.Format(CultureInfo.CurrentCulture, "Warning: Unable to locate and open file '{0}' to display the line that caused the compilation error.", Path.GetFileName(fileLine(0))))
             End If
