@@ -94,8 +94,7 @@ Namespace Framework
                         '/ Within each file, get all its types
                         ExamineAssembly(dllAssembly, interfaceName)
                     Catch e As Exception
-                        Dim message As String = e.Message.ToString
-                        MessageBox.Show(message, "[PlugIns:LoadPlugIns] Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(e.Message, "[PlugIns:LoadPlugIns] Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
                 Next
             End If
@@ -175,8 +174,7 @@ Namespace Framework
                 ' Create the class and place in the return instance
                 CreateInstance = thisAssembly.CreateInstance(plugInItem.ClassName)
             Catch e As Exception
-                Dim message As String = e.Message.ToString
-                MessageBox.Show(message, "Services.CreateInstance", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(e.Message, "Services.CreateInstance", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Function
 
