@@ -697,8 +697,8 @@ Namespace Framework
                             ' Stored as the integer value of StartupTypes.
                             ' LoadStartupFilesInformation tests this value later in the same Load.
                             Case "STARTUP" : Startup.SelectedItem = CType(CInt(node.InnerText), Startup.StartupTypes)
-                            Case "HOMEPAGE" : _homePage = node.InnerText.ToString
-                            Case "NEWSFEED" : _newsFeed = node.InnerText.ToString
+                            Case "HOMEPAGE" : _homePage = node.InnerText
+                            Case "NEWSFEED" : _newsFeed = node.InnerText
                             Case "PROJECTLOCATION" : _projectLocationFolder = node.InnerText
                             Case "PROJECTTEMPLATE" : _projectTemplateFolder = node.InnerText
                             Case "ITEMTEMPLATE" : _itemTemplateFolder = node.InnerText
@@ -826,7 +826,7 @@ Namespace Framework
                     Dim node As XmlNode = actionNodes.Item(index).FirstChild
                     Do While node IsNot Nothing
                         Select Case node.Name.ToUpperInvariant()
-                            Case "FILE" : Environment.RecentFilesList.Add(node.InnerText.ToString)
+                            Case "FILE" : Environment.RecentFilesList.Add(node.InnerText)
                         End Select
                         node = node.NextSibling
                     Loop

@@ -231,7 +231,7 @@ Namespace Gui.TabbedDocument
           _saveFile = True
         Catch ex As System.Exception
           ' Show a message to the user in a message box as an unhandled error has occured...
-          MessageBox.Show(String.Format(CultureInfo.CurrentCulture, "Unable to save file '{0}' as a system error has occurred.{1}{2}", _file.Name, ProjectStudio.Framework.Functions.CarriageReturn(2), ex.Message.ToString), "Save File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+          MessageBox.Show(String.Format(CultureInfo.CurrentCulture, "Unable to save file '{0}' as a system error has occurred.{1}{2}", _file.Name, ProjectStudio.Framework.Functions.CarriageReturn(2), ex.Message), "Save File", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         SetFileWatcherStatus()
@@ -279,7 +279,7 @@ Namespace Gui.TabbedDocument
           End If
         Catch exp As System.Exception
           ' Show a message to the user in a message box as an unhandled error has occured...
-          MessageBox.Show(String.Format(CultureInfo.CurrentCulture, "Unable to save file '{0}' as a system error has occurred.{1}{2}", _file.Name, ProjectStudio.Framework.Functions.CarriageReturn(2), exp.Message.ToString), "Save File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+          MessageBox.Show(String.Format(CultureInfo.CurrentCulture, "Unable to save file '{0}' as a system error has occurred.{1}{2}", _file.Name, ProjectStudio.Framework.Functions.CarriageReturn(2), exp.Message), "Save File", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         SetFileWatcherStatus()
