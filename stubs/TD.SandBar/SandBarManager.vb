@@ -95,9 +95,3 @@ Namespace TD.SandBar
     End Enum
 
 End Namespace
-
-' Some files import a bare SandBar namespace; this makes it exist.
-Namespace SandBar
-    Friend Module NamespaceAnchor
-    End Module
-End Namespace

@@ -5,7 +5,7 @@ Imports ProjectStudio.Framework
 Imports ProjectStudio.Gui.Controls
 Imports System.IO
 Imports System.Globalization
-Imports SandBar
+Imports TD.SandBar
 Imports TD.SandDock
 Imports ASOPath = ProjectStudio.ApplicationStateOptions.Path
 Imports File = ProjectStudio.Collections.File
