@@ -87,11 +87,3 @@ Namespace TD.SandDock
     End Class
 
 End Namespace
-
-Namespace Divelements.SandDock
-
-    ''' <summary>Only makes the namespace exist for NewItem.vb's Imports.</summary>
-    Friend Class NamespaceHolder
-    End Class
-
-End Namespace

@@ -1,4 +1,4 @@
-Imports Divelements.SandDock
+Imports TD.SandDock
 Imports ProjectStudio.Collections
 Imports ProjectStudio.Framework
 Imports ProjectStudio.Gui.Controls
