@@ -1,7 +1,0 @@
-Imports TD.SandDock
-Imports TD.SandBar
-
-Partial Class Ide
-    Inherits System.Windows.Forms.Form
-
-End Class
