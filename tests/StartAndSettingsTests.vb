@@ -39,6 +39,16 @@ Public Class StartAndSettingsTests
         Return IO.Path.Combine(_folder, "P.bb")
     End Function
 
+    ''' <summary>Shows the user tasks and adds one task for each description, as typed into a new row.</summary>
+    Private Shared Sub AddUserTasks(ByVal taskList As Gui.DockableWindow.TaskList, ByVal ParamArray descriptions() As String)
+        taskList.LoadTasks(TaskListTypes.UserTasks)
+        For Each description In descriptions
+            taskList.DataGridView.CreateTask()
+            taskList.DataGridView.EditingControl.Text = description
+            taskList.DataGridView.EndEdit()
+        Next
+    End Sub
+
     ''' <summary>Closes the solution with nothing left to save, so no prompt shows.</summary>
     Private Shared Sub CloseSolution()
         OnUi(Sub()
@@ -201,12 +211,7 @@ Public Class StartAndSettingsTests
                      Click(taskList, "dgvTaskList_DoubleClick")
                      Assert.Equal(2, TabbedDocuments.ActiveEditor().SyntaxEditor.Caret.DocumentPosition.Line)
 
-                     taskList.LoadTasks(TaskListTypes.UserTasks)
-                     For Each task In {"b task", "a task", "c task"}
-                         grid.CreateTask()
-                         grid.EditingControl.Text = task
-                         grid.EndEdit()
-                     Next
+                     AddUserTasks(taskList, "b task", "a task", "c task")
                      grid.Rows(0).Cells("Completed").Value = True
                      grid.Sort(grid.Columns("Description"), System.ComponentModel.ListSortDirection.Ascending)
                      grid.ClearSelection()
@@ -229,10 +234,7 @@ Public Class StartAndSettingsTests
         Dim grid = taskList.DataGridView
         Try
             OnUi(Sub()
-                     taskList.LoadTasks(TaskListTypes.UserTasks)
-                     grid.CreateTask()
-                     grid.EditingControl.Text = "a task"
-                     grid.EndEdit()
+                     AddUserTasks(taskList, "a task")
                      grid.CurrentCell = grid.Rows(0).Cells("Description")
                      Click(taskList, "mbiCopy_Activate")
                      Assert.True(grid.CanPasteRow)
@@ -253,12 +255,7 @@ Public Class StartAndSettingsTests
         Dim taskList = DockableWindows.TaskList()
         Dim grid = taskList.DataGridView
         Try
-            OnUi(Sub()
-                     taskList.LoadTasks(TaskListTypes.UserTasks)
-                     grid.CreateTask()
-                     grid.EditingControl.Text = "a task"
-                     grid.EndEdit()
-                 End Sub)
+            OnUi(Sub() AddUserTasks(taskList, "a task"))
             For Each priority In {Gui.Controls.TaskPriorityTypes.High, Gui.Controls.TaskPriorityTypes.Low}
                 OnUi(Sub()
                          ' Entering the cell sends F2; BeginEdit is what F2 runs.
