@@ -99,15 +99,29 @@ Public Class StartAndSettingsTests
     <Fact>
     Public Sub ClosingSavesTheSettingsFileAndTheNextStartReadsItBack()
         Dim tabSize As Integer = Settings.TabSize
+        Dim openStartupFiles As Boolean = Settings.OpenStartupFiles
+        Dim culture = OnUi(Function() Threading.Thread.CurrentThread.CurrentCulture)
         Try
             Settings.TabSize = tabSize + 3
+            Settings.OpenStartupFiles = Not openStartupFiles
             Assert.True(OnUi(Function() Settings.Save()))
             Assert.Equal(IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "Project Studio 2007", "Settings", "UserSettings.pssettings"), FilesAndFolders.UserSettings)
             Settings.TabSize = tabSize
             OnUi(Sub() Settings.Load())
             Assert.Equal(tabSize + 3, Settings.TabSize)
-        Finally
+            ' Read again under a Turkish culture, where upper-casing an "i" gives a dotted capital.
             Settings.TabSize = tabSize
+            Settings.OpenStartupFiles = openStartupFiles
+            OnUi(Sub()
+                     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("tr-TR")
+                     Settings.Load()
+                 End Sub)
+            Assert.Equal(tabSize + 3, Settings.TabSize)
+            Assert.Equal(Not openStartupFiles, Settings.OpenStartupFiles)
+        Finally
+            OnUi(Sub() Threading.Thread.CurrentThread.CurrentCulture = culture)
+            Settings.TabSize = tabSize
+            Settings.OpenStartupFiles = openStartupFiles
         End Try
     End Sub
 
@@ -123,30 +137,6 @@ Public Class StartAndSettingsTests
         Finally
             Tasks.TaskList.Clear()
             Tasks.TaskList.AddRange(saved)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub TheSettingsFileIsReadBackUnderATurkishCulture()
-        Dim tabSize As Integer = Settings.TabSize
-        Dim openStartupFiles As Boolean = Settings.OpenStartupFiles
-        Dim culture = OnUi(Function() Threading.Thread.CurrentThread.CurrentCulture)
-        Try
-            Settings.TabSize = tabSize + 3
-            Settings.OpenStartupFiles = Not openStartupFiles
-            Assert.True(OnUi(Function() Settings.Save()))
-            Settings.TabSize = tabSize
-            Settings.OpenStartupFiles = openStartupFiles
-            OnUi(Sub()
-                     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("tr-TR")
-                     Settings.Load()
-                 End Sub)
-            Assert.Equal(tabSize + 3, Settings.TabSize)
-            Assert.Equal(Not openStartupFiles, Settings.OpenStartupFiles)
-        Finally
-            OnUi(Sub() Threading.Thread.CurrentThread.CurrentCulture = culture)
-            Settings.TabSize = tabSize
-            Settings.OpenStartupFiles = openStartupFiles
         End Try
     End Sub
 
