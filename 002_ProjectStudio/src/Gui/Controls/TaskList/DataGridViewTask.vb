@@ -261,27 +261,29 @@ Namespace Gui.Controls.TaskList
 		End Sub
 
 		Public Sub CopyRow()
-			Dim cells(Me.CurrentRow.Cells.Count - 1) As DataGridViewCell
-			Me.CurrentRow.Cells.CopyTo(cells, 0)
-			_copiedRow = CType(Me.CurrentRow.Clone(), DataGridViewRow)
-			For i As Integer = 0 To cells.Length - 1
-				_copiedRow.Cells(i).Value = cells(i).Value
-			Next
+			_copiedRow = CopyOfRow(Me.CurrentRow)
 		End Sub
 
 		Public Sub PasteRow()
 			If Not (_copiedRow Is Nothing) Then
-				Dim row As DataGridViewRow = CType(_copiedRow.Clone(), DataGridViewRow)
-				For i As Integer = 0 To row.Cells.Count - 1
-					row.Cells(i).Value = _copiedRow.Cells(i).Value
-				Next
-				Me.Rows.Add(row)
+				Me.Rows.Add(CopyOfRow(_copiedRow))
 			End If
 		End Sub
 
 #End Region
 
 #Region " Private Methods "
+
+		''' <summary>
+		''' A new row like the given one, with its cell values: Clone copies the cells' styles but not their values.
+		''' </summary>
+		Private Shared Function CopyOfRow(ByVal source As DataGridViewRow) As DataGridViewRow
+			Dim row As DataGridViewRow = CType(source.Clone(), DataGridViewRow)
+			For i As Integer = 0 To row.Cells.Count - 1
+				row.Cells(i).Value = source.Cells(i).Value
+			Next
+			Return row
+		End Function
 
 		Private Sub InitialiseColumns()
 			' Columns are created only when the grid has none. AddRow depends on this exact order.
