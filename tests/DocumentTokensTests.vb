@@ -4,7 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Document Tokens pane: the active BlitzBasic document's types, functions and variables as a
-''' tree that follows edits, and a double-click on a node moving the caret to its line.
+''' tree that follows edits and empties when the last document closes, and a double-click on a
+''' node moving the caret to its line.
 ''' </summary>
 Public Class DocumentTokensTests
     Implements IDisposable
@@ -58,6 +59,8 @@ Public Class DocumentTokensTests
                  GetType(ProjectStudio.Gui.DockableWindow.DocumentTokens).GetMethod("tvwDocumentTokens_DoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(DockableWindows.DocumentTokens(), {_tree, EventArgs.Empty})
                  Assert.Equal(8, _editor.SyntaxEditor.SelectedView.CurrentDocumentLine.Index)
              End Sub)
+        CloseDocumentsFrom(_folder)
+        Assert.True(WaitFor(Function() _tree.Nodes.Count = 0))
     End Sub
 
     <Fact>

@@ -99,7 +99,8 @@ Public Class DocumentTokens
             End If
 
         Else
-            ' Clear the tokens, as there is no active editor
+            ' Clear the tokens, and the tree once, as there is no active editor
+            rebuildNeeded = Not Me._keywordTokens Is Nothing
             Me._keywordTokens = Nothing
         End If
 
