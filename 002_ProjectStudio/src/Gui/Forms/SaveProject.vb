@@ -110,10 +110,10 @@ Public Class SaveProject
         End If
 
         'If there is a solution or project in the SolutionPath or ProjectPath, then exit
-        If valid And FolderContainsFileType(IO.Path.GetDirectoryName(solutionPath), ".pssln") _
+        If valid AndAlso (FolderContainsFileType(IO.Path.GetDirectoryName(solutionPath), ".pssln") _
                         Or FolderContainsFileType(IO.Path.GetDirectoryName(solutionPath), ".psproj") _
                         Or FolderContainsFileType(IO.Path.GetDirectoryName(projectPath), ".pssln") _
-                        Or FolderContainsFileType(IO.Path.GetDirectoryName(projectPath), ".psproj") Then
+                        Or FolderContainsFileType(IO.Path.GetDirectoryName(projectPath), ".psproj")) Then
             valid = False
             message = String.Format(System.Globalization.CultureInfo.CurrentCulture, "The project cannot be saved because another project or solution already exists in folder '{0}'.  Please choose another name or another location.", IO.Path.GetDirectoryName(solutionPath))
         End If
