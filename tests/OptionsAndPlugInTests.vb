@@ -126,6 +126,19 @@ Public Class OptionsAndPlugInTests
     End Sub
 
     <Fact>
+    Public Sub LeavingTheProjectsPageReportsAFolderThatCannotBeMade()
+        Program.Ide()
+        Dim saved As String = Settings.ProjectLocationFolder, file As String = IO.Path.GetTempFileName()
+        Settings.ProjectLocationFolder = IO.Path.Combine(file, "Projects")
+        Try
+            Assert.Equal({"System Error"}, Answering(DialogResult.OK, Sub() OnUi(Sub() Reloaded("CommonProjectSolutions").SaveSettings())))
+        Finally
+            Settings.ProjectLocationFolder = saved
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheBlitzBasicPathBoxKeepsEveryTypedCharacter()
         Program.Ide()
         Dim path As String = "/tmp/x-1.2/stubs/Blitz3D"

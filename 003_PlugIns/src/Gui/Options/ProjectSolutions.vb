@@ -98,18 +98,23 @@ Public Class ProjectSolutions
 		Settings.TrackActiveItemSolutionExplorer = (chkTrackActiveItem.Checked)
 
 		' Settings are already stored before these folders are created, so a failure here leaves
-		' the new paths saved. An empty path makes CreateDirectory throw ArgumentException.
-		If System.IO.Directory.Exists(Settings.ProjectLocationFolder) = False Then
-			System.IO.Directory.CreateDirectory(Settings.ProjectLocationFolder)
-		End If
+		' the new paths saved and is reported. An empty path makes CreateDirectory throw
+		' ArgumentException.
+		Try
+			If System.IO.Directory.Exists(Settings.ProjectLocationFolder) = False Then
+				System.IO.Directory.CreateDirectory(Settings.ProjectLocationFolder)
+			End If
 
-		If System.IO.Directory.Exists(Settings.ProjectTemplateFolder) = False Then
-			System.IO.Directory.CreateDirectory(Settings.ProjectTemplateFolder)
-		End If
+			If System.IO.Directory.Exists(Settings.ProjectTemplateFolder) = False Then
+				System.IO.Directory.CreateDirectory(Settings.ProjectTemplateFolder)
+			End If
 
-		If System.IO.Directory.Exists(Settings.ItemTemplateFolder) = False Then
-			System.IO.Directory.CreateDirectory(Settings.ItemTemplateFolder)
-		End If
+			If System.IO.Directory.Exists(Settings.ItemTemplateFolder) = False Then
+				System.IO.Directory.CreateDirectory(Settings.ItemTemplateFolder)
+			End If
+		Catch ex As System.Exception
+			MessageBox.Show("An error has occurred attempting to create the project and template folders." & ControlChars.CrLf & ex.Message, "System Error", MessageBoxButtons.OK)
+		End Try
 	End Sub
 
 #End Region
