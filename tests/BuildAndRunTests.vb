@@ -86,6 +86,11 @@ Public Class BuildAndRunTests
         Assert.Contains("Built from " & path & " (debug build)", text)
         Assert.Contains("Build: 1 succeeded", text)
         Assert.Null(CompileAndDebug.Debugger)
+
+        ' A line with a colon but no quote, here from a file name, is plain output, not an error.
+        Dim other As String = OpenNew("run:2.bb", Hello)
+        OnUi(Sub() Buttons.DebugStart())
+        Assert.Contains("Built from " & other & " (debug build)", OutputText())
     End Sub
 
     ''' <summary>

@@ -195,15 +195,15 @@ Namespace Languages.BlitzBasic
         End Sub
 
         ''' <summary>
-        ''' Any line with a colon that does not end in "..." is parsed as an error: an optionally
-        ''' quoted path, a closing quote, then colon-separated fields. Example:
+        ''' Any line with a colon and a quote that does not end in "..." is parsed as an error: an
+        ''' optionally quoted path, a closing quote, then colon-separated fields. Example:
         ''' "C:\g\hello.bb":8:8:8:9:Not enough parameters prints Compile Error: Not enough
         ''' parameters : C:\g\hello.bb (8:8). Only field 4 is kept, so a message containing a colon
         ''' is cut at it.
         ''' </summary>
         Private Sub compilerService_OutputDataReceived(ByVal output As String) Handles compilerService.OutputDataReceived
             'hello.bb:8:8:8:9:: CMErrorString: 10.2
-            If output.Contains(":") And Not output.EndsWith("...") Then
+            If output.Contains(":") And output.Contains("""") And Not output.EndsWith("...") Then
                 ' Splitting ":::" just yields four empty slots, later filled with message, full
                 ' path, line and column.
                 Dim _splitErrorLog() As String = ":::".Split(":"c)
