@@ -96,7 +96,7 @@ Public Class RecentCollection
   ''' </param>
   ''' <param name="index">The zero-based index in <paramref name="array" /> at which copying begins.</param>
   ''' <remarks></remarks>
-  Public Shadows Sub CopyTo(ByVal array() As System.Array, ByVal index As Integer)
+  Public Shadows Sub CopyTo(ByVal array() As String, ByVal index As Integer)
     List.CopyTo(array, index)
     TruncateCapacity()
   End Sub
