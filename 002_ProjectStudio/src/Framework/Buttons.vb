@@ -944,6 +944,9 @@ Namespace Framework
         ''' <remarks></remarks>
         Public Shared Sub AddNewItem()
             If Environment.Locked = False Then
+                ' With a solution open but no project selected in the Solution Explorer, no form is
+                ' shown, as for Add Existing Item.
+                If Manager.Solution.IsOpen AndAlso DockableWindows.SolutionExplorer.GetProjectFromNode Is Nothing Then Exit Sub
                 'Show the New Item form.
                 Dim newItemForm As New Gui.Forms.NewItem
                 newItemForm.ShowDialog()
