@@ -900,8 +900,8 @@ Namespace Framework
               xmlTextWriter.WriteStartElement("Folder")
               xmlTextWriter.WriteElementString("Path", folder.RelativePath)
               ' A tree node is read only on the thread that owns its TreeView. When this runs on
-              ' another thread, Expanded is saved as False.
-              If folder.Node IsNot Nothing AndAlso folder.Node.TreeView.InvokeRequired Then
+              ' another thread, or the folder has no node, Expanded is saved as False.
+              If folder.Node Is Nothing OrElse folder.Node.TreeView.InvokeRequired Then
                 xmlTextWriter.WriteElementString("Expanded", CType(False, String))
               Else
                 xmlTextWriter.WriteElementString("Expanded", CType(folder.Node.IsExpanded, String))
