@@ -413,6 +413,7 @@ Partial Public Class SolutionExplorer
 	Private Sub tvwSolutionExplorer_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tvwSolutionExplorer.DoubleClick
 		' A double-click acts on the selected node, not on the point clicked.
 		Dim sn As SolutionExplorerTreeNode = CType(tvwSolutionExplorer.SelectedNode, SolutionExplorerTreeNode)
+		If sn Is Nothing Then Exit Sub
 		
 		Select Case sn.NodeType
 			Case SolutionExplorerTreeNode.NodeTypes.File
