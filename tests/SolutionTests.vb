@@ -149,6 +149,8 @@ Public Class SolutionTests
         Assert.False(Manager.Solution.IsOpen)
         Assert.Empty(Manager.Files.Cast(Of Collections.File))
         Assert.Equal(0, OnUi(Function() Tree().Nodes.Count))
+        ' A double-click on the empty tree has no node to act on.
+        OnUi(Sub() Raise(DockableWindows.SolutionExplorer, "tvwSolutionExplorer_DoubleClick", EventArgs.Empty))
     End Sub
 
     <Fact>
@@ -211,13 +213,18 @@ Public Class SolutionTests
                  End Sub)
     End Sub
 
-    ''' <summary>Add Existing Item as Buttons.AddExistingItem does once its file dialog returns.</summary>
+    ''' <summary>
+    ''' Add Existing Item as Buttons.AddExistingItem does once its file dialog returns; Add New Item
+    ''' on the solution node, which has no project to add to, shows no form.
+    ''' </summary>
     <Fact>
     Public Sub SolutionExplorerAddExistingItemCopiesTheFileIntoTheSelectedFolder()
         Dim solutionPath As String = WriteSolution(), folder As String = Path.GetDirectoryName(solutionPath)
         Dim outside As String = Path.Combine(NewFolder(), "Extra.bb")
         IO.File.WriteAllText(outside, "Print 2")
-        InSolution(solutionPath, Sub(explorer, project, projectNode)
+        Assert.Empty(Answering(DialogResult.Cancel, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
+                     Tree().SelectedNode = Tree().Nodes(0)
+                     Buttons.AddNewItem()
                      AddFolder(explorer, projectNode)
                      Assert.True(explorer.AddExistingItemAsFileNode(outside))
                      Dim added = CType(Tree().SelectedNode, SolutionExplorerTreeNode)
@@ -225,7 +232,7 @@ Public Class SolutionTests
                      Assert.Equal(Path.Combine(folder, "NewFolder1", "Extra.bb"), CType(added.Properties, Collections.File).FilePath)
                      Assert.True(IO.File.Exists(Path.Combine(folder, "NewFolder1", "Extra.bb")))
                      Assert.Equal(2, Manager.Files.Count)
-                 End Sub)
+                 End Sub)))
     End Sub
 
     ''' <summary>Rename through the tree's label edit: the file, then the folder it was cut and pasted into.</summary>
@@ -488,13 +495,17 @@ Public Class SolutionTests
         Environment.RecentProjectsLocationList.Remove(chosen)
     End Sub
 
-    ''' <summary>With a file from outside the solution open (File > Open File): Add New Project opens the new project's file, and Remove on its node takes it out of the solution; the outside file stays open.</summary>
+    ''' <summary>With a file from outside the solution open (File > Open File): Add New Project opens the new project's file, and Remove on its node takes it out of the solution; the outside file stays open. An add that cannot make the project's folder says so and adds nothing.</summary>
     <Fact>
     Public Sub AddNewProjectAndRemoveProjectPassOverAFileOutsideTheSolution()
         Dim solutionPath As String = WriteSolution(), outside As String = NewFolder()
         IO.File.WriteAllText(Path.Combine(outside, "Outside.bb"), "Print 3")
-        Answering(DialogResult.Yes, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
+        Dim captions = Answering(DialogResult.Yes, Sub() InSolution(solutionPath, Sub(explorer, project, projectNode)
                      Functions.OpenFile(Path.Combine(outside, "Outside.bb"))
+                     ' A file where the new project's folder would go: the add fails and says so.
+                     IO.File.WriteAllText(Path.Combine(Path.GetDirectoryName(solutionPath), "Third"), "")
+                     NewProjectOk("Third")
+                     Assert.Single(Manager.Solution.Projects)
                      NewProjectOk("Second")
                      Dim added As Project = Manager.Solution.Projects(1)
                      Assert.True(TabbedDocuments.IsActiveEditor() AndAlso TabbedDocuments.ActiveEditor.File.Project Is added)
@@ -504,6 +515,7 @@ Public Class SolutionTests
                      Assert.Null(Child(Tree().Nodes(0), "Second"))
                      Assert.Contains(Manager.Files, Function(f) f.FilePath.StartsWith(outside) AndAlso f.Open)
                  End Sub))
+        Assert.Contains("New Project", captions)
         Assert.DoesNotContain("Second", IO.File.ReadAllText(solutionPath))
         CloseDocumentsFrom(outside)
     End Sub

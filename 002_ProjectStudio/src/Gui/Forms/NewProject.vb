@@ -1019,17 +1019,23 @@ Public Class NewProject
                     solution.Properties.StartupProjectRef = l_ProjectToAdd
                 End If
                 ' The project is added to the open solution's collection before saving, so a
-                ' failed save still leaves it in memory. No folder is removed and no message is
-                ' shown here.
+                ' failed save takes it out again. No folder is removed.
                 solution.Projects.Add(l_ProjectToAdd)
 
                 l_status = Manager.SaveSolutionToXmlFile(solution, files)
+                If Not l_status Then solution.Projects.RemoveAt(solution.Projects.Count - 1)
 
             End If
 
         Catch ex As Exception
             l_status = False
         End Try
+
+        ' The caller only re-enables its buttons, so the failure is shown here.
+        If Not l_status Then
+            MessageBox.Show("An error has occurred attempting to add your new project.", _
+                "New Project", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+        End If
         Return l_status
     End Function
 
